@@ -1048,7 +1048,7 @@ Public Class ConversionChoices
         Me.Show()
         ' Checked after Me.Show; only an OK from the designer regenerates the cover.
         If FrmCustomizeCover.DialogResult = vbOK Then
-            DisplayCover(FrmWordToEPUB.TempSpace & "\Images\working.png")
+            DisplayCover(Application.StartupPath & "\Images\working.png")
             SharedCode.AddTextToCoverImage(FrmWordToEPUB.EPUBCoverBackgroundImage, FrmWordToEPUB.TempSpace & "\GeneratedCoverImage.jpg",
                                            FrmWordToEPUB.EPUBCoverText1, My.Settings.LastCoverText1Size, FrmWordToEPUB.EPUBCoverText2,
                                            My.Settings.LastCoverText2Size,
@@ -1061,7 +1061,7 @@ Public Class ConversionChoices
     End Sub
 
     Private Sub btnRefresh_Click(sender As Object, e As EventArgs) Handles btnRefresh.Click
-        DisplayCover(FrmWordToEPUB.TempSpace & "\Images\working.png")
+        DisplayCover(Application.StartupPath & "\Images\working.png")
         ' Forces the placeholder to paint before AddTextToCoverImage runs, since nothing else
         ' repaints until the handler returns.
         Me.Update()

@@ -121,7 +121,7 @@ Partial Public Class FrmWordToEPUB
                     Dim SW1 As New StreamWriter(FileToOpen)
 
                     ' final check of formatting of XHTML cover page
-                    CoverPageDoc = FormatXML(CoverPageDoc, My.MySettings.Default.FormatXHTML, True)
+                    CoverPageDoc = FormatXML(CoverPageDoc, My.Settings.FormatXHTML, True)
 
                     logger.Debug("New cover doc: " & vbCrLf & CoverPageDoc)
                     SW1.WriteLine(CoverPageDoc)
@@ -201,14 +201,14 @@ Partial Public Class FrmWordToEPUB
 
             ' Ideally TagHRMarker should be "@hr@" but depends on filters being successfully used.
             ' So as a backstop the patterns yielded by the Pandoc filters are handled
-            Dim HRMarker As String = My.MySettings.Default.tagHrMarker.Trim
+            Dim HRMarker As String = My.Settings.tagHrMarker.Trim
             If HRMarker = "" Then HRMarker = "@hr@"
             ' A marker ending one paragraph followed by a marker starting the next collapses
             ' to one. The pattern for "<p>", the marker and "</p>" must run before the one for
             ' marker and "</p>"; otherwise a lone marker paragraph would become "<p></p><hr
             ' />".
             epubworkingtext.Replace(HRMarker & "</p>" & vbLf & "<p>" & HRMarker, "</p>" & vbLf & "<p>" & HRMarker)
-            epubworkingtext.Replace(HRMarker & My.MySettings.Default.tagHrMarker, HRMarker)
+            epubworkingtext.Replace(HRMarker & My.Settings.tagHrMarker, HRMarker)
             epubworkingtext.Replace("</span>" & HRMarker & "</p>", "</span></p>" & vbLf & "<p>" & HRMarker & "</p>")
             epubworkingtext.Replace("<p>" & HRMarker & "</p>", "<hr />")
             epubworkingtext.Replace(HRMarker & "</p>", "</p><hr />")
@@ -575,13 +575,13 @@ Partial Public Class FrmWordToEPUB
             ' ' handle custom landmarks
             ' ' ' ' ' ' ' ' ' ' ' ' ' 
 
-            If My.MySettings.Default.tagLandmarkMarker.Trim <> "" Then
+            If My.Settings.tagLandmarkMarker.Trim <> "" Then
                 Logger.Debug("Looking for custom landmarks")
 
                 ' The setting is used as a regular expression, not a literal, so any regex
                 ' metacharacters in it take effect. A marker is the tag, then the epub:type
                 ' value, the tag's first character, the link text, and that character again.
-                Dim tag As String = My.MySettings.Default.tagLandmarkMarker.Trim
+                Dim tag As String = My.Settings.tagLandmarkMarker.Trim
                 Dim opendelimiter As String = Microsoft.VisualBasic.Left(tag, 1)
                 ' Landmark markers are removed from the title element so they cannot end up in
                 ' the document title.
@@ -1121,7 +1121,7 @@ Partial Public Class FrmWordToEPUB
 
                     ' remove style attributes from images if requested
                     Try
-                        If My.MySettings.Default.DefaultOriginalImageDimensions Then
+                        If My.Settings.DefaultOriginalImageDimensions Then
                             ' An image without a style attribute throws here. The catch logs
                             ' it and the loop goes on.
                             i.Attribute("style").Remove()
@@ -1224,7 +1224,7 @@ Partial Public Class FrmWordToEPUB
             End Try
 
             ' Runs whether or not the XML step succeeded.
-            HeadingID = FormatXML(HeadingID, My.MySettings.Default.FormatXHTML, True)
+            HeadingID = FormatXML(HeadingID, My.Settings.FormatXHTML, True)
             ' clean up
             File.WriteAllText(XHTMLfile.FullName, HeadingID)
 
@@ -1536,8 +1536,8 @@ Partial Public Class FrmWordToEPUB
             End If
 
             ' remove custom landmark tags from nav
-            If My.MySettings.Default.tagLandmarkMarker.Trim.Length > 0 Then
-                Dim tag As String = My.MySettings.Default.tagLandmarkMarker.Trim
+            If My.Settings.tagLandmarkMarker.Trim.Length > 0 Then
+                Dim tag As String = My.Settings.tagLandmarkMarker.Trim
                 Dim opendelimiter As String = Microsoft.VisualBasic.Left(tag, 1)
                 ' Landmark markers carried into TOC entries from headings are removed here.
                 rgx = New Regex("" & tag & ".*" & opendelimiter & ".*" & opendelimiter)
@@ -1581,7 +1581,7 @@ Partial Public Class FrmWordToEPUB
 
             ' use the preferred stylesheet
             HeadingID = Replace(HeadingID, "<link rel=""stylesheet"" type=""text/css"" href=""styles/stylesheet1.css"" />", String.Concat("<link rel=""stylesheet"" type=""text/css"" href=""styles/", Path.GetFileName(EPUBCSS), """ />"))
-            HeadingID = FormatXML(HeadingID, My.MySettings.Default.FormatXHTML, True)
+            HeadingID = FormatXML(HeadingID, My.Settings.FormatXHTML, True)
 
 
             File.WriteAllText(XHTMLfile.FullName, HeadingID)
@@ -1620,7 +1620,7 @@ Partial Public Class FrmWordToEPUB
         ' if this is a landscape cover then put the properties="svg" in instead of within the id
         rgx = New Regex("id=\x22cover_xhtml\x22(.*)properties=\x22svg\x22 />", RegexOptions.Singleline)
         HeadingID = rgx.Replace(HeadingID, "id=""cover_xhtml"" $1 />")
-        HeadingID = FormatXML(HeadingID, My.MySettings.Default.FormatXHTML, True)
+        HeadingID = FormatXML(HeadingID, My.Settings.FormatXHTML, True)
         File.WriteAllText(ExpandedPath & "\EPUB\content.opf", HeadingID)
         Logger.Debug("Just wrote a cleaned content.opf")
 

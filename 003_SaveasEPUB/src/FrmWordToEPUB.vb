@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Management.Automation
 Imports DocumentFormat.OpenXml
 Imports DocumentFormat.OpenXml.Packaging
@@ -384,6 +384,9 @@ Partial Public Class FrmWordToEPUB
         norwegianstyle
         normalstyle
         enhanced
+        FromOptions
+        FromStylesheet
+        CSSMode = FromStylesheet
     End Enum
     ''' <summary>
     ''' Starts as notset until something assigns a mode.
@@ -401,6 +404,8 @@ Partial Public Class FrmWordToEPUB
         freestyle
         professional
         simple
+        GridStyle
+        HorizontalLines
     End Enum
     Public TableStyle As TableStyleEnum
     ''' <summary>
@@ -411,6 +416,10 @@ Partial Public Class FrmWordToEPUB
         leftalign
         righthyphenate
         justhyphenate
+        Left
+        Right
+        Justified
+        Null
     End Enum
     Public TextJustification As JustificationEnum
     ''' <summary>
