@@ -1,0 +1,21 @@
+#!/bin/bash
+# Builds All.sln, then runs each test project's dll (tests/*/bin) with xunit.console under Mono and Xvfb.
+# Prints "N passed, N failed" alone on a line; exits non-zero on a build error or any failure.
+cd "$(dirname "$0")"
+dotnet build All.sln -nologo || { echo "build failed"; exit 1; }
+runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48
+export MONO_IOMAP=all PATH="$PWD/stubs/explorer:$PATH"
+passed=0 failed=0 rc=0
+attr() { grep -o '<assembly [^>]*' "$2" | grep -o " $1=\"[0-9]*\"" | tr -dc 0-9; }
+for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
+  dir=$(dirname "$dll")
+  # Application.StartupPath is the runner's folder: a copy of the runner runs beside the dll and its pandoc.exe.
+  cp "$runner"/* "$dir"/
+  rm -f "$dir/results.xml"
+  timeout 900 xvfb-run -a mono "$dir/xunit.console.exe" "$dll" -xml "$dir/results.xml" || rc=1
+  [ -f "$dir/results.xml" ] || { failed=$((failed + 1)); continue; }
+  passed=$((passed + $(attr passed "$dir/results.xml")))
+  failed=$((failed + $(attr failed "$dir/results.xml") + $(attr errors "$dir/results.xml")))
+done
+echo "$passed passed, $failed failed"
+[ "$failed" -eq 0 ] && [ "$rc" -eq 0 ] && [ "$passed" -gt 0 ]
