@@ -1054,7 +1054,7 @@ Partial Class FrmSettings
         resources.ApplyResources(Me.cboFont, "cboFont")
         Me.cboFont.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboFont.FormattingEnabled = True
-        Me.cboFont.Items.AddRange(New Object() {resources.GetString("cboFont.Items"), resources.GetString("cboFont.Items1"), resources.GetString("cboFont.Items2"), resources.GetString("cboFont.Items3"), resources.GetString("cboFont.Items4")})
+        Me.cboFont.Items.AddRange(New Object() {resources.GetString("cboFont.Items"), resources.GetString("cboFont.Items1"), resources.GetString("cboFont.Items2"), resources.GetString("cboFont.Items3"), resources.GetString("cboFont.Items4"), resources.GetString("cboFont.Items5")})
         Me.cboFont.Name = "cboFont"
         Me.ToolTip1.SetToolTip(Me.cboFont, resources.GetString("cboFont.ToolTip"))
         '

@@ -209,7 +209,7 @@ Partial Module SharedCode
             thisMagickImage = New MagickImage(inputimage)
             With thisMagickImage
                 .Quality = 85
-                .Interlace = Interlace.Jpeg    ' For progressive JPGs
+                .Settings.Interlace = Interlace.Jpeg    ' For progressive JPGs
                 .ColorSpace = ColorSpace.sRGB
                 .Format = MagickFormat.Jpeg
                 ' Alpha removal flattens onto BackgroundColor, so white must be set before the
