@@ -43,7 +43,7 @@ Public Class ConversionChoices
 
             'Cover Image
             txtCoverAlt.Text = .EPUBCoverImageAlt
-            picCoverImage.Image = Bitmap.FromFile(.EPUBCoverImage)
+            picCoverImage.Image = Bitmap.FromStream(New MemoryStream(File.ReadAllBytes(.EPUBCoverImage)))
             If .CoverImage Then
                 If .CoverImageInline Then
                     radCoverAtStart.Checked = True      'Note that this sets the option, but doesn't change the global variable
@@ -567,8 +567,8 @@ Public Class ConversionChoices
     End Sub
 
     Private Sub Form2_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
-        'Handle the event where the user closes the form using the system menu
-        If e.CloseReason = CloseReason.UserClosing Then
+        'Handle the event where the user closes the form using the system menu (Mono also raises it, as UserClosing, when a button has already hidden the dialog)
+        If e.CloseReason = CloseReason.UserClosing AndAlso Me.Visible Then
             ' Cancelling the close keeps this form instance alive for reuse; a close from the
             ' system menu reports the same Result as Cancel.
             e.Cancel = True
@@ -1109,7 +1109,7 @@ Public Class ConversionChoices
     Private Sub txtImageFilenamStub_TextChanged(sender As Object, e As EventArgs) Handles txtImageFilenamStub.TextChanged
         ' The preview follows the default image type, e.g. a stub "fig" shows "fig1.webp,
         ' fig2.webp, etc."; any type other than webp is shown as .jpg.
-        If My.Settings.DefaultImageConversionType = "webp" Then
+        If My.Settings.DefaultImageConversionType = "WebP" Then
             lblFilenameExamples.Text = txtImageFilenamStub.Text & "1.webp, " & txtImageFilenamStub.Text & "2.webp, etc."
         Else
             lblFilenameExamples.Text = txtImageFilenamStub.Text & "1.jpg, " & txtImageFilenamStub.Text & "2.jpg, etc."

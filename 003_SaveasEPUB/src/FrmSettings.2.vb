@@ -4,9 +4,9 @@ Partial Public Class FrmSettings
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Without a Handles clause, this runs only if AddHandler attaches it to the form's Load event.
+    ''' Shows the saved settings each time the dialog opens.
     ''' </summary>
-    Private Sub FrmSettings_Load(sender As Object, e As EventArgs)
+    Private Sub FrmSettings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         LoadInitialSettings(False)
     End Sub
     '   /!\ This .vb class is split into multiple parts /!\

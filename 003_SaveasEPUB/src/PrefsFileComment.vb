@@ -5,6 +5,7 @@ Public Class PrefsFileComment
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
 
         ' The designer gives this button DialogResult OK, so ShowDialog returns OK.
+        TxtCommentProperty = txtComment.Text
         Me.Close()
 
     End Sub

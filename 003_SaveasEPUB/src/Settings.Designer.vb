@@ -1049,4 +1049,16 @@ Friend NotInheritable Class Settings
             Me("HTMLMathJax") = value
         End Set
     End Property
+    
+    <Global.System.Configuration.UserScopedSettingAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+    Public Property UpdateFeedURL() As String
+        Get
+            Return CType(Me("UpdateFeedURL"),String)
+        End Get
+        Set
+            Me("UpdateFeedURL") = value
+        End Set
+    End Property
 End Class

@@ -10,6 +10,19 @@ Imports Picture = DocumentFormat.OpenXml.Drawing.Pictures
 
 Partial Module SharedCode
 
+    Private Declare Ansi Function dlopen Lib "libdl.so.2" (fileName As String, flags As Integer) As IntPtr
+
+    ''' <summary>
+    ''' Magick.NET's native library brings its own GLib and fontconfig, which clash with those of
+    ''' Mono's WinForms on Linux. It is loaded here, before the first Magick call, with RTLD_NOW Or
+    ''' RTLD_DEEPBIND so that it keeps its symbols to itself.
+    ''' </summary>
+    Sub New()
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            dlopen(Application.StartupPath & "/libMagick.Native-Q8-" & If(Runtime.InteropServices.RuntimeInformation.OSArchitecture = Runtime.InteropServices.Architecture.Arm64, "arm64", "x64") & ".dll.so", 2 Or 8)
+        End If
+    End Sub
+
     Public Sub AddTextToCoverImage(ByVal thisBackground As String, ByVal newCover As String, ByVal thisTitle As String, ByVal thisTitleSize As String, ByVal thisAuthor As String, ByVal thisAuthorSize As String, ByVal thisTextJustification As String, ByVal thisFont As String, ByVal thisTextColor As String, ByVal thisTextPosition As String, ByVal thisBackgroundColor As String, ByVal thisImageOrColor As String)
 
         Try
@@ -59,7 +72,7 @@ Partial Module SharedCode
                 width = coverImage.Width
                 coverImage.Dispose()
                 FrmWordToEPUB.logger.Debug("Making cover from: " & thisBackground)
-                thisImage = New MagickImage(thisBackground)
+                thisImage = New MagickImage(coverBytes)
             End If
 
             Dim captionWidth As Integer

@@ -30,7 +30,8 @@ Partial Public Class FrmSettings
             ' Order matters: defaults are written and saved before reloading. Any failure is only
             ' logged, skipping the remaining steps.
             Try
-                System.IO.Directory.Delete(settingFileName, True)
+                ' A folder that does not exist (no settings saved there yet) has nothing to delete.
+                If Directory.Exists(settingFileName) Then System.IO.Directory.Delete(settingFileName, True)
                 LoadInitialSettings(True) ' writes settings to XML
                 My.Settings.Save()
                 LoadInitialSettings(False) ' reloads settings from file

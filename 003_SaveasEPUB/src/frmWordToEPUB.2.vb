@@ -90,13 +90,19 @@ Partial Public Class FrmWordToEPUB
         logger.Debug("Check for updates is set to " & CStr(My.Settings.CheckForUpdates))
 
         ' Only checks that the ProgID is registered; Word is not started.
-        If Type.GetTypeFromProgID("Word.Application") Is Nothing Then
+        Try
+            If Type.GetTypeFromProgID("Word.Application") Is Nothing Then
+                WordAppDetected = False
+                logger.Debug("Microsoft Word application is NOT detected")
+            Else
+                WordAppDetected = True
+                logger.Debug("Microsoft Word application detected")
+            End If
+        Catch ex As Exception
+            ' Without COM (as under Mono) the lookup throws, and Word counts as not installed.
             WordAppDetected = False
-            logger.Debug("Microsoft Word application is NOT detected")
-        Else
-            WordAppDetected = True
-            logger.Debug("Microsoft Word application detected")
-        End If
+            logger.Debug("Microsoft Word application is NOT detected: " & ex.Message)
+        End Try
 
         Dim pathToWriter As String = GetPathToWriter()
         If pathToWriter = "" Then

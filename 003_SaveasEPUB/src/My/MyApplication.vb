@@ -68,10 +68,10 @@ Namespace My
                 SharedCode.BuildLanguageHashTable() 'Build the language hash table so we can display the name of the language in the user interface language
                 'Try to guess where we are based on the current culture info.
                 Dim lang As String = SharedCode.GetLanguageFromID(CultureInfo.CurrentCulture.LCID)
-                ' Guards Left against an empty or one-character result. Only the first two letters
+                ' Guards Left against an empty or one-character result, or none for an unknown culture. Only the first two letters
                 ' are compared, lowercased, so a value beginning "De" gives "de" and selects
                 ' Deutsch.
-                If lang.Length > 1 Then
+                If Len(lang) > 1 Then
                     lang = Left(lang, 2).ToLower
                     FrmWordToEPUB.logger.Debug("Language detected as " & lang)
                     ' A code with no case leaves InterfaceLanguage as it was, and that value is

@@ -1,0 +1,102 @@
+''' <summary>
+''' ConvertFromWord as the main form runs it: one document through the choices dialog, a batch,
+''' an .odt, the HTML buttons, page numbers, and the ways it fails.
+''' </summary>
+Public Class ConversionTests
+
+    <Fact>
+    Public Sub OneDocumentThroughTheDialogBecomesAnEPUBWithItsHeadingsAndTheTypedMetadata()
+        Dim docx = MakeDocument("book.docx", Book)
+        MarkDecorative(docx, "")
+        Prepare(docx)
+        Dim pages = ConvertThroughDialog(Sub(dialog)
+                                             dialog.txtTitle.Text = "Typed Title"
+                                             dialog.txtCreator.Text = "Typed Author"
+                                             dialog.btnOK.PerformClick()
+                                         End Sub)
+        Assert.True(pages >= 1)
+        Assert.Equal("EPUB", Main.outputFormat)
+        Assert.Equal(Path.Combine(Folder, "book.epub"), Main.Output.Replace("\", "/"))
+        Dim nav = ReadEntries(Main.Output, "nav.xhtml")
+        Assert.Contains("Chapter One", nav)
+        Assert.Contains("Section One", nav)
+        Dim opf = ReadEntries(Main.Output, ".opf")
+        Assert.Contains(">Typed Title</dc:title>", opf)
+        Assert.Contains(">Typed Author</dc:creator>", opf)
+        Dim text = ReadEntries(Main.Output, ".xhtml")
+        Assert.Contains("alt=""A blue sky""", text)
+        Assert.Contains("role=""presentation""", text)
+        Assert.Contains("<table", text)
+        Assert.Equal(1, Main.altImageCount)
+        Assert.Equal(1, Main.decImageCount)
+    End Sub
+
+    <Fact>
+    Public Sub ABatchLandsInTheChosenFolderWithoutTheDialog()
+        Dim target = Path.Combine(Folder, "batch")
+        Directory.CreateDirectory(target)
+        For Each name In {"one.docx", "two.docx"}
+            Prepare(MakeDocument(name, "# " & name & vbLf & vbLf & "Text." & vbLf), target)
+            Main.TargetFilename = Path.GetFileNameWithoutExtension(name) & ".epub"
+            Assert.True(Main.ConvertFromWord(True) >= 1)
+        Next
+        Assert.True(File.Exists(Path.Combine(target, "one.epub")))
+        Assert.True(File.Exists(Path.Combine(target, "two.epub")))
+    End Sub
+
+    <Fact>
+    Public Sub AnOdtDocumentConverts()
+        Prepare(MakeDocument("writer.odt", "# Writer heading" & vbLf & vbLf & "Writer text." & vbLf))
+        Assert.True(Main.ConvertFromWord(True) >= 1)
+        Assert.Contains("Writer text.", ReadEntries(Path.Combine(Folder, "writer.epub"), ".xhtml"))
+    End Sub
+
+    <Fact>
+    Public Sub TheHTMLButtonsWriteTheHTMLAndTheZip()
+        Dim docx = MakeDocument("page.docx", "# Web heading" & vbLf & vbLf & "Web text." & vbLf)
+        Prepare(docx)
+        Save_as_EPUB.Settings.Default.OfferOtherFormats = True
+        Assert.True(ConvertThroughDialog(Sub(dialog) MakeHTMLFromTheOtherFormatsTab(dialog, dialog.btnMakeHTML)) >= 1)
+        Dim html = Path.Combine(Folder, "page", "page.html")
+        Assert.Contains("Web text.", File.ReadAllText(html))
+        Prepare(docx)
+        Assert.True(ConvertThroughDialog(Sub(dialog) MakeHTMLFromTheOtherFormatsTab(dialog, dialog.btnMakeHTMLzip)) >= 1)
+        Assert.Equal("HTMLzip", Main.outputFormat)
+        Assert.Contains("Web text.", ReadEntries(Path.Combine(Folder, "page.zip"), "page.html"))
+    End Sub
+
+    Private Sub MakeHTMLFromTheOtherFormatsTab(dialog As ConversionChoices, button As Button)
+        dialog.btnMore.PerformClick()
+        dialog.tabMoreOptions.SelectedTab = dialog.pageOtherOutputs
+        button.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub PageNumberParagraphsBecomePageBreaks()
+        Prepare(MakeDocument("paged.docx", "First page." & vbLf & vbLf & "::: {custom-style=""PageNumberDAISY""}" & vbLf & "2" & vbLf & ":::" & vbLf & vbLf & "Second page." & vbLf))
+        Main.GeneratePageNumbersFrom = "PNDAISY"
+        Assert.True(Main.ConvertFromWord(True) >= 1)
+        Assert.True(Main.PagesMarked)
+        Dim text = ReadEntries(Path.Combine(Folder, "paged.epub"), ".xhtml")
+        Assert.Contains("epub:type=""pagebreak""", text)
+        Assert.Contains("id=""page2""", text)
+    End Sub
+
+    <Fact>
+    Public Sub CancellingTheDialogEndsWithoutOutput()
+        Prepare(MakeDocument("cancelled.docx", "Nothing to see." & vbLf))
+        Assert.Equal(-2, ConvertThroughDialog(Sub(dialog) dialog.btnCancel.PerformClick()))
+        Assert.False(File.Exists(Path.Combine(Folder, "cancelled.epub")))
+    End Sub
+
+    <Fact>
+    Public Sub AnEmptyOrLockedDocumentFails()
+        Prepare(MakeDocument("empty.docx", ""))
+        Assert.Equal(0, Main.ConvertFromWord(True))
+        Dim locked = MakeDocument("locked.docx", "Some text." & vbLf)
+        Prepare(locked)
+        Using New FileStream(locked, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Assert.Equal(-6, Main.ConvertFromWord(True))
+        End Using
+    End Sub
+End Class
