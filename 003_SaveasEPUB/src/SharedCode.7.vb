@@ -197,7 +197,7 @@ Partial Module SharedCode
             thisAuthorImage = New MagickImage(String.Format("caption:{0}", thisAuthor), thisSettings)
             thisImage.Composite(thisAuthorImage, authorCaptionX, authorY, CompositeOperator.Over)
             ' Output is always JPEG, whatever the extension of newCover.
-            thisImage.Write(newCover, MagickFormat.Jpg)
+            IO.File.WriteAllBytes(newCover, thisImage.ToByteArray(MagickFormat.Jpg))
 
             If System.IO.File.Exists(newCover) Then
                 FrmWordToEPUB.logger.Debug("Made a new cover: " & newCover)
@@ -219,7 +219,7 @@ Partial Module SharedCode
         Try
 
             Dim thisMagickImage As MagickImage
-            thisMagickImage = New MagickImage(inputimage)
+            thisMagickImage = New MagickImage(IO.File.ReadAllBytes(inputimage))
             With thisMagickImage
                 .Quality = 85
                 .Settings.Interlace = Interlace.Jpeg    ' For progressive JPGs
@@ -231,7 +231,7 @@ Partial Module SharedCode
             End With
             thisMagickImage.Alpha(AlphaOption.Remove)
             thisMagickImage.Alpha(AlphaOption.Off)
-            thisMagickImage.Write(outputimage)
+            IO.File.WriteAllBytes(outputimage, thisMagickImage.ToByteArray())
 
             If System.IO.File.Exists(outputimage) Then
                 ConvertImageToJPG = True
@@ -252,7 +252,7 @@ Partial Module SharedCode
         Try
 
             Dim thisMagickImage As MagickImage
-            thisMagickImage = New MagickImage(inputimage)
+            thisMagickImage = New MagickImage(IO.File.ReadAllBytes(inputimage))
             With thisMagickImage
                 .Quality = 85
                 .ColorSpace = ColorSpace.sRGB
@@ -261,7 +261,7 @@ Partial Module SharedCode
             End With
             thisMagickImage.Alpha(AlphaOption.Remove)
             thisMagickImage.Alpha(AlphaOption.Off)
-            thisMagickImage.Write(outputimage)
+            IO.File.WriteAllBytes(outputimage, thisMagickImage.ToByteArray())
 
             If System.IO.File.Exists(outputimage) Then
                 ConvertImageToWebP = True

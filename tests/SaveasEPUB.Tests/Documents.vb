@@ -74,6 +74,7 @@ Friend Module Documents
             .TOCDepth = "3"
             .TOC = True
             .TOCTitle = ""
+            .convertAllImages = True
             .EPUBDefaultImageConversionType = "JPG"
             .styleMode = FrmWordToEPUB.StyleModeEnum.FromOptions
             .TextJustification = FrmWordToEPUB.JustificationEnum.Null
