@@ -78,7 +78,7 @@ Partial Public Class FrmWordToEPUB
         fileContents.Append(File.ReadAllText(HTMLfolder & "\\WordToHTML.html"))
         ' Only an exact match of this opening tag text gets the dir attribute. Any other form is
         ' left unchanged.
-        If pgDirection <> "" Then fileContents.Replace("<html xmlns=" & Chr(34) & "http//www.w3.org/1999/xhtml" & Chr(34) & " xmlns:epub = " & Chr(34) & "http://www.idpf.org/2007/ops" & Chr(34) & " ", "<html xmlns=" & Chr(34) & "http//www.w3.org/1999/xhtml" & Chr(34) & " xmlns:epub = " & Chr(34) & "http://www.idpf.org/2007/ops" & Chr(34) & " " & pgDirection & " ")
+        If pgDirection <> "" Then fileContents.Replace("<html xmlns=" & Chr(34) & "http://www.w3.org/1999/xhtml" & Chr(34) & " xmlns:epub = " & Chr(34) & "http://www.idpf.org/2007/ops" & Chr(34) & " ", "<html xmlns=" & Chr(34) & "http://www.w3.org/1999/xhtml" & Chr(34) & " xmlns:epub = " & Chr(34) & "http://www.idpf.org/2007/ops" & Chr(34) & " " & pgDirection & " ")
 
         ' The MathJax script is added only for MathML output, when math was found and the setting
         ' is on.
