@@ -511,6 +511,7 @@ Partial Public Class FrmWordToEPUB
                 .StartInfo.FileName = Output
                 .StartInfo.UseShellExecute = True
                 .StartInfo.RedirectStandardOutput = False
+                OpenWithDesktop(.StartInfo)
                 .Start()
             End With
         Catch ex As Exception

@@ -26,7 +26,6 @@ Partial Public Class FrmWordToEPUB
 
         If showGUI Then
             Me.Opacity = 1
-            Me.ShowInTaskbar = True
             Me.Visible = True
             BarConversionProgress.Visible = True
             BarConversionProgress.Value = 0

@@ -73,6 +73,7 @@ Public Class Help
                 .StartInfo.UseShellExecute = True
                 .StartInfo.WindowStyle = ProcessWindowStyle.Maximized
                 .StartInfo.RedirectStandardOutput = False
+                OpenWithDesktop(.StartInfo)
                 .Start()
             End With
         End If
@@ -88,6 +89,7 @@ Public Class Help
             .StartInfo.UseShellExecute = True
             .StartInfo.RedirectStandardOutput = False
             .StartInfo.WindowStyle = ProcessWindowStyle.Maximized
+            OpenWithDesktop(.StartInfo)
             .Start()
         End With
     End Sub
@@ -98,7 +100,7 @@ Public Class Help
         If Not My.Computer.FileSystem.DirectoryExists(sHelpFolder) Then sHelpFolder = Application.StartupPath & "\Help\en"
 
         'Open the sHelpFolder directory in File Explorer
-        Process.Start("explorer.exe", sHelpFolder)
+        Process.Start("explorer.exe", """" & sHelpFolder & """")
     End Sub
 
     ''' <summary>
@@ -121,6 +123,7 @@ Public Class Help
                 .StartInfo.UseShellExecute = True
                 .StartInfo.WindowStyle = ProcessWindowStyle.Maximized
                 .StartInfo.RedirectStandardOutput = False
+                OpenWithDesktop(.StartInfo)
                 .Start()
             End With
         End If
@@ -133,6 +136,7 @@ Public Class Help
                 .StartInfo.UseShellExecute = True
                 .StartInfo.WindowStyle = ProcessWindowStyle.Maximized
                 .StartInfo.RedirectStandardOutput = False
+                OpenWithDesktop(.StartInfo)
                 .Start()
             End With
         End If

@@ -353,4 +353,17 @@ Partial Module SharedCode
         Return ""
     End Function
 
+    ''' <summary>
+    ''' Windows opens a document, folder or mailto: link that Process.Start gets with UseShellExecute
+    ''' in the program registered for it. Mono elsewhere only runs programs, so there the desktop's
+    ''' opener, xdg-open on the PATH, is started with it instead; on Windows nothing changes.
+    ''' </summary>
+    Public Function OpenWithDesktop(startInfo As ProcessStartInfo) As ProcessStartInfo
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then
+            startInfo.Arguments = """" & startInfo.FileName.Replace("\", "/") & """"
+            startInfo.FileName = "xdg-open"
+        End If
+        Return startInfo
+    End Function
+
 End Module

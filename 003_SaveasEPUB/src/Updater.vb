@@ -65,7 +65,7 @@ Module Updater
             Using client As New WebClient()
                 client.DownloadFile(FeedAddress("release_notes.txt"), notes)
             End Using
-            Process.Start(notes)
+            Process.Start(OpenWithDesktop(New ProcessStartInfo(notes)))
         Catch ex As Exception
             FrmWordToEPUB.logger.Debug("Exception thrown when loading the release notes: " & ex.Message)
             MsgBox(My.Resources.Resource.Updater_LoadPreviewOfReleaseNotes_Error_downloading_the_release_notes__please_try_later)
