@@ -278,7 +278,7 @@ Partial Public Class FrmWordToEPUB
         BarConversionProgress.Value = 100
 
         If Not File.Exists(Output) Then
-            ShowMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Unable_to_delete_existing_EPUB_with_same_name, True)
+            ShowMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Fettle_operation_failed, True)
             Return -4
         End If
         If EPUBCoverImage <> "" And outputFormat = "EPUB" And CoverImage Then DisplayCover(EPUBCoverImage)
