@@ -165,6 +165,8 @@ Partial Public Class FrmWordToEPUB
             VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_User_choices_dialog)
             Result = 9
             ConversionChoices.ShowDialog()
+            ' Mono leaves the main window disabled after a modal dialog that a button hid
+            Me.Enabled = True
             Select Case Result
                 Case 0
                     outputFormat = "EPUB"
