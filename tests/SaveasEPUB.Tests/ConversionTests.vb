@@ -83,6 +83,20 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub ALanguageWithoutTheEPUBsOwnWordsFallsBackToEnglishAndIsFlagged()
+        Prepare(MakeDocument("italian.docx", "# Capitolo" & vbLf & vbLf & "Testo." & vbLf))
+        Main.EPUBLanguage = "Italian: it"
+        Assert.True(Main.ConvertFromWord(True) >= 1)
+        Assert.True(Main.missingLocalStrings)
+        Assert.Contains("Start of content", ReadEntries(Path.Combine(Folder, "italian.epub"), "nav.xhtml"))
+        Prepare(MakeDocument("french.docx", "# Chapitre" & vbLf & vbLf & "Texte." & vbLf))
+        Main.EPUBLanguage = "French: fr"
+        Main.ConvertFromWord(True)
+        Assert.False(Main.missingLocalStrings)
+        Assert.Contains("Début du contenu", ReadEntries(Path.Combine(Folder, "french.epub"), "nav.xhtml"))
+    End Sub
+
+    <Fact>
     Public Sub CancellingTheDialogEndsWithoutOutput()
         Prepare(MakeDocument("cancelled.docx", "Nothing to see." & vbLf))
         Assert.Equal(-2, ConvertThroughDialog(Sub(dialog) dialog.btnCancel.PerformClick()))
