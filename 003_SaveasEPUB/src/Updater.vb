@@ -15,26 +15,23 @@ Module Updater
     ''' The latest version on the server, such as "1.0.12+2312150", or "" when the check fails.
     ''' </summary>
     Public Function LatestVersion() As String
-        Try
-            Using client As New WebClient()
-                Return client.DownloadString(FeedAddress("version.txt")).Trim()
-            End Using
-        Catch ex As Exception
-            FrmWordToEPUB.logger.Debug("Exception thrown when checking the latest version: " & ex.Message)
-            Return ""
-        End Try
+        Return ReadFeedText("version.txt")
     End Function
 
     ''' <summary>
     ''' What the latest version brings, shown under the update message; "" when it cannot be read.
     ''' </summary>
     Public Function LatestVersionBlurb() As String
+        Return ReadFeedText("blurb.txt")
+    End Function
+
+    Private Function ReadFeedText(fileName As String) As String
         Try
             Using client As New WebClient()
-                Return client.DownloadString(FeedAddress("blurb.txt")).Trim()
+                Return client.DownloadString(FeedAddress(fileName)).Trim()
             End Using
         Catch ex As Exception
-            FrmWordToEPUB.logger.Debug("Exception thrown when reading the latest version blurb: " & ex.Message)
+            FrmWordToEPUB.logger.Debug("Exception thrown when reading " & fileName & " from the update feed: " & ex.Message)
             Return ""
         End Try
     End Function
