@@ -704,22 +704,23 @@ Partial Public Class FrmWordToEPUB
             ' change alignment markers to CSS
             rgx = New Regex("<p>@@@center@@@", RegexOptions.IgnoreCase)
             HeadingID = rgx.Replace(HeadingID, "<p style=""text-align:center;"">")
-            rgx = New Regex("<h([1-9])>@@@center@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<h$1 style=""text-align:center;"">")
+            ' Headings keep their attributes, such as pandoc's data-number.
+            rgx = New Regex("<h([1-9])([^>]*)>@@@center@@@", RegexOptions.IgnoreCase)
+            HeadingID = rgx.Replace(HeadingID, "<h$1$2 style=""text-align:center;"">")
             rgx = New Regex("<figcaption>@@@center@@@", RegexOptions.IgnoreCase)
             HeadingID = rgx.Replace(HeadingID, "<figcaption style=""text-align:center;"">")
 
             rgx = New Regex("<p>@@@left@@@", RegexOptions.IgnoreCase)
             HeadingID = rgx.Replace(HeadingID, "<p style=""text-align:left;"">")
-            rgx = New Regex("<h([1-9])>@@@left@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<h$1 style=""text-align:left;"">")
+            rgx = New Regex("<h([1-9])([^>]*)>@@@left@@@", RegexOptions.IgnoreCase)
+            HeadingID = rgx.Replace(HeadingID, "<h$1$2 style=""text-align:left;"">")
             rgx = New Regex("<figcaption>@@@left@@@", RegexOptions.IgnoreCase)
             HeadingID = rgx.Replace(HeadingID, "<figcaption style=""text-align:left;"">")
 
             rgx = New Regex("<p>@@@right@@@", RegexOptions.IgnoreCase)
             HeadingID = rgx.Replace(HeadingID, "<p style=""text-align:right;"">")
-            rgx = New Regex("<h([1-9])>@@@right@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<h$1 style=""text-align:right;"">")
+            rgx = New Regex("<h([1-9])([^>]*)>@@@right@@@", RegexOptions.IgnoreCase)
+            HeadingID = rgx.Replace(HeadingID, "<h$1$2 style=""text-align:right;"">")
             rgx = New Regex("<figcaption>@@@right@@@", RegexOptions.IgnoreCase)
             HeadingID = rgx.Replace(HeadingID, "<figcaption style=""text-align:right;"">")
 
@@ -1589,8 +1590,9 @@ Partial Public Class FrmWordToEPUB
 
         Next
 
-        ' also need to fix up the headings in the TOC.NCX file.
-        If GeneratePageNumbersFrom <> "NoPageNumbers" Then
+        ' also need to fix up the headings in the TOC.NCX file, whose markers are there with or
+        ' without page numbers.
+        If File.Exists(ExpandedPath & "\EPUB\toc.ncx") Then
             Logger.Debug("Cleaning toc.ncx")
             epubworkingtext.Clear()
             epubworkingtext.Append(File.ReadAllText(ExpandedPath & "\EPUB\toc.ncx"))
