@@ -217,6 +217,10 @@ Partial Public Class FrmWordToEPUB
                     VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Marking_the_pages)
                     MarkPageNumbers(body)
                 End If
+                MarkAsidesAndDetails(body)
+                MarkRuby(body)
+                MarkParagraphs(body, wordDoc.MainDocumentPart)
+                MarkRuns(body, wordDoc.MainDocumentPart)
                 If DeleteWordTOC Then
                     For Each toc As SdtBlock In body.Descendants(Of SdtBlock).Where(Function(s) s.InnerXml.Contains("Table of Contents")).ToList
                         toc.Remove()
@@ -460,5 +464,137 @@ Partial Public Class FrmWordToEPUB
             If File.Exists(TempSpace & "\GeneratedCoverImage.jpg") Then EPUBCoverImage = TempSpace & "\GeneratedCoverImage.jpg"
         End If
     End Sub
+
+    ''' <summary>
+    ''' Paragraphs that start with the user's aside or details markers (settings tagAsideBegin,
+    ''' tagAsideEnd, tagDetailsBegin, tagDetailsEnd) become @@aside@@, @@/aside@@, @@details@@ and
+    ''' @@/details@@ paragraphs. The text after a begin marker stays: the aside's label, the summary.
+    ''' </summary>
+    Private Sub MarkAsidesAndDetails(body As Body)
+        Dim markers As String()() = {({My.Settings.tagAsideBegin.Trim, "@@aside@@"}), ({My.Settings.tagAsideEnd.Trim, "@@/aside@@"}),
+                                     ({My.Settings.tagDetailsBegin.Trim, "@@details@@"}), ({My.Settings.tagDetailsEnd.Trim, "@@/details@@"})}
+        For Each para As Paragraph In body.Descendants(Of Paragraph).ToList
+            Dim text As String = para.InnerText.Trim
+            For Each marker As String() In markers
+                If marker(0) <> "" AndAlso text.StartsWith(marker(0)) Then
+                    ReplaceTextInPara(para, marker(1) & text.Substring(marker(0).Length).Trim)
+                    Exit For
+                End If
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Pandoc drops w:ruby with its base text, so each ruby becomes the text
+    ''' @@rubycontent@@annotation@@rubybase@@base@@ in its run.
+    ''' </summary>
+    Private Sub MarkRuby(body As Body)
+        For Each ruby As Ruby In body.Descendants(Of Ruby).ToList
+            ruby.InsertAfterSelf(New Text("@@rubycontent@@" & ruby.RubyContent.InnerText & "@@rubybase@@" & ruby.RubyBase.InnerText & "@@"))
+            ruby.Remove()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Marks each paragraph with content: the alignment set on it (@@@center@@@, @@@left@@@,
+    ''' @@@right@@@) first, @@@CAPTION@@@ last in the caption style, @@[HeadingN]@@ around it when
+    ''' its style has a heading level that pandoc does not see, and {![class="..."}!} first when
+    ''' MapParaStyleToParaClass maps its style.
+    ''' </summary>
+    Private Sub MarkParagraphs(body As Body, main As MainDocumentPart)
+        Dim captionStyle As String = StyleIdOf(main, "caption")
+        Dim classes As Dictionary(Of String, String) = StyleClasses(main, MapParaStyleToParaClass)
+        For Each para As Paragraph In body.Descendants(Of Paragraph).ToList
+            If Not para.Descendants(Of Run).Any Then Continue For
+            Dim pPr As ParagraphProperties = para.ParagraphProperties
+            Dim styleId As String = ""
+            If pPr IsNot Nothing AndAlso pPr.ParagraphStyleId IsNot Nothing Then styleId = pPr.ParagraphStyleId.Val.Value
+            Dim first As String = "", last As String = ""
+            If pPr IsNot Nothing AndAlso pPr.Justification IsNot Nothing Then
+                Select Case pPr.Justification.Val.Value
+                    Case JustificationValues.Center : first = "@@@center@@@"
+                    Case JustificationValues.Left, JustificationValues.Start : first = "@@@left@@@"
+                    Case JustificationValues.Right, JustificationValues.End : first = "@@@right@@@"
+                End Select
+            End If
+            If styleId <> "" And styleId = captionStyle Then last = "@@@CAPTION@@@"
+            Dim level As Integer = HeadingLevelPandocMisses(main, styleId)
+            If level > 0 Then
+                first = "@@[Heading" & level & "]@@" & first
+                last &= "@@[/Heading" & level & "]@@"
+            End If
+            If classes.ContainsKey(styleId) Then first = "{![class=""" & classes(styleId) & """}!}" & first
+            If first <> "" Then para.InsertAfter(New Run(New Text(first) With {.Space = SpaceProcessingModeValues.Preserve}), pPr)
+            If last <> "" Then para.AppendChild(New Run(New Text(last)))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Wraps the text of runs: a span with the class MapCharStyleToSpanClass maps their character
+    ''' style to; with IncludeTextColors, a span with a class for their colour, whose rule goes into
+    ''' addColorsToCSS; then strong-w2e or emphasis-w2e for the Strong and Emphasis styles.
+    ''' </summary>
+    Private Sub MarkRuns(body As Body, main As MainDocumentPart)
+        Dim classes As Dictionary(Of String, String) = StyleClasses(main, MapCharStyleToSpanClass)
+        Dim strongStyle As String = StyleIdOf(main, "Strong"), emphasisStyle As String = StyleIdOf(main, "Emphasis")
+        For Each run As Run In body.Descendants(Of Run).ToList
+            If run.RunProperties Is Nothing Then Continue For
+            Dim styleId As String = ""
+            If run.RunProperties.RunStyle IsNot Nothing Then styleId = run.RunProperties.RunStyle.Val.Value
+            If classes.ContainsKey(styleId) Then InsertTag(run, "span", "class=""" & classes(styleId) & """")
+            Dim color As DocumentFormat.OpenXml.Wordprocessing.Color = run.RunProperties.Color
+            If My.Settings.IncludeTextColors AndAlso color IsNot Nothing AndAlso color.Val IsNot Nothing AndAlso color.Val.Value.ToLower <> "auto" Then
+                Dim colorClass As String = "color-" & color.Val.Value.ToLower
+                If Not addColorsToCSS.Contains("." & colorClass & " ") Then addColorsToCSS &= vbLf & "." & colorClass & " { color: #" & color.Val.Value & "; }"
+                InsertTag(run, "span", "class=""" & colorClass & """")
+            End If
+            If styleId <> "" And styleId = strongStyle Then InsertTag(run, "strong-w2e", "")
+            If styleId <> "" And styleId = emphasisStyle Then InsertTag(run, "emphasis-w2e", "")
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The id of the style with this name (Word's name, any case), or "" when there is none.
+    ''' </summary>
+    Private Function StyleIdOf(main As MainDocumentPart, name As String) As String
+        If main.StyleDefinitionsPart Is Nothing Then Return ""
+        Dim style As Style = main.StyleDefinitionsPart.Styles.Elements(Of Style).FirstOrDefault(Function(s) s.StyleName IsNot Nothing AndAlso s.StyleName.Val.Value.ToLower = name.ToLower)
+        Return If(style Is Nothing, "", style.StyleId.Value)
+    End Function
+
+    ''' <summary>
+    ''' Reads a style mapping setting, "Style name=class" pairs separated by semicolons, as style id
+    ''' to class for the styles the document has.
+    ''' </summary>
+    Private Function StyleClasses(main As MainDocumentPart, mapping As String) As Dictionary(Of String, String)
+        Dim classes As New Dictionary(Of String, String)
+        For Each pair As String() In mapping.Split(";"c).Select(Function(p) p.Split("="c))
+            If pair.Length <> 2 Then Continue For
+            Dim styleId As String = StyleIdOf(main, pair(0).Trim)
+            If styleId <> "" Then classes(styleId) = pair(1).Trim
+        Next
+        Return classes
+    End Function
+
+    ''' <summary>
+    ''' The level (from ParaStyleID) of a heading style that pandoc takes for a plain paragraph:
+    ''' neither it nor a style it is based on is named "heading N". 0 for any other style.
+    ''' </summary>
+    Private Function HeadingLevelPandocMisses(main As MainDocumentPart, styleId As String) As Integer
+        Dim level As Integer = 0
+        For n As Integer = 1 To 9
+            If styleId <> "" AndAlso ParaStyleID(n).Contains("|" & styleId & "|") Then level = n : Exit For
+        Next
+        If level = 0 Then Return 0
+        Dim id As String = styleId
+        For depth As Integer = 1 To 10
+            Dim style As Style = main.StyleDefinitionsPart.Styles.Elements(Of Style).FirstOrDefault(Function(s) s.StyleId = id)
+            If style Is Nothing Then Exit For
+            If style.StyleName IsNot Nothing AndAlso System.Text.RegularExpressions.Regex.IsMatch(style.StyleName.Val.Value, "^heading [1-9]$", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then Return 0
+            If style.BasedOn Is Nothing Then Exit For
+            id = style.BasedOn.Val.Value
+        Next
+        Return level
+    End Function
 
 End Class
