@@ -649,7 +649,7 @@ Partial Public Class FrmWordToEPUB
                         ' further down.
                         id3tag = Replace(id3tag, vbNullChar, "")
                         'write parsed media files to media sub directory - unprocessed in the temp directory
-                        File.Copy(TempSpace & "\" & ctr, mediaFolder & dataFile)
+                        File.Copy(TempSpace & "\" & ctr, mediaFolder & dataFile, True)
                         logger.Debug("File " & ctr & " copied as " & dataFile & " successful? " & File.Exists(mediaFolder & dataFile))
 
                         'Add the HTML into the string to replace @@@MEDIA@@@media

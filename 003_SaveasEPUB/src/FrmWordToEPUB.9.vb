@@ -213,6 +213,7 @@ Partial Public Class FrmWordToEPUB
             Using wordDoc As WordprocessingDocument = WordprocessingDocument.Open(Input, True)
                 Dim body As Body = wordDoc.MainDocumentPart.Document.Body
                 MarkDecorativeImages(body)
+                MarkEmbeddedMedia(wordDoc.MainDocumentPart)
                 If GeneratePageNumbersFrom <> "NoPageNumbers" Then
                     VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Marking_the_pages)
                     MarkPageNumbers(body)
@@ -460,5 +461,52 @@ Partial Public Class FrmWordToEPUB
             If File.Exists(TempSpace & "\GeneratedCoverImage.jpg") Then EPUBCoverImage = TempSpace & "\GeneratedCoverImage.jpg"
         End If
     End Sub
+
+    ''' <summary>
+    ''' Each embedded object packaging an .mp3, .m4a or .mp4 file has the file extracted into
+    ''' TempSpace and gives way to the @@@media@@@file name@@@ marker that the post-processors
+    ''' turn into audio or video.
+    ''' </summary>
+    Private Sub MarkEmbeddedMedia(mainPart As MainDocumentPart)
+        For Each ole As DocumentFormat.OpenXml.Vml.Office.OleObject In mainPart.Document.Body.Descendants(Of DocumentFormat.OpenXml.Vml.Office.OleObject).ToList
+            Dim packaged As Tuple(Of String, Byte()) = ReadPackagedFile(mainPart, ole.Id)
+            If packaged Is Nothing OrElse Not {".mp3", ".m4a", ".mp4"}.Contains(Path.GetExtension(packaged.Item1).ToLower) Then Continue For
+            File.WriteAllBytes(TempSpace & "\" & packaged.Item1, packaged.Item2)
+            ole.Parent.Parent.ReplaceChild(New Text("@@@media@@@" & packaged.Item1 & "@@@"), ole.Parent)
+            VerboseMessage(My.Resources.Resources.ExtractedMedia & " " & packaged.Item1)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The name and the bytes of the file that an embedded object packages. The Ole10Native
+    ''' stream of the object's compound file holds its size, flags, the label (the file name), the
+    ''' source path, reserved and type, the temporary path after its length, and the data after
+    ''' its length. Nothing for an object that packages no file.
+    ''' </summary>
+    Private Function ReadPackagedFile(mainPart As MainDocumentPart, id As String) As Tuple(Of String, Byte())
+        Try
+            Dim data As New MemoryStream
+            Using partStream As Stream = mainPart.GetPartById(id).GetStream(FileMode.Open, FileAccess.Read)
+                partStream.CopyTo(data)
+            End Using
+            Using cf As OpenMcdf.RootStorage = OpenMcdf.RootStorage.Open(data, OpenMcdf.StorageModeFlags.None)
+                Dim native As OpenMcdf.CfbStream = Nothing
+                If Not cf.TryOpenStream(ChrW(1) & "Ole10Native", native) Then Return Nothing
+                Dim nativeData As New MemoryStream
+                Using native
+                    native.CopyTo(nativeData)
+                End Using
+                Dim bytes As Byte() = nativeData.ToArray
+                Dim labelEnd As Integer = Array.IndexOf(bytes, CByte(0), 6)
+                Dim label As String = Path.GetFileName(System.Text.Encoding.Default.GetString(bytes, 6, labelEnd - 6))
+                Dim pos As Integer = Array.IndexOf(bytes, CByte(0), labelEnd + 1) + 5
+                pos += 4 + BitConverter.ToInt32(bytes, pos)
+                Return Tuple.Create(label, bytes.Skip(pos + 4).Take(BitConverter.ToInt32(bytes, pos)).ToArray)
+            End Using
+        Catch ex As Exception
+            logger.Debug("Exception thrown when reading an embedded object: " & ex.Message)
+            Return Nothing
+        End Try
+    End Function
 
 End Class

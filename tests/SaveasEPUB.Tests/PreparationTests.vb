@@ -1,0 +1,86 @@
+Imports DocumentFormat.OpenXml.Packaging
+Imports DocumentFormat.OpenXml.Wordprocessing
+
+''' <summary>
+''' ConvertFromWord's preparation of the copy: embedded audio and video, malformed hyperlinks,
+''' Simplify Word markup and the MathType check.
+''' </summary>
+Public Class PreparationTests
+
+    <Fact>
+    Public Sub EmbeddedAudioAndVideoBecomeAudioAndVideoInTheEPUBAndTheHTML()
+        Dim docx = MakeDocument("media.docx", "# Sounds" & vbLf & vbLf & "Listen and watch." & vbLf)
+        ' An mp3 whose ID3 (v1) tag holds the title, and an mp4, packaged as Word packages files
+        Dim mp3(255) As Byte
+        System.Text.Encoding.ASCII.GetBytes("TAGBirdsong").CopyTo(mp3, 128)
+        EmbedObject(docx, "Package", Ole10Native("bird song.mp3", mp3))
+        EmbedObject(docx, "Package", Ole10Native("clip.mp4", New Byte(99) {}))
+        Prepare(docx)
+        Assert.True(Main.ConvertFromWord(True) >= 1)
+        Dim text = System.Text.RegularExpressions.Regex.Replace(ReadEntries(Main.Output, ".xhtml"), "\s+", " ")
+        Assert.Contains("<audio src=""../audio/bird_song.mp3"" controls=""controls"" aria-label=""Birdsong""", text)
+        Assert.Contains("<video src=""../video/clip.mp4""", text)
+        Assert.DoesNotContain("@@@", text)
+        Assert.Equal(1, Main.embeddedAudioCount)
+        Assert.Equal(1, Main.embeddedVideoCount)
+        Using zip = IO.Compression.ZipFile.OpenRead(Main.Output)
+            Assert.Equal(256, zip.GetEntry("EPUB/audio/bird_song.mp3").Length)
+            Assert.NotNull(zip.GetEntry("EPUB/video/clip.mp4"))
+        End Using
+
+        ' Twice: the second time the files of the first are in the folder
+        For i = 1 To 2
+            Prepare(docx)
+            Save_as_EPUB.Settings.Default.OfferOtherFormats = True
+            Assert.True(ConvertThroughDialog(Sub(dialog)
+                                                 dialog.btnMore.PerformClick()
+                                                 dialog.tabMoreOptions.SelectedTab = dialog.pageOtherOutputs
+                                                 dialog.btnMakeHTML.PerformClick()
+                                             End Sub) >= 1)
+        Next
+        Dim html = System.Text.RegularExpressions.Regex.Replace(File.ReadAllText(Path.Combine(Folder, "media", "media.html")), "\s+", " ")
+        Assert.Contains("<audio src=""./audio/bird_song.mp3"" controls=""controls"" aria-label=""Birdsong""", html)
+        Assert.Contains("<video src=""./video/clip.mp4""", html)
+        Assert.DoesNotContain("@@@", html)
+        Assert.True(File.Exists(Path.Combine(Folder, "media", "audio", "bird_song.mp3")))
+        Assert.True(File.Exists(Path.Combine(Folder, "media", "video", "clip.mp4")))
+    End Sub
+
+    ''' <summary>
+    ''' Appends a paragraph holding an embedded object (w:object with o:OLEObject) of this ProgID,
+    ''' its OLE part holding the compound file given (none: no part).
+    ''' </summary>
+    Private Sub EmbedObject(docx As String, progId As String, compoundFile As Byte())
+        Using doc = WordprocessingDocument.Open(docx, True)
+            Dim ole As New DocumentFormat.OpenXml.Vml.Office.OleObject With {.Type = DocumentFormat.OpenXml.Vml.Office.OleValues.Embed, .ProgId = progId}
+            If compoundFile IsNot Nothing Then
+                Dim part = doc.MainDocumentPart.AddEmbeddedObjectPart("application/vnd.openxmlformats-officedocument.oleObject")
+                Using s = part.GetStream()
+                    s.Write(compoundFile, 0, compoundFile.Length)
+                End Using
+                ole.Id = doc.MainDocumentPart.GetIdOfPart(part)
+            End If
+            Dim body = doc.MainDocumentPart.Document.Body
+            body.InsertBefore(New Paragraph(New Run(New EmbeddedObject(ole))), body.Elements(Of SectionProperties).FirstOrDefault)
+        End Using
+    End Sub
+
+    ''' <summary>A compound file whose Ole10Native stream packages the file, as Word's Packager does.</summary>
+    Private Function Ole10Native(fileName As String, data As Byte()) As Byte()
+        Dim ansi = Function(s As String) System.Text.Encoding.ASCII.GetBytes(s & vbNullChar)
+        Dim native As New MemoryStream
+        Using w As New BinaryWriter(native, System.Text.Encoding.ASCII, True)
+            w.Write(0) : w.Write(CShort(2)) : w.Write(ansi(fileName)) : w.Write(ansi("C:\media\" & fileName))
+            w.Write(&H30000) : w.Write(ansi("C:\temp\" & fileName).Length) : w.Write(ansi("C:\temp\" & fileName))
+            w.Write(data.Length) : w.Write(data)
+            native.Position = 0 : w.Write(CInt(native.Length - 4))
+        End Using
+        Dim cfb As New MemoryStream
+        Using root = OpenMcdf.RootStorage.Create(cfb, OpenMcdf.Version.V3, OpenMcdf.StorageModeFlags.LeaveOpen)
+            Using s = root.CreateStream(ChrW(1) & "Ole10Native")
+                native.WriteTo(s)
+            End Using
+        End Using
+        Return cfb.ToArray
+    End Function
+End Class
