@@ -73,6 +73,7 @@ Partial Public Class FrmWordToEPUB
 
         ' Read the metadata, the counts and the languages from the copy
         VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Opening_a_copy_of_the_document)
+        FixMalformedHyperlinks()
         Dim bodyText As String
         Try
             Using wordDoc As WordprocessingDocument = WordprocessingDocument.Open(Input, False)
@@ -460,6 +461,22 @@ Partial Public Class FrmWordToEPUB
                                            My.Settings.LastCoverTextPosition, My.Settings.LastCoverBackgroundColor, My.Settings.LastCoverImageOrColor)
             If File.Exists(TempSpace & "\GeneratedCoverImage.jpg") Then EPUBCoverImage = TempSpace & "\GeneratedCoverImage.jpg"
         End If
+    End Sub
+
+    ''' <summary>
+    ''' A copy that cannot be opened for a malformed hyperlink address gets each malformed address
+    ''' replaced (FixInvalidUri with FixUri), so that it converts.
+    ''' </summary>
+    Private Sub FixMalformedHyperlinks()
+        Try
+            Using WordprocessingDocument.Open(Input, False)
+            End Using
+        Catch ex As Exception When TypeOf ex Is UriFormatException OrElse TypeOf ex.InnerException Is UriFormatException
+            VerboseMessage(My.Resources.Resources.MalformedHyperlink)
+            Using fs As New FileStream(Input, FileMode.Open, FileAccess.ReadWrite)
+                FixInvalidUri(fs, Function(brokenUri) FixUri(brokenUri))
+            End Using
+        End Try
     End Sub
 
     ''' <summary>

@@ -46,6 +46,14 @@ Public Class PreparationTests
         Assert.True(File.Exists(Path.Combine(Folder, "media", "video", "clip.mp4")))
     End Sub
 
+    <Fact>
+    Public Sub ADocumentWithAMalformedHyperlinkConverts()
+        Prepare(MakeDocument("badlink.docx", "# Contact" & vbLf & vbLf & "Write [to us](mailto:me@x.com;you@y.com) today." & vbLf))
+        Assert.True(Main.ConvertFromWord(True) >= 1)
+        Assert.Contains("http://broken-link/", ReadEntries(Path.Combine(Folder, "badlink.epub"), ".xhtml"))
+        Assert.Contains("malformed URLs", Main.conversionWarnings)
+    End Sub
+
     ''' <summary>
     ''' Appends a paragraph holding an embedded object (w:object with o:OLEObject) of this ProgID,
     ''' its OLE part holding the compound file given (none: no part).
