@@ -212,6 +212,11 @@ Partial Public Class FrmWordToEPUB
         VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Saving_the_prepared_Word_document)
         Try
             Using wordDoc As WordprocessingDocument = WordprocessingDocument.Open(Input, True)
+                ' Merged before the document is loaded: the loaded document is what the package saves
+                If My.Settings.CleanWordXML Then
+                    VerboseMessage(My.Resources.Resources.SimplifyWordMarkup)
+                    CoalesceText(wordDoc)
+                End If
                 Dim body As Body = wordDoc.MainDocumentPart.Document.Body
                 MarkDecorativeImages(body)
                 MarkEmbeddedMedia(wordDoc.MainDocumentPart)
@@ -230,10 +235,6 @@ Partial Public Class FrmWordToEPUB
                     If LangByRun(wordDoc.MainDocumentPart, wordDoc.MainDocumentPart.StyleDefinitionsPart, "markup") Then VerboseMessage(My.Resources.Resources.AddedLanguageMarkupIntoContent)
                 End If
                 wordDoc.MainDocumentPart.Document.Save()
-                If My.Settings.CleanWordXML Then
-                    VerboseMessage(My.Resources.Resources.SimplifyWordMarkup)
-                    CoalesceText(wordDoc)
-                End If
             End Using
         Catch ex As Exception
             logger.Debug("Exception thrown when preparing the document: " & ex.Message)

@@ -54,6 +54,25 @@ Public Class PreparationTests
         Assert.Contains("malformed URLs", Main.conversionWarnings)
     End Sub
 
+    <Fact>
+    Public Sub SimplifyWordMarkupMergesTheRunsOfTheCopy()
+        Dim docx = MakeDocument("runs.docx", "Placeholder." & vbLf)
+        Using doc = WordprocessingDocument.Open(docx, True)
+            Dim para = doc.MainDocumentPart.Document.Body.Descendants(Of Paragraph).First
+            para.RemoveAllChildren(Of Run)()
+            For Each word In {"Several ", "words ", "together."}
+                para.AppendChild(New Run(New Text(word) With {.Space = DocumentFormat.OpenXml.SpaceProcessingModeValues.Preserve}))
+            Next
+        End Using
+        Prepare(docx)
+        Save_as_EPUB.Settings.Default.CleanWordXML = True
+        Assert.True(Main.ConvertFromWord(True) >= 1)
+        Using copy = WordprocessingDocument.Open(Main.Input, False)
+            Dim para = copy.MainDocumentPart.Document.Body.Descendants(Of Paragraph).First
+            Assert.Equal("Several words together.", para.Elements(Of Run).Single.InnerText)
+        End Using
+    End Sub
+
     ''' <summary>
     ''' Appends a paragraph holding an embedded object (w:object with o:OLEObject) of this ProgID,
     ''' its OLE part holding the compound file given (none: no part).
