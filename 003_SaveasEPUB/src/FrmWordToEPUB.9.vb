@@ -107,7 +107,12 @@ Partial Public Class FrmWordToEPUB
                 If ommlMathDetected Then VerboseMessage(My.Resources.Resources.DetectedOfficeMath & " " & WordXMLMath)
                 If mtMathDetected Then
                     VerboseMessage(My.Resources.Resources.DetectedMathTypeMath & " " & WordXMLMTMath)
-                    conversionWarnings &= My.Resources.Resources.WarningAFullyWorkingCopyOfMathTypeIsRequiredForMthTypeToMathMLConversions & vbCrLf
+                    If MathTypeIsWorkingOK() Then
+                        VerboseMessage(My.Resources.Resources.MathTypeSDKStarted)
+                    Else
+                        VerboseMessage(My.Resources.Resources.MathTypeSDKIsNotHappy)
+                        conversionWarnings &= My.Resources.Resources.WarningAFullyWorkingCopyOfMathTypeIsRequiredForMthTypeToMathMLConversions & vbCrLf
+                    End If
                 End If
                 rubyAnnotationsPresent = body.Descendants(Of Ruby).Any
 

@@ -73,6 +73,24 @@ Public Class PreparationTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub MathTypeEquationsAskWhetherMathTypeWorksAndAreLeftAsTheyAre()
+        Dim docx = MakeDocument("mathtype.docx", "# Sums" & vbLf & vbLf & "An equation follows." & vbLf)
+        EmbedObject(docx, "Equation.DSMT4", Nothing)
+        Prepare(docx)
+        Dim messages As New StringWriter, shown As TextWriter = System.Console.Out
+        System.Console.SetOut(messages)
+        Try
+            Assert.True(Main.ConvertFromWord(True) >= 1)
+        Finally
+            System.Console.SetOut(shown)
+        End Try
+        Assert.True(Main.mtMathDetected)
+        Assert.Contains(Save_as_EPUB.My.Resources.Resources.MathTypeSDKIsNotHappy, messages.ToString)
+        Assert.Contains(Save_as_EPUB.My.Resources.Resources.WarningAFullyWorkingCopyOfMathTypeIsRequiredForMthTypeToMathMLConversions, Main.conversionWarnings)
+        Assert.Equal(0, Main.mtMathConversions)
+    End Sub
+
     ''' <summary>
     ''' Appends a paragraph holding an embedded object (w:object with o:OLEObject) of this ProgID,
     ''' its OLE part holding the compound file given (none: no part).
