@@ -73,6 +73,7 @@ Partial Public Class FrmWordToEPUB
 
         ' Read the metadata, the counts and the languages from the copy
         VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Opening_a_copy_of_the_document)
+        FixMalformedHyperlinks()
         Dim bodyText As String
         Try
             Using wordDoc As WordprocessingDocument = WordprocessingDocument.Open(Input, False)
@@ -106,7 +107,12 @@ Partial Public Class FrmWordToEPUB
                 If ommlMathDetected Then VerboseMessage(My.Resources.Resources.DetectedOfficeMath & " " & WordXMLMath)
                 If mtMathDetected Then
                     VerboseMessage(My.Resources.Resources.DetectedMathTypeMath & " " & WordXMLMTMath)
-                    conversionWarnings &= My.Resources.Resources.WarningAFullyWorkingCopyOfMathTypeIsRequiredForMthTypeToMathMLConversions & vbCrLf
+                    If MathTypeIsWorkingOK() Then
+                        VerboseMessage(My.Resources.Resources.MathTypeSDKStarted)
+                    Else
+                        VerboseMessage(My.Resources.Resources.MathTypeSDKIsNotHappy)
+                        conversionWarnings &= My.Resources.Resources.WarningAFullyWorkingCopyOfMathTypeIsRequiredForMthTypeToMathMLConversions & vbCrLf
+                    End If
                 End If
                 rubyAnnotationsPresent = body.Descendants(Of Ruby).Any
 
@@ -211,8 +217,14 @@ Partial Public Class FrmWordToEPUB
         VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Saving_the_prepared_Word_document)
         Try
             Using wordDoc As WordprocessingDocument = WordprocessingDocument.Open(Input, True)
+                ' Merged before the document is loaded: the loaded document is what the package saves
+                If My.Settings.CleanWordXML Then
+                    VerboseMessage(My.Resources.Resources.SimplifyWordMarkup)
+                    CoalesceText(wordDoc)
+                End If
                 Dim body As Body = wordDoc.MainDocumentPart.Document.Body
                 MarkDecorativeImages(body)
+                MarkEmbeddedMedia(wordDoc.MainDocumentPart)
                 If GeneratePageNumbersFrom <> "NoPageNumbers" Then
                     VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Marking_the_pages)
                     MarkPageNumbers(body)
@@ -232,10 +244,6 @@ Partial Public Class FrmWordToEPUB
                     If LangByRun(wordDoc.MainDocumentPart, wordDoc.MainDocumentPart.StyleDefinitionsPart, "markup") Then VerboseMessage(My.Resources.Resources.AddedLanguageMarkupIntoContent)
                 End If
                 wordDoc.MainDocumentPart.Document.Save()
-                If My.Settings.CleanWordXML Then
-                    VerboseMessage(My.Resources.Resources.SimplifyWordMarkup)
-                    CoalesceText(wordDoc)
-                End If
             End Using
         Catch ex As Exception
             logger.Debug("Exception thrown when preparing the document: " & ex.Message)
@@ -595,6 +603,69 @@ Partial Public Class FrmWordToEPUB
             id = style.BasedOn.Val.Value
         Next
         Return level
+    End Function
+
+    ''' <summary>
+    ''' A copy that cannot be opened for a malformed hyperlink address gets each malformed address
+    ''' replaced (FixInvalidUri with FixUri), so that it converts.
+    ''' </summary>
+    Private Sub FixMalformedHyperlinks()
+        Try
+            Using WordprocessingDocument.Open(Input, False)
+            End Using
+        Catch ex As Exception When TypeOf ex Is UriFormatException OrElse TypeOf ex.InnerException Is UriFormatException
+            VerboseMessage(My.Resources.Resources.MalformedHyperlink)
+            Using fs As New FileStream(Input, FileMode.Open, FileAccess.ReadWrite)
+                FixInvalidUri(fs, Function(brokenUri) FixUri(brokenUri))
+            End Using
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Each embedded object packaging an .mp3, .m4a or .mp4 file has the file extracted into
+    ''' TempSpace and gives way to the @@@media@@@file name@@@ marker that the post-processors
+    ''' turn into audio or video.
+    ''' </summary>
+    Private Sub MarkEmbeddedMedia(mainPart As MainDocumentPart)
+        For Each ole As DocumentFormat.OpenXml.Vml.Office.OleObject In mainPart.Document.Body.Descendants(Of DocumentFormat.OpenXml.Vml.Office.OleObject).ToList
+            Dim packaged As Tuple(Of String, Byte()) = ReadPackagedFile(mainPart, ole.Id)
+            If packaged Is Nothing OrElse Not {".mp3", ".m4a", ".mp4"}.Contains(Path.GetExtension(packaged.Item1).ToLower) Then Continue For
+            File.WriteAllBytes(TempSpace & "\" & packaged.Item1, packaged.Item2)
+            ole.Parent.Parent.ReplaceChild(New Text("@@@media@@@" & packaged.Item1 & "@@@"), ole.Parent)
+            VerboseMessage(My.Resources.Resources.ExtractedMedia & " " & packaged.Item1)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The name and the bytes of the file that an embedded object packages. The Ole10Native
+    ''' stream of the object's compound file holds its size, flags, the label (the file name), the
+    ''' source path, reserved and type, the temporary path after its length, and the data after
+    ''' its length. Nothing for an object that packages no file.
+    ''' </summary>
+    Private Function ReadPackagedFile(mainPart As MainDocumentPart, id As String) As Tuple(Of String, Byte())
+        Try
+            Dim data As New MemoryStream
+            Using partStream As Stream = mainPart.GetPartById(id).GetStream(FileMode.Open, FileAccess.Read)
+                partStream.CopyTo(data)
+            End Using
+            Using cf As OpenMcdf.RootStorage = OpenMcdf.RootStorage.Open(data, OpenMcdf.StorageModeFlags.None)
+                Dim native As OpenMcdf.CfbStream = Nothing
+                If Not cf.TryOpenStream(ChrW(1) & "Ole10Native", native) Then Return Nothing
+                Dim nativeData As New MemoryStream
+                Using native
+                    native.CopyTo(nativeData)
+                End Using
+                Dim bytes As Byte() = nativeData.ToArray
+                Dim labelEnd As Integer = Array.IndexOf(bytes, CByte(0), 6)
+                Dim label As String = Path.GetFileName(System.Text.Encoding.Default.GetString(bytes, 6, labelEnd - 6))
+                Dim pos As Integer = Array.IndexOf(bytes, CByte(0), labelEnd + 1) + 5
+                pos += 4 + BitConverter.ToInt32(bytes, pos)
+                Return Tuple.Create(label, bytes.Skip(pos + 4).Take(BitConverter.ToInt32(bytes, pos)).ToArray)
+            End Using
+        Catch ex As Exception
+            logger.Debug("Exception thrown when reading an embedded object: " & ex.Message)
+            Return Nothing
+        End Try
     End Function
 
 End Class
