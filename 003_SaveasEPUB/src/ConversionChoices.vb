@@ -726,10 +726,10 @@ Public Class ConversionChoices
             ' Opens the report file that matches the h6 option, as the embedded view does.
             If radH6.Checked Then
                 url = "file://" & FrmWordToEPUB.TempSpace & "\WordToEPUBheadingsReport_ignore_h6.html"
-                Process.Start(url)
+                Process.Start(OpenWithDesktop(New ProcessStartInfo(url)))
             Else
                 url = "file://" & FrmWordToEPUB.TempSpace & "\WordToEPUBheadingsReport.html"
-                Process.Start(url)
+                Process.Start(OpenWithDesktop(New ProcessStartInfo(url)))
             End If
         Catch ex As Exception
             ' A launch failure is only logged; the user gets no message.

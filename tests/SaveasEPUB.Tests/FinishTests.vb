@@ -1,8 +1,9 @@
 Imports Microsoft.Win32
 
 ''' <summary>
-''' What follows a conversion: View, the offers and the quality-assurance wizard, the Help box and
-''' the update prompt, each starting the stand-ins of stubs/apps and noting what they got.
+''' What the program hands to other programs: the headings report, View, the offers and their download
+''' sites, the quality-assurance wizard, the Help box and the update prompt, each starting the stand-ins
+''' of stubs/apps and noting what they got.
 ''' </summary>
 Public Class FinishTests
     Implements IDisposable
@@ -59,6 +60,18 @@ Public Class FinishTests
         Dim epub = ConvertADocument("view.docx")
         Click(Main.btnView)
         AssertStandInsGot("xdg-open stand-in opened " & epub)
+    End Sub
+
+    <Fact>
+    Public Sub TheChoicesDialogOpensTheHeadingsReportWithTheDesktopsBrowser()
+        Prepare(MakeDocument("report.docx", "# Report" & vbLf & vbLf & "Text." & vbLf))
+        ConvertThroughDialog(Sub(dialog)
+                                 dialog.btnMore.PerformClick()
+                                 dialog.tabMoreOptions.SelectedTab = dialog.pageHeadings
+                                 dialog.btnOpenReportInBrowser.PerformClick()
+                                 dialog.btnCancel.PerformClick()
+                             End Sub)
+        AssertStandInsGot("xdg-open stand-in opened file://" & Main.TempSpace.Replace("\", "/") & "/WordToEPUBheadingsReport")
     End Sub
 
     <Fact>
