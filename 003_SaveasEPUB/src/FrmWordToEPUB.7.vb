@@ -292,7 +292,7 @@ Partial Public Class FrmWordToEPUB
                         My.Settings.PathToSigil = FilePath
                         logger.Debug("Path to Sigil is set to: " + FilePath)
                     Else
-                        If MsgBox(String.Format("Sigil is not detected in {0} or on your desktop. You need to place the app or a shortcut on your desktop." & vbLf & vbLf & "Visit the download site?", My.Computer.FileSystem.SpecialDirectories.ProgramFiles), MsgBoxStyle.YesNo) = vbYes Then Process.Start("https://sigil-ebook.com/")
+                        If MsgBox(String.Format("Sigil is not detected in {0} or on your desktop. You need to place the app or a shortcut on your desktop." & vbLf & vbLf & "Visit the download site?", My.Computer.FileSystem.SpecialDirectories.ProgramFiles), MsgBoxStyle.YesNo) = vbYes Then Process.Start(OpenWithDesktop(New ProcessStartInfo("https://sigil-ebook.com/")))
                     End If
                     My.Settings.Save()
                 End If
@@ -323,7 +323,7 @@ Partial Public Class FrmWordToEPUB
                 If calibrePath = "" Then
                     'Need to get path to Calibre
 
-                    If MsgBox(String.Format("You can convert your EPUB to mobi with the free Calibre app." & vbLf & vbLf & "Visit the download site?", My.Computer.FileSystem.SpecialDirectories.ProgramFiles), MsgBoxStyle.YesNo) = vbYes Then Process.Start("https://calibre-ebook.com/download")
+                    If MsgBox(String.Format("You can convert your EPUB to mobi with the free Calibre app." & vbLf & vbLf & "Visit the download site?", My.Computer.FileSystem.SpecialDirectories.ProgramFiles), MsgBoxStyle.YesNo) = vbYes Then Process.Start(OpenWithDesktop(New ProcessStartInfo("https://calibre-ebook.com/download")))
 
                 Else
                     Dim thisProcess As New System.Diagnostics.Process
@@ -364,7 +364,7 @@ Partial Public Class FrmWordToEPUB
                         My.Settings.PathToEPUBchecker = FilePath
                         logger.Debug("Path to EPUB-Checker is set to: " + FilePath)
                     Else
-                        If MsgBox(String.Format("EPUB-Checker is not detected in {0} or on your desktop. You need to place the app or a shortcut on your desktop." & vbLf & vbLf & "Visit the download site?", My.Computer.FileSystem.SpecialDirectories.ProgramFiles), MsgBoxStyle.YesNo) = vbYes Then Process.Start("https://www.pagina.gmbh/produkte/epub-checker/")
+                        If MsgBox(String.Format("EPUB-Checker is not detected in {0} or on your desktop. You need to place the app or a shortcut on your desktop." & vbLf & vbLf & "Visit the download site?", My.Computer.FileSystem.SpecialDirectories.ProgramFiles), MsgBoxStyle.YesNo) = vbYes Then Process.Start(OpenWithDesktop(New ProcessStartInfo("https://www.pagina.gmbh/produkte/epub-checker/")))
                     End If
                     My.Settings.Save()
                 End If
@@ -392,7 +392,7 @@ Partial Public Class FrmWordToEPUB
                         My.Settings.PathToAce = FilePath
                         logger.Debug("Path to Ace is set to: " + FilePath)
                     Else
-                        If MsgBox(String.Format("Ace app is not detected in {0} or on your desktop." & vbLf & "Visit the download site?", My.Computer.FileSystem.SpecialDirectories.ProgramFiles), MsgBoxStyle.YesNo) = vbYes Then Process.Start("https://daisy.org/aceappdownload")
+                        If MsgBox(String.Format("Ace app is not detected in {0} or on your desktop." & vbLf & "Visit the download site?", My.Computer.FileSystem.SpecialDirectories.ProgramFiles), MsgBoxStyle.YesNo) = vbYes Then Process.Start(OpenWithDesktop(New ProcessStartInfo("https://daisy.org/aceappdownload")))
                     End If
 
                     My.Settings.Save()
@@ -445,7 +445,7 @@ Partial Public Class FrmWordToEPUB
                             My.Settings.PathToThorium = FilePath
                             logger.Debug("Path to Thorium is set to: " + FilePath)
                         Else
-                            If MsgBox(String.Format("Thorium Reader app is not detected in {0} or on your desktop." & vbLf & "Visit the download site?", My.Computer.FileSystem.SpecialDirectories.ProgramFiles), MsgBoxStyle.YesNo) = vbYes Then Process.Start("https://github.com/edrlab/thorium-reader/releases")
+                            If MsgBox(String.Format("Thorium Reader app is not detected in {0} or on your desktop." & vbLf & "Visit the download site?", My.Computer.FileSystem.SpecialDirectories.ProgramFiles), MsgBoxStyle.YesNo) = vbYes Then Process.Start(OpenWithDesktop(New ProcessStartInfo("https://github.com/edrlab/thorium-reader/releases")))
                         End If
 
                         My.Settings.Save()

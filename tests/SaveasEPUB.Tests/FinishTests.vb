@@ -10,12 +10,12 @@ Public Class FinishTests
     Private ReadOnly Stubs As String = Path.GetFullPath(Path.Combine(Application.StartupPath, "../../../../../stubs"))
     Private ReadOnly Apps As String = Path.Combine(Stubs, "apps")
     Private ReadOnly StandInsLog As String = Path.Combine(Path.GetTempPath(), "stand-ins.log")
-    ' Closes any message box (a modal form), so that a job that fails fails its test instead of blocking it.
+    ' Answers Yes to any message box (a modal form), so that a job that fails fails its test instead of blocking it.
     Private WithEvents BoxCloser As New Timer With {.Interval = 1000, .Enabled = True}
 
     Private Sub BoxCloser_Tick(sender As Object, e As EventArgs) Handles BoxCloser.Tick
         For Each box In Application.OpenForms.OfType(Of Form).Where(Function(f) f.Modal).ToList()
-            box.Close()
+            box.DialogResult = DialogResult.Yes
         Next
     End Sub
 
@@ -72,6 +72,14 @@ Public Class FinishTests
                                  dialog.btnCancel.PerformClick()
                              End Sub)
         AssertStandInsGot("xdg-open stand-in opened file://" & Main.TempSpace.Replace("\", "/") & "/WordToEPUBheadingsReport")
+    End Sub
+
+    <Fact>
+    Public Sub YesToVisitTheDownloadSiteOpensItWithTheDesktopsBrowser()
+        ' calibre is not found, so the MOBI offer asks to visit its download site
+        Main.wizardStep = -1
+        Click(Main.btnAction)
+        AssertStandInsGot("xdg-open stand-in opened https://calibre-ebook.com/download")
     End Sub
 
     <Fact>
