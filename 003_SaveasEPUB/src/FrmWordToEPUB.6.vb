@@ -802,7 +802,7 @@ Partial Public Class FrmWordToEPUB
                     'e.g.src="HTML/media/image1.jpg"
 
                     Dim img As String = imgElement.Attribute("src")
-                    img = Replace(img, HTMLfolder & "/", "./")
+                    img = Replace(img.Replace("\", "/"), HTMLfolder.Replace("\", "/") & "/", "./")
 
                     ' This matches the renaming applied to the files at the top of this method.
                     If customimagefilename <> "image" Then img = Replace(img, "./media/image", "./media/" & customimagefilename)

@@ -53,7 +53,7 @@ Public Class ConversionTests
 
     <Fact>
     Public Sub TheHTMLButtonsWriteTheHTMLAndTheZip()
-        Dim docx = MakeDocument("page.docx", "# Web heading" & vbLf & vbLf & "Web text." & vbLf)
+        Dim docx = MakeDocument("page.docx", "# Web heading" & vbLf & vbLf & "Web text." & vbLf & vbLf & "![A blue sky](sky.png)" & vbLf)
         Prepare(docx)
         Save_as_EPUB.Settings.Default.OfferOtherFormats = True
         Assert.True(ConvertThroughDialog(Sub(dialog) MakeHTMLFromTheOtherFormatsTab(dialog, dialog.btnMakeHTML)) >= 1)
@@ -63,6 +63,11 @@ Public Class ConversionTests
         Assert.True(ConvertThroughDialog(Sub(dialog) MakeHTMLFromTheOtherFormatsTab(dialog, dialog.btnMakeHTMLzip)) >= 1)
         Assert.Equal("HTMLzip", Main.outputFormat)
         Assert.Contains("Web text.", ReadEntries(Path.Combine(Folder, "page.zip"), "page.html"))
+        ' The picture's link leads to the picture inside the zip
+        Dim src = Text.RegularExpressions.Regex.Match(ReadEntries(Path.Combine(Folder, "page.zip"), "page.html"), "<img[^>]*?src=""([^""]*)""").Groups(1).Value
+        Using zip = ZipFile.OpenRead(Path.Combine(Folder, "page.zip"))
+            Assert.NotNull(zip.GetEntry(Path.Combine("page", src).Replace("/./", "/")))
+        End Using
     End Sub
 
     Private Sub MakeHTMLFromTheOtherFormatsTab(dialog As ConversionChoices, button As Button)
