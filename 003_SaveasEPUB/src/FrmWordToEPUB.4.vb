@@ -443,6 +443,8 @@ Partial Public Class FrmWordToEPUB
 
         If File.Exists(MetaFilename) = True Then
             args = args & "--epub-metadata=" & """" & MetaFilename & """" & " "
+            ' The chosen title also takes the place of the document's own, so the title page and toc.ncx carry it
+            args = args & "--metadata title=" & """" & ReplaceAmpersandWithPlus(EPUBmetadataTitle).Replace("""", "\""") & """" & " "
         Else
             logger.Debug("Metadata file is missing: " & MetaFilename)
         End If

@@ -224,6 +224,15 @@ Partial Public Class FrmWordToEPUB
                     Next
                 End If
                 If EPUBAddMetadataPage And outputFormat = "EPUB" Then AddMetadataPage(body)
+                If outputFormat = "EPUB" Then
+                    ' pandoc takes authors from the document too (its Creator property, its Author paragraphs) beside those of
+                    ' --epub-metadata: the copy keeps none, so the EPUB lists each chosen creator once
+                    wordDoc.PackageProperties.Creator = Nothing
+                    Dim authorStyles = wordDoc.MainDocumentPart.StyleDefinitionsPart?.Styles.Elements(Of Style).Where(Function(st) st.StyleName?.Val?.Value.ToLower = "author").Select(Function(st) st.StyleId.Value).ToList
+                    For Each para As Paragraph In body.Descendants(Of Paragraph).Where(Function(pa) authorStyles IsNot Nothing AndAlso authorStyles.Contains(pa.ParagraphProperties?.ParagraphStyleId?.Val?.Value)).ToList
+                        para.Remove()
+                    Next
+                End If
                 If detectLanguages Then
                     If LangByRun(wordDoc.MainDocumentPart, wordDoc.MainDocumentPart.StyleDefinitionsPart, "markup") Then VerboseMessage(My.Resources.Resources.AddedLanguageMarkupIntoContent)
                 End If
