@@ -76,6 +76,18 @@ Public Class ConversionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheChosenFontIsEmbeddedInItsFourStyles()
+        Prepare(MakeDocument("font.docx", "# Font" & vbLf & vbLf & "Text." & vbLf))
+        Main.EPUBFont = "AtkinsonHyperlegible"
+        Assert.True(Main.ConvertFromWord(True) >= 1)
+        Using zip = ZipFile.OpenRead(Path.Combine(Folder, "font.epub"))
+            For Each style In {"Regular", "Italic", "Bold", "BoldItalic"}
+                Assert.NotNull(zip.GetEntry("EPUB/fonts/AtkinsonHyperlegible-" & style & ".woff"))
+            Next
+        End Using
+    End Sub
+
     Private Sub MakeHTMLFromTheOtherFormatsTab(dialog As ConversionChoices, button As Button)
         dialog.btnMore.PerformClick()
         dialog.tabMoreOptions.SelectedTab = dialog.pageOtherOutputs
