@@ -23,6 +23,12 @@ Public Class ConversionTests
         Dim opf = ReadEntries(Main.Output, ".opf")
         Assert.Contains(">Typed Title</dc:title>", opf)
         Assert.Contains(">Typed Author</dc:creator>", opf)
+        Assert.Equal(1, System.Text.RegularExpressions.Regex.Matches(opf, "<dc:title").Count)
+        Assert.Equal(1, System.Text.RegularExpressions.Regex.Matches(opf, "<dc:creator").Count)
+        Assert.Contains("Typed Title", ReadEntries(Main.Output, "toc.ncx"))
+        Assert.Contains("Typed Title", ReadEntries(Main.Output, "title_page.xhtml"))
+        Assert.DoesNotContain("Test Book", ReadEntries(Main.Output, ""))
+        Assert.DoesNotContain("Ann Author", ReadEntries(Main.Output, ""))
         Dim text = ReadEntries(Main.Output, ".xhtml")
         Assert.Contains("alt=""A blue sky""", text)
         Assert.Contains("role=""presentation""", text)
@@ -53,7 +59,7 @@ Public Class ConversionTests
 
     <Fact>
     Public Sub TheHTMLButtonsWriteTheHTMLAndTheZip()
-        Dim docx = MakeDocument("page.docx", "# Web heading" & vbLf & vbLf & "Web text." & vbLf)
+        Dim docx = MakeDocument("page.docx", "# Web heading" & vbLf & vbLf & "Web text." & vbLf & vbLf & "![A blue sky](sky.png)" & vbLf)
         Prepare(docx)
         Save_as_EPUB.Settings.Default.OfferOtherFormats = True
         Assert.True(ConvertThroughDialog(Sub(dialog) MakeHTMLFromTheOtherFormatsTab(dialog, dialog.btnMakeHTML)) >= 1)
@@ -63,6 +69,23 @@ Public Class ConversionTests
         Assert.True(ConvertThroughDialog(Sub(dialog) MakeHTMLFromTheOtherFormatsTab(dialog, dialog.btnMakeHTMLzip)) >= 1)
         Assert.Equal("HTMLzip", Main.outputFormat)
         Assert.Contains("Web text.", ReadEntries(Path.Combine(Folder, "page.zip"), "page.html"))
+        ' The picture's link leads to the picture inside the zip
+        Dim src = Text.RegularExpressions.Regex.Match(ReadEntries(Path.Combine(Folder, "page.zip"), "page.html"), "<img[^>]*?src=""([^""]*)""").Groups(1).Value
+        Using zip = ZipFile.OpenRead(Path.Combine(Folder, "page.zip"))
+            Assert.NotNull(zip.GetEntry(Path.Combine("page", src).Replace("/./", "/")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheChosenFontIsEmbeddedInItsFourStyles()
+        Prepare(MakeDocument("font.docx", "# Font" & vbLf & vbLf & "Text." & vbLf))
+        Main.EPUBFont = "AtkinsonHyperlegible"
+        Assert.True(Main.ConvertFromWord(True) >= 1)
+        Using zip = ZipFile.OpenRead(Path.Combine(Folder, "font.epub"))
+            For Each style In {"Regular", "Italic", "Bold", "BoldItalic"}
+                Assert.NotNull(zip.GetEntry("EPUB/fonts/AtkinsonHyperlegible-" & style & ".woff"))
+            Next
+        End Using
     End Sub
 
     Private Sub MakeHTMLFromTheOtherFormatsTab(dialog As ConversionChoices, button As Button)

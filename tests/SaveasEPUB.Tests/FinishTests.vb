@@ -1,20 +1,21 @@
 Imports Microsoft.Win32
 
 ''' <summary>
-''' What follows a conversion: View, the offers and the quality-assurance wizard, the Help box and
-''' the update prompt, each starting the stand-ins of stubs/apps and noting what they got.
+''' What the program hands to other programs: the headings report, View, the offers and their download
+''' sites, the quality-assurance wizard, the Help box and the update prompt, each starting the stand-ins
+''' of stubs/apps and noting what they got.
 ''' </summary>
 Public Class FinishTests
     Implements IDisposable
     Private ReadOnly Stubs As String = Path.GetFullPath(Path.Combine(Application.StartupPath, "../../../../../stubs"))
     Private ReadOnly Apps As String = Path.Combine(Stubs, "apps")
     Private ReadOnly StandInsLog As String = Path.Combine(Path.GetTempPath(), "stand-ins.log")
-    ' Closes any message box (a modal form), so that a job that fails fails its test instead of blocking it.
+    ' Answers Yes to any message box (a modal form), so that a job that fails fails its test instead of blocking it.
     Private WithEvents BoxCloser As New Timer With {.Interval = 1000, .Enabled = True}
 
     Private Sub BoxCloser_Tick(sender As Object, e As EventArgs) Handles BoxCloser.Tick
         For Each box In Application.OpenForms.OfType(Of Form).Where(Function(f) f.Modal).ToList()
-            box.Close()
+            box.DialogResult = DialogResult.Yes
         Next
     End Sub
 
@@ -59,6 +60,26 @@ Public Class FinishTests
         Dim epub = ConvertADocument("view.docx")
         Click(Main.btnView)
         AssertStandInsGot("xdg-open stand-in opened " & epub)
+    End Sub
+
+    <Fact>
+    Public Sub TheChoicesDialogOpensTheHeadingsReportWithTheDesktopsBrowser()
+        Prepare(MakeDocument("report.docx", "# Report" & vbLf & vbLf & "Text." & vbLf))
+        ConvertThroughDialog(Sub(dialog)
+                                 dialog.btnMore.PerformClick()
+                                 dialog.tabMoreOptions.SelectedTab = dialog.pageHeadings
+                                 dialog.btnOpenReportInBrowser.PerformClick()
+                                 dialog.btnCancel.PerformClick()
+                             End Sub)
+        AssertStandInsGot("xdg-open stand-in opened file://" & Main.TempSpace.Replace("\", "/") & "/WordToEPUBheadingsReport")
+    End Sub
+
+    <Fact>
+    Public Sub YesToVisitTheDownloadSiteOpensItWithTheDesktopsBrowser()
+        ' calibre is not found, so the MOBI offer asks to visit its download site
+        Main.wizardStep = -1
+        Click(Main.btnAction)
+        AssertStandInsGot("xdg-open stand-in opened https://calibre-ebook.com/download")
     End Sub
 
     <Fact>
