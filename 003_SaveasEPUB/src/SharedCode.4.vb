@@ -378,7 +378,8 @@ Partial Module SharedCode
             Exit Function
 
         End If
-        ' Look in subfolders
+        ' Look in subfolders (a Linux home may have no Desktop folder)
+        If Not Directory.Exists(My.Computer.FileSystem.SpecialDirectories.Desktop) Then Return ""
         strFolders = Directory.GetDirectories(My.Computer.FileSystem.SpecialDirectories.Desktop)
         For Each strFolder As String In strFolders
             Try

@@ -76,10 +76,11 @@ Public Class FinishTests
 
     <Fact>
     Public Sub YesToVisitTheDownloadSiteOpensItWithTheDesktopsBrowser()
-        ' calibre is not found, so the MOBI offer asks to visit its download site
-        Main.wizardStep = -1
+        ' Sigil is neither in the programs' folders nor on the desktop (which may be missing), so the offer asks to visit its download site
+        Save_as_EPUB.Settings.Default.PathToSigil = ""
+        Main.wizardStep = -2
         Click(Main.btnAction)
-        AssertStandInsGot("xdg-open stand-in opened https://calibre-ebook.com/download")
+        AssertStandInsGot("xdg-open stand-in opened https://sigil-ebook.com/")
     End Sub
 
     <Fact>
