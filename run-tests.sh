@@ -3,7 +3,7 @@
 # Prints "N passed, N failed" alone on a line; exits non-zero on a build error or any failure.
 cd "$(dirname "$0")"
 dotnet build All.sln -nologo || { echo "build failed"; exit 1; }
-runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48
+runner=${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48
 export MONO_IOMAP=all PATH="$PWD/stubs/explorer:$PATH"
 # One Xvfb for all runs, on a free display: steadier than xvfb-run -a started once a dll.
 n=90; while [ -e /tmp/.X11-unix/X$n ] || [ -e /tmp/.X$n-lock ]; do n=$((n + 1)); done
