@@ -1,6 +1,6 @@
 ''' <summary>
 ''' ConvertFromWord as the main form runs it: one document through the choices dialog, a batch,
-''' an .odt, the HTML buttons, page numbers, and the ways it fails.
+''' an .odt, the HTML buttons, page numbers, the language, the ways it fails, and a second start.
 ''' </summary>
 Public Class ConversionTests
 
@@ -112,5 +112,35 @@ Public Class ConversionTests
         Using New FileStream(locked, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
             Assert.Equal(-6, Main.ConvertFromWord(True))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASecondStartHandsItsDocumentToTheCopyAlreadyRunning()
+        ' The copies' own temp folder holds the single-instance pipe, their own home their settings.
+        Dim temp = Path.Combine(Folder, "start")
+        If Directory.Exists(temp) Then Directory.Delete(temp, True)
+        Directory.CreateDirectory(temp)
+        Dim start = Function(arguments As String)
+                        Dim info As New ProcessStartInfo("mono", "SaveasEPUB.exe " & arguments) With {.WorkingDirectory = Application.StartupPath, .UseShellExecute = False}
+                        info.EnvironmentVariables("TMPDIR") = temp
+                        info.EnvironmentVariables("HOME") = temp
+                        Return Process.Start(info)
+                    End Function
+        Dim document = MakeDocument("handed.docx", "Text." & vbLf)
+        Dim first = start(""), second As Process = Nothing
+        Try
+            For tries = 1 To 100
+                If Directory.GetFiles(temp, "CoreFxPipe_*").Any Then Exit For
+                Threading.Thread.Sleep(200)
+            Next
+            second = start("""" & document & """")
+            Assert.True(second.WaitForExit(30000))
+            Assert.Equal(0, second.ExitCode)
+            Assert.False(first.HasExited)
+        Finally
+            For Each copy In {first, second}
+                If copy IsNot Nothing AndAlso Not copy.HasExited Then copy.Kill()
+            Next
+        End Try
     End Sub
 End Class

@@ -5,6 +5,15 @@ Imports System.Threading
 
 Namespace My
     Partial Class MyApplication
+        ' The single-instance listener creates its first window-system object before OnInitialize runs.
+        ' Under Mono the drawing library then opens and closes a display connection just before the
+        ' window system opens its own; a display server left without clients resets and refuses that
+        ' one, and the start ends. Enabling the visual styles here first, as OnInitialize does, opens
+        ' the window system's connection first and keeps it open.
+        Shared Sub New()
+            System.Windows.Forms.Application.EnableVisualStyles()
+        End Sub
+
         Private Sub MyApplication_Startup(sender As Object, e As ApplicationServices.StartupEventArgs) Handles Me.Startup
             ' A failure to set up logging is swallowed so that startup continues.
             Try
