@@ -50,6 +50,8 @@ Partial Public Class FrmWordToEPUB
             ShowMessage("The document is locked by another program: " & SourceFile, True)
             logger.Debug("Source file is locked: " & ex.Message)
             Return -6
+        Catch ex As IOException
+            ' A missing document is reported by the copy below
         End Try
 
         VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Making_a_safe_copy_of_your_document)

@@ -104,9 +104,19 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
-    Public Sub AnEmptyOrLockedDocumentFails()
+    Public Sub AnEmptyMissingOrLockedDocumentFails()
         Prepare(MakeDocument("empty.docx", ""))
         Assert.Equal(0, Main.ConvertFromWord(True))
+        Prepare(Path.Combine(Folder, "missing.docx"))
+        ' Without the main window shown, the messages go to the console.
+        Dim console = System.Console.Out, messages As New StringWriter
+        System.Console.SetOut(messages)
+        Try
+            Assert.Equal(0, Main.ConvertFromWord(True))
+        Finally
+            System.Console.SetOut(console)
+        End Try
+        Assert.Contains(Save_as_EPUB.My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Failed_to_copy_the_Word_document_to_the_temporary_folder, messages.ToString)
         Dim locked = MakeDocument("locked.docx", "Some text." & vbLf)
         Prepare(locked)
         Using New FileStream(locked, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
