@@ -211,6 +211,7 @@ Partial Public Class FrmWordToEPUB
         Dim TotalPages As Integer = 0
         Dim FilesConverted As Integer = 0
         Dim FilesFailed As Integer = 0
+        Dim LastOutput As String = ""
 
         ' Only the document metadata is reset per file; the options read above apply to every file
         ' in the batch.
@@ -241,7 +242,10 @@ Partial Public Class FrmWordToEPUB
                 If pagenumbers > 0 Then
                     FilesConverted += 1
                     TotalPages += pagenumbers
+                    LastOutput = Output
                 End If
+                ' ConvertFromWord clears Output for every file, so the summary names the last file that converted.
+                Output = LastOutput
             Else
                 If My.Settings.UseSourceAsDefaultOutputFolder = True Then
                     TargetFolder = Path.GetDirectoryName(inputfiles(0))
