@@ -169,6 +169,8 @@ Partial Public Class FrmWordToEPUB
         ' XHTML files are formatted readably with one element per line.
         Dim di As New IO.DirectoryInfo(ExpandedPath & "\EPUB\text") ' current working directory
         textfiles = di.GetFiles("*.xhtml") ' get array with details of files in this directory
+        ' In name order, as Windows lists them (ch001, ch002, ...), so the page list follows the document
+        Array.Sort(textfiles, Function(a, b) String.CompareOrdinal(a.Name, b.Name))
 
         For Each XHTMLfile As FileInfo In textfiles ' cycle though XHTML files
 
@@ -549,9 +551,9 @@ Partial Public Class FrmWordToEPUB
                                     PageNumberReplacementString = "<span epub:type=""pagebreak"" role=""doc-pagebreak"" id=""page" & Rest & """ aria-label=""" _
                                                                & LocalDocumentText(EPUBmetadataLanguageCode, "page") & " " & Rest & ". """ & "></span>"
                                 End If
-                                ' The page list is collected across all text files in the
-                                ' order GetFiles returns them. Hrefs are relative to the EPUB
-                                ' folder, where the nav document lives.
+                                ' The page list is collected across all text files in name
+                                ' order. Hrefs are relative to the EPUB folder, where the nav
+                                ' document lives.
                                 nav = nav & "  <li><a href=""text/" & XHTMLfile.Name & "#page" _
                                 & Rest & """>" & Rest & "</a></li>" & vbCrLf
                             End If

@@ -72,14 +72,21 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
-    Public Sub PageNumberParagraphsBecomePageBreaks()
-        Prepare(MakeDocument("paged.docx", "First page." & vbLf & vbLf & "::: {custom-style=""PageNumberDAISY""}" & vbLf & "2" & vbLf & ":::" & vbLf & vbLf & "Second page." & vbLf))
+    Public Sub PageNumberParagraphsBecomePageBreaksListedInDocumentOrder()
+        Dim markdown = ""
+        For page = 1 To 4
+            markdown &= "# Chapter " & page & vbLf & vbLf & "::: {custom-style=""PageNumberDAISY""}" & vbLf & page & vbLf & ":::" & vbLf & vbLf & "Page text." & vbLf & vbLf
+        Next
+        Prepare(MakeDocument("paged.docx", markdown))
         Main.GeneratePageNumbersFrom = "PNDAISY"
         Assert.True(Main.ConvertFromWord(True) >= 1)
         Assert.True(Main.PagesMarked)
         Dim text = ReadEntries(Path.Combine(Folder, "paged.epub"), ".xhtml")
         Assert.Contains("epub:type=""pagebreak""", text)
         Assert.Contains("id=""page2""", text)
+        Dim pageList = ReadEntries(Path.Combine(Folder, "paged.epub"), "nav.xhtml")
+        pageList = pageList.Substring(pageList.IndexOf("id=""page-list"""))
+        Assert.Equal({1, 2, 3, 4}, {1, 2, 3, 4}.OrderBy(Function(page) pageList.IndexOf("#page" & page & """")))
     End Sub
 
     <Fact>
