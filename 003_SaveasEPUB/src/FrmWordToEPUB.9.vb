@@ -137,7 +137,15 @@ Partial Public Class FrmWordToEPUB
                 Else
                     VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Language_detection__disabled_)
                 End If
-                If EPUBmetadataLanguageCode = "" Then EPUBmetadataLanguageCode = "en"
+                If EPUBmetadataLanguageCode = "" Then
+                    ' No language of its own: the system's language, else English
+                    Try
+                        EPUBmetadataLanguageCode = GetLanguageCodeFromID(Globalization.CultureInfo.CurrentCulture.LCID)
+                        VerboseMessage(My.Resources.Resources.UsingWindowsLanguage & " " & EPUBmetadataLanguageCode)
+                    Catch ex As Exception
+                        EPUBmetadataLanguageCode = "en"
+                    End Try
+                End If
             End Using
         Catch ex As Exception
             logger.Debug("Exception thrown when opening the document: " & ex.Message)

@@ -104,6 +104,19 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub ADocumentWithoutALanguageTakesTheSystemsLanguage()
+        Prepare(MakeDocument("nolanguage.docx", "# Kapitel" & vbLf & vbLf & "Text." & vbLf))
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.True(Main.ConvertFromWord(True) >= 1)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Contains(">de-de</dc:language>", ReadEntries(Path.Combine(Folder, "nolanguage.epub"), ".opf"))
+    End Sub
+
+    <Fact>
     Public Sub CancellingTheDialogEndsWithoutOutput()
         Prepare(MakeDocument("cancelled.docx", "Nothing to see." & vbLf))
         Assert.Equal(-2, ConvertThroughDialog(Sub(dialog) dialog.btnCancel.PerformClick()))
