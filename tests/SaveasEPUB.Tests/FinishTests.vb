@@ -1,8 +1,8 @@
 Imports Microsoft.Win32
 
 ''' <summary>
-''' What follows a conversion: View, the offers and the quality-assurance wizard, the Help box and
-''' the update prompt, each starting the stand-ins of stubs/apps and noting what they got.
+''' What follows a conversion: View, the offers and the quality-assurance wizard and the Help box,
+''' each starting the stand-ins of stubs/apps and noting what they got.
 ''' </summary>
 Public Class FinishTests
     Implements IDisposable
@@ -72,7 +72,10 @@ Public Class FinishTests
             .PathToThorium = Path.Combine(Apps, "Thorium.exe")
         End With
         ' Where calibre's installer registers it; the program looks for ebook-convert beside it.
-        Registry.CurrentUser.CreateSubKey("Software\calibre\calibre\Capabilities\shell\open\command").SetValue("", """" & Apps & "/calibre.exe"" ""%1""")
+        Dim made = Registry.CurrentUser.OpenSubKey("Software\calibre") Is Nothing
+        Dim command = Registry.CurrentUser.CreateSubKey("Software\calibre\calibre\Capabilities\shell\open\command")
+        Dim registered = command.GetValue("")
+        command.SetValue("", """" & Apps & "/calibre.exe"" ""%1""")
         Try
             Main.wizardStep = -2
             ' Sigil, Next, MOBI, Next, start the wizard, EPUB-Checker, Next, Ace, Next, Thorium.
@@ -80,7 +83,14 @@ Public Class FinishTests
                 Click(button)
             Next
         Finally
-            Registry.CurrentUser.DeleteSubKeyTree("Software\calibre")
+            ' Only what the test made goes; a calibre registered before keeps its entry.
+            If made Then
+                Registry.CurrentUser.DeleteSubKeyTree("Software\calibre")
+            ElseIf registered Is Nothing Then
+                command.DeleteValue("")
+            Else
+                command.SetValue("", registered)
+            End If
         End Try
         Assert.Equal(3, Main.wizardStep)
         Assert.True(File.Exists(Path.ChangeExtension(epub, ".mobi")))
@@ -97,25 +107,5 @@ Public Class FinishTests
             Click(help.btnEmailFeedback)
         End Using
         AssertStandInsGot(Application.StartupPath & "/Release_notes.txt", Application.StartupPath & "/Licenses.txt", "opened mailto:")
-    End Sub
-
-    <Fact>
-    Public Sub TheUpdatePromptShowsTheFeedsNewVersionAndSkipRemembersIt()
-        Dim feed = Path.Combine(Stubs, "updatefeed")
-        Dim latest = File.ReadAllText(Path.Combine(feed, "version.txt")).Trim
-        Save_as_EPUB.Settings.Default.UpdateFeedURL = New Uri(feed).AbsoluteUri
-        Try
-            Using prompt As New FrmUpdateNow
-                prompt.Show()
-                Assert.Contains("Version " & latest & " is now available", prompt.txtUpdateMessage.Text)
-                Assert.Contains(File.ReadAllText(Path.Combine(feed, "blurb.txt")).Trim, prompt.txtUpdateMessage.Text)
-                Click(prompt.btnSkip)
-            End Using
-            Assert.Equal(latest, Save_as_EPUB.Settings.Default.CheckNewVersionLaterThan)
-        Finally
-            Save_as_EPUB.Settings.Default.UpdateFeedURL = ""
-            Save_as_EPUB.Settings.Default.CheckNewVersionLaterThan = ""
-            Save_as_EPUB.Settings.Default.Save()
-        End Try
     End Sub
 End Class

@@ -110,16 +110,19 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub CheckForUpdatesShowsTheVersionTheFeedHolds()
+    Public Sub CheckForUpdatesShowsTheVersionTheFeedHoldsAndSkipRemembersIt()
         Dim feed = Path.GetFullPath(Path.Combine(Application.StartupPath, "../../../../../stubs/updatefeed"))
+        Dim latest = File.ReadAllText(Path.Combine(feed, "version.txt")).Trim()
         Settings.Default.UpdateFeedURL = New Uri(feed).AbsoluteUri
         Dim message As String = Nothing
         Dim dialog = Open()
         dialog.tabSettings.SelectedTab = dialog.pgeUpdates
         ClickWithDialogs(dialog.btnCheckUpdatesNow, Sub(box)
                                                         message = CType(box, FrmUpdateNow).txtUpdateMessage.Text
-                                                        CType(box, FrmUpdateNow).btnLater.PerformClick()
+                                                        CType(box, FrmUpdateNow).btnSkip.PerformClick()
                                                     End Sub)
-        Assert.Contains("Version " & File.ReadAllText(Path.Combine(feed, "version.txt")).Trim() & " is now available", message)
+        Assert.Contains("Version " & latest & " is now available", message)
+        Assert.Contains(File.ReadAllText(Path.Combine(feed, "blurb.txt")).Trim(), message)
+        Assert.Equal(latest, Settings.Default.CheckNewVersionLaterThan)
     End Sub
 End Class
