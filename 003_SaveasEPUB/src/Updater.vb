@@ -26,6 +26,8 @@ Module Updater
     End Function
 
     Private Function ReadFeedText(fileName As String) As String
+        ' An empty UpdateFeedURL means no check
+        If My.Settings.UpdateFeedURL = "" Then Return ""
         Try
             Using client As New WebClient()
                 Return client.DownloadString(FeedAddress(fileName)).Trim()

@@ -125,4 +125,16 @@ Public Class SettingsTests
         Assert.Contains(File.ReadAllText(Path.Combine(feed, "blurb.txt")).Trim(), message)
         Assert.Equal(latest, Settings.Default.CheckNewVersionLaterThan)
     End Sub
+
+    <Fact>
+    Public Sub AnEmptyFeedAddressReadsNothing()
+        Dim memory As New log4net.Appender.MemoryAppender()
+        log4net.Config.BasicConfigurator.Configure(memory)
+        Try
+            Assert.Equal("", Updater.LatestVersion())
+            Assert.Empty(memory.GetEvents())
+        Finally
+            log4net.LogManager.GetRepository().ResetConfiguration()
+        End Try
+    End Sub
 End Class
