@@ -50,6 +50,8 @@ Partial Public Class FrmWordToEPUB
             ShowMessage("The document is locked by another program: " & SourceFile, True)
             logger.Debug("Source file is locked: " & ex.Message)
             Return -6
+        Catch ex As IOException
+            ' A missing document is reported by the copy below
         End Try
 
         VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Making_a_safe_copy_of_your_document)
@@ -141,7 +143,15 @@ Partial Public Class FrmWordToEPUB
                 Else
                     VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Language_detection__disabled_)
                 End If
-                If EPUBmetadataLanguageCode = "" Then EPUBmetadataLanguageCode = "en"
+                If EPUBmetadataLanguageCode = "" Then
+                    ' No language of its own: the system's language, else English
+                    Try
+                        EPUBmetadataLanguageCode = GetLanguageCodeFromID(Globalization.CultureInfo.CurrentCulture.LCID)
+                        VerboseMessage(My.Resources.Resources.UsingWindowsLanguage & " " & EPUBmetadataLanguageCode)
+                    Catch ex As Exception
+                        EPUBmetadataLanguageCode = "en"
+                    End Try
+                End If
             End Using
         Catch ex As Exception
             logger.Debug("Exception thrown when opening the document: " & ex.Message)

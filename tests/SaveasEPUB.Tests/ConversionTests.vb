@@ -1,6 +1,6 @@
 ''' <summary>
 ''' ConvertFromWord as the main form runs it: one document through the choices dialog, a batch,
-''' an .odt, the HTML buttons, page numbers, and the ways it fails.
+''' an .odt, the HTML buttons, page numbers, the language, the ways it fails, and a second start.
 ''' </summary>
 Public Class ConversionTests
 
@@ -156,14 +156,21 @@ Public Class ConversionTests
     End Function
 
     <Fact>
-    Public Sub PageNumberParagraphsBecomePageBreaks()
-        Prepare(MakeDocument("paged.docx", "First page." & vbLf & vbLf & "::: {custom-style=""PageNumberDAISY""}" & vbLf & "2" & vbLf & ":::" & vbLf & vbLf & "Second page." & vbLf))
+    Public Sub PageNumberParagraphsBecomePageBreaksListedInDocumentOrder()
+        Dim markdown = ""
+        For page = 1 To 4
+            markdown &= "# Chapter " & page & vbLf & vbLf & "::: {custom-style=""PageNumberDAISY""}" & vbLf & page & vbLf & ":::" & vbLf & vbLf & "Page text." & vbLf & vbLf
+        Next
+        Prepare(MakeDocument("paged.docx", markdown))
         Main.GeneratePageNumbersFrom = "PNDAISY"
         Assert.True(Main.ConvertFromWord(True) >= 1)
         Assert.True(Main.PagesMarked)
         Dim text = ReadEntries(Path.Combine(Folder, "paged.epub"), ".xhtml")
         Assert.Contains("epub:type=""pagebreak""", text)
         Assert.Contains("id=""page2""", text)
+        Dim pageList = ReadEntries(Path.Combine(Folder, "paged.epub"), "nav.xhtml")
+        pageList = pageList.Substring(pageList.IndexOf("id=""page-list"""))
+        Assert.Equal({1, 2, 3, 4}, {1, 2, 3, 4}.OrderBy(Function(page) pageList.IndexOf("#page" & page & """")))
     End Sub
 
     <Fact>
@@ -181,6 +188,19 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub ADocumentWithoutALanguageTakesTheSystemsLanguage()
+        Prepare(MakeDocument("nolanguage.docx", "# Kapitel" & vbLf & vbLf & "Text." & vbLf))
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.True(Main.ConvertFromWord(True) >= 1)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Contains(">de-de</dc:language>", ReadEntries(Path.Combine(Folder, "nolanguage.epub"), ".opf"))
+    End Sub
+
+    <Fact>
     Public Sub CancellingTheDialogEndsWithoutOutput()
         Prepare(MakeDocument("cancelled.docx", "Nothing to see." & vbLf))
         Assert.Equal(-2, ConvertThroughDialog(Sub(dialog) dialog.btnCancel.PerformClick()))
@@ -188,13 +208,53 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
-    Public Sub AnEmptyOrLockedDocumentFails()
+    Public Sub AnEmptyMissingOrLockedDocumentFails()
         Prepare(MakeDocument("empty.docx", ""))
         Assert.Equal(0, Main.ConvertFromWord(True))
+        Prepare(Path.Combine(Folder, "missing.docx"))
+        ' Without the main window shown, the messages go to the console.
+        Dim console = System.Console.Out, messages As New StringWriter
+        System.Console.SetOut(messages)
+        Try
+            Assert.Equal(0, Main.ConvertFromWord(True))
+        Finally
+            System.Console.SetOut(console)
+        End Try
+        Assert.Contains(Save_as_EPUB.My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Failed_to_copy_the_Word_document_to_the_temporary_folder, messages.ToString)
         Dim locked = MakeDocument("locked.docx", "Some text." & vbLf)
         Prepare(locked)
         Using New FileStream(locked, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
             Assert.Equal(-6, Main.ConvertFromWord(True))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASecondStartHandsItsDocumentToTheCopyAlreadyRunning()
+        ' The copies' own temp folder holds the single-instance pipe, their own home their settings.
+        Dim temp = Path.Combine(Folder, "start")
+        If Directory.Exists(temp) Then Directory.Delete(temp, True)
+        Directory.CreateDirectory(temp)
+        Dim start = Function(arguments As String)
+                        Dim info As New ProcessStartInfo("mono", "SaveasEPUB.exe " & arguments) With {.WorkingDirectory = Application.StartupPath, .UseShellExecute = False}
+                        info.EnvironmentVariables("TMPDIR") = temp
+                        info.EnvironmentVariables("HOME") = temp
+                        Return Process.Start(info)
+                    End Function
+        Dim document = MakeDocument("handed.docx", "Text." & vbLf)
+        Dim first = start(""), second As Process = Nothing
+        Try
+            For tries = 1 To 100
+                If Directory.GetFiles(temp, "CoreFxPipe_*").Any Then Exit For
+                Threading.Thread.Sleep(200)
+            Next
+            second = start("""" & document & """")
+            Assert.True(second.WaitForExit(30000))
+            Assert.Equal(0, second.ExitCode)
+            Assert.False(first.HasExited)
+        Finally
+            For Each copy In {first, second}
+                If copy IsNot Nothing AndAlso Not copy.HasExited Then copy.Kill()
+            Next
+        End Try
     End Sub
 End Class
