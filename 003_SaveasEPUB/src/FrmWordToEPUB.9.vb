@@ -254,8 +254,8 @@ Partial Public Class FrmWordToEPUB
                     ' pandoc takes authors from the document too (its Creator property, its Author paragraphs) beside those of
                     ' --epub-metadata: the copy keeps none, so the EPUB lists each chosen creator once
                     wordDoc.PackageProperties.Creator = Nothing
-                    Dim authorStyles = wordDoc.MainDocumentPart.StyleDefinitionsPart?.Styles.Elements(Of Style).Where(Function(st) st.StyleName?.Val?.Value.ToLower = "author").Select(Function(st) st.StyleId.Value).ToList
-                    For Each para As Paragraph In body.Descendants(Of Paragraph).Where(Function(pa) authorStyles IsNot Nothing AndAlso authorStyles.Contains(pa.ParagraphProperties?.ParagraphStyleId?.Val?.Value)).ToList
+                    Dim authorStyle As String = StyleIdOf(wordDoc.MainDocumentPart, "Author")
+                    For Each para As Paragraph In body.Descendants(Of Paragraph).Where(Function(pa) authorStyle <> "" AndAlso pa.ParagraphProperties?.ParagraphStyleId?.Val?.Value = authorStyle).ToList
                         para.Remove()
                     Next
                 End If
@@ -435,10 +435,7 @@ Partial Public Class FrmWordToEPUB
             For Each para As Paragraph In wordDoc.MainDocumentPart.Document.Body.Descendants(Of Paragraph)
                 If para.ParagraphProperties Is Nothing OrElse para.ParagraphProperties.ParagraphStyleId Is Nothing Then Continue For
                 Dim styleId As String = para.ParagraphProperties.ParagraphStyleId.Val.Value
-                Dim level As Integer = 0
-                For n As Integer = 1 To 9
-                    If ParaStyleID(n).Contains("|" & styleId & "|") Then level = n : Exit For
-                Next
+                Dim level As Integer = HeadingLevelOf(styleId)
                 If level = 0 Then Continue For
                 headingsPresent = True
                 Dim line As String = "<p style=""margin-left:" & (level - 1) * 2 & "em"">H" & level & " " & Security.SecurityElement.Escape(para.InnerText) & "</p>"
@@ -604,14 +601,21 @@ Partial Public Class FrmWordToEPUB
     End Function
 
     ''' <summary>
+    ''' The heading level (1 to 9, from ParaStyleID) of a paragraph style, 0 for any other style.
+    ''' </summary>
+    Private Function HeadingLevelOf(styleId As String) As Integer
+        For n As Integer = 1 To 9
+            If styleId <> "" AndAlso ParaStyleID(n).Contains("|" & styleId & "|") Then Return n
+        Next
+        Return 0
+    End Function
+
+    ''' <summary>
     ''' The level (from ParaStyleID) of a heading style that pandoc takes for a plain paragraph:
     ''' neither it nor a style it is based on is named "heading N". 0 for any other style.
     ''' </summary>
     Private Function HeadingLevelPandocMisses(main As MainDocumentPart, styleId As String) As Integer
-        Dim level As Integer = 0
-        For n As Integer = 1 To 9
-            If styleId <> "" AndAlso ParaStyleID(n).Contains("|" & styleId & "|") Then level = n : Exit For
-        Next
+        Dim level As Integer = HeadingLevelOf(styleId)
         If level = 0 Then Return 0
         Dim id As String = styleId
         For depth As Integer = 1 To 10
