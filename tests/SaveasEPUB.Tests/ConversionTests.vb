@@ -88,12 +88,6 @@ Public Class ConversionTests
         End Using
     End Sub
 
-    Private Sub MakeHTMLFromTheOtherFormatsTab(dialog As ConversionChoices, button As Button)
-        dialog.btnMore.PerformClick()
-        dialog.tabMoreOptions.SelectedTab = dialog.pageOtherOutputs
-        button.PerformClick()
-    End Sub
-
     <Fact>
     Public Sub WordsAsidesDetailsRubyCaptionsAlignmentHeadingsStylesAndColoursReachTheEPUBAndTheHTML()
         Dim docx = MakeMarkedDocument()

@@ -121,6 +121,13 @@ Friend Module Documents
         End Using
     End Function
 
+    ''' <summary>On the choices dialog: the other formats tab, then the button (HTML or HTML zip).</summary>
+    Friend Sub MakeHTMLFromTheOtherFormatsTab(dialog As ConversionChoices, button As Button)
+        dialog.btnMore.PerformClick()
+        dialog.tabMoreOptions.SelectedTab = dialog.pageOtherOutputs
+        button.PerformClick()
+    End Sub
+
     ''' <summary>The text of every entry of the zip whose name ends like this, joined.</summary>
     Friend Function ReadEntries(zipFile As String, nameEnd As String) As String
         Using zip = IO.Compression.ZipFile.OpenRead(zipFile)

@@ -32,11 +32,7 @@ Public Class PreparationTests
         For i = 1 To 2
             Prepare(docx)
             Save_as_EPUB.Settings.Default.OfferOtherFormats = True
-            Assert.True(ConvertThroughDialog(Sub(dialog)
-                                                 dialog.btnMore.PerformClick()
-                                                 dialog.tabMoreOptions.SelectedTab = dialog.pageOtherOutputs
-                                                 dialog.btnMakeHTML.PerformClick()
-                                             End Sub) >= 1)
+            Assert.True(ConvertThroughDialog(Sub(dialog) MakeHTMLFromTheOtherFormatsTab(dialog, dialog.btnMakeHTML)) >= 1)
         Next
         Dim html = System.Text.RegularExpressions.Regex.Replace(File.ReadAllText(Path.Combine(Folder, "media", "media.html")), "\s+", " ")
         Assert.Contains("<audio src=""./audio/bird_song.mp3"" controls=""controls"" aria-label=""Birdsong""", html)
