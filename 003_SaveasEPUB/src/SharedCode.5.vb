@@ -389,19 +389,20 @@ Partial Module SharedCode
 
     ''' <summary>
     ''' Merges adjacent runs of equal formatting in place. Every element child gets a group number.
-    ''' Two neighbouring w:r children that both hold w:t and have identical w:rPr share a group;
-    ''' anything else starts a new one. Children r(bold), r(bold), r(italic), w:bookmarkStart get
+    ''' Two neighbouring w:r children that each hold one w:t and nothing else but w:rPr, and have
+    ''' identical w:rPr, share a group; anything else starts a new one. Children r(bold), r(bold), r(italic), w:bookmarkStart get
     ''' groups 0, 0, 1, 2, so only the first two are merged.
     ''' </summary>
     Public Function CoalesceTextInParagraph(paragraph As XmlElement) As XmlElement
         'Mono-formatted paragraphs may be broken into multiple runs by MS Word
         'So collect text within paragraphs into groups of runs with same formatting
-        'NB This expects either that there is a single text container (w:t or w:delText) in a run or none.
+        'Only runs holding a single w:t beside their w:rPr are merged, so no break, tab or second text is lost.
         Dim doc As XmlDocument = paragraph.OwnerDocument
         Const wNamespace As String = "http://schemas.openxmlformats.org/wordprocessingml/2006/main"
         Dim nsManager As New XmlNamespaceManager(doc.NameTable)
         nsManager.AddNamespace("w", wNamespace)
         Dim child As XmlNodeList = paragraph.SelectNodes("child::*", nsManager)
+        Dim textOnly = Function(run As XmlNode) run.Name = "w:r" AndAlso run.SelectNodes("*[not(self::w:rPr)]", nsManager).Count = 1 AndAlso run.SelectSingleNode("w:t", nsManager) IsNot Nothing
         Dim coalesceGroup As New List(Of Integer)
         ' Group numbers only grow and each group is a contiguous stretch, so IndexOf and
         ' LastIndexOf give its first and last member.
@@ -415,7 +416,7 @@ Partial Module SharedCode
                     coalesceGroup.Add(groupNumber)
                 Else
                     'Not first run so check if text and whether formatting different from previous run 
-                    If child(z).Name = "w:r" AndAlso child(z - 1).Name = "w:r" AndAlso child(z).SelectSingleNode("w:t", nsManager) IsNot Nothing AndAlso child(z - 1).SelectSingleNode("w:t", nsManager) IsNot Nothing Then
+                    If textOnly(child(z)) AndAlso textOnly(child(z - 1)) Then
                         'Text in both this and previous run
                         Dim thisFormat As XmlElement = child(z).SelectSingleNode("w:rPr", nsManager)
                         Dim prevFormat As XmlElement = child(z - 1).SelectSingleNode("w:rPr", nsManager)
@@ -455,8 +456,7 @@ Partial Module SharedCode
 
                     'Construct the replacement run for the first of the group
                     Dim newRun As XmlElement = doc.CreateElement("w:r", wNamespace)
-                    ' The merged run keeps only the first run's w:rPr and the joined text. Other
-                    ' children of the merged runs, such as w:br or w:tab, are not carried over.
+                    ' The merged run keeps the first run's w:rPr and the joined text: the runs hold nothing else.
                     Dim oldFmt As XmlElement = child(groupStartIndex).SelectSingleNode("child::w:rPr", nsManager)
                     If Not oldFmt Is Nothing Then
                         Dim fmt As XmlElement = oldFmt.CloneNode(True)

@@ -51,21 +51,29 @@ Public Class PreparationTests
     End Sub
 
     <Fact>
-    Public Sub SimplifyWordMarkupMergesTheRunsOfTheCopy()
-        Dim docx = MakeDocument("runs.docx", "Placeholder." & vbLf)
+    Public Sub SimplifyWordMarkupMergesTheRunsOfTheCopyAndKeepsBreaksAndTabs()
+        Dim docx = MakeDocument("runs.docx", "One." & vbLf & vbLf & "Two." & vbLf & vbLf & "Three." & vbLf)
         Using doc = WordprocessingDocument.Open(docx, True)
-            Dim para = doc.MainDocumentPart.Document.Body.Descendants(Of Paragraph).First
-            para.RemoveAllChildren(Of Run)()
-            For Each word In {"Several ", "words ", "together."}
-                para.AppendChild(New Run(New Text(word) With {.Space = DocumentFormat.OpenXml.SpaceProcessingModeValues.Preserve}))
+            Dim paras = doc.MainDocumentPart.Document.Body.Descendants(Of Paragraph).ToList
+            Dim t = Function(text As String) New Text(text) With {.Space = DocumentFormat.OpenXml.SpaceProcessingModeValues.Preserve}
+            Dim runs = {({New Run(t("Several ")), New Run(t("words ")), New Run(t("together."))}),
+                        ({New Run(t("Line one"), New Break, t("Line two")), New Run(t(" and more"))}),
+                        ({New Run(t("Name:")), New Run(New TabChar, t("Value"))})}
+            For i = 0 To 2
+                paras(i).RemoveAllChildren(Of Run)()
+                paras(i).Append(runs(i))
             Next
         End Using
         Prepare(docx)
         Save_as_EPUB.Settings.Default.CleanWordXML = True
         Assert.True(Main.ConvertFromWord(True) >= 1)
         Using copy = WordprocessingDocument.Open(Main.Input, False)
-            Dim para = copy.MainDocumentPart.Document.Body.Descendants(Of Paragraph).First
-            Assert.Equal("Several words together.", para.Elements(Of Run).Single.InnerText)
+            Dim paras = copy.MainDocumentPart.Document.Body.Descendants(Of Paragraph).ToList
+            Assert.Equal("Several words together.", paras(0).Elements(Of Run).Single.InnerText)
+            Assert.Equal("Line oneLine two and more", paras(1).InnerText)
+            Assert.Single(paras(1).Descendants(Of Break))
+            Assert.Equal("Name:Value", paras(2).InnerText)
+            Assert.Single(paras(2).Descendants(Of TabChar))
         End Using
     End Sub
 
