@@ -920,7 +920,8 @@ Public Class ConversionChoices
         End If
 
         If Not filetoshow = "" And File.Exists(filetoshow) Then
-            picFontPreview.Load(filetoshow)
+            ' Read as bytes: Image.FromFile under Mono does not find a path written with backslashes.
+            picFontPreview.Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(filetoshow)))
             picFontPreview.Visible = True
         Else
             picFontPreview.Visible = False
