@@ -836,9 +836,10 @@ Partial Public Class FrmWordToEPUB
             HeadingID = rgx.Replace(HeadingID, "role=""doc-noteref""><sup>$2</sup></a>")
 
             ' if there is embedded media in the XHTML file then process these
-            Dim m1 As Match = Regex.Match(HeadingID, "@@@media@@@(.*)@@@")
+            Dim m1 As Match = Regex.Match(HeadingID, "@@@media@@@(.*?)@@@")
             While m1.Success
-                EmbeddedMediaFileName = m1.Groups(1).Value
+                ' pandoc escapes the marker's text: the file is read under its plain name.
+                EmbeddedMediaFileName = Net.WebUtility.HtmlDecode(m1.Groups(1).Value)
                 ' Spaces become underscores in the copy inside the book and in its links. The
                 ' source is still read under its original name.
                 EmbeddedMediaFileNameCleaned = Replace(EmbeddedMediaFileName, " ", "_")
@@ -851,7 +852,7 @@ Partial Public Class FrmWordToEPUB
                         ' prevent an info message by removing the embedded media string completerly
                         ' and add a warning message to the log
                         Logger.Debug("Post processing EPUB- unsupported embedded media file: " & EmbeddedMediaFileNameCleaned)
-                        rgx = New Regex("@@@media@@@(.*)@@@", RegexOptions.IgnoreCase)
+                        rgx = New Regex("@@@media@@@(.*?)@@@", RegexOptions.IgnoreCase)
                         ' Count 1 removes the first remaining placeholder. That is the one
                         ' this match came from, because earlier ones are already gone.
                         HeadingID = rgx.Replace(HeadingID, "", 1)
@@ -897,34 +898,37 @@ Partial Public Class FrmWordToEPUB
                             End If
 
                             ' strip off any trailing null to prevent any null exception when converting to XML.
-                            EmbeddedMediaTitle = Replace(EmbeddedMediaTitle, vbNullChar, "")
+                            EmbeddedMediaTitle = Security.SecurityElement.Escape(Replace(EmbeddedMediaTitle, vbNullChar, ""))
+                            Dim escapedName As String = Security.SecurityElement.Escape(EmbeddedMediaFileNameCleaned)
 
-                            ' copy the embedded media file to the appropriate directory to get ready to re-zip the EPUB
-                            File.Copy(TempSpace & "\" & EmbeddedMediaFileName, ExpandedPath & MediaDestinationPath & EmbeddedMediaFileNameCleaned)
+                            ' copy the embedded media file to the appropriate directory to get ready to re-zip the EPUB;
+                            ' a file embedded again is copied and listed in the manifest once, and plays in both places
+                            Dim firstUse As Boolean = Not File.Exists(ExpandedPath & MediaDestinationPath & EmbeddedMediaFileNameCleaned)
+                            If firstUse Then File.Copy(TempSpace & "\" & EmbeddedMediaFileName, ExpandedPath & MediaDestinationPath & EmbeddedMediaFileNameCleaned)
                             Logger.Debug("File " & EmbeddedMediaFileName & " copied as " & EmbeddedMediaFileNameCleaned & " successful? " & File.Exists(ExpandedPath & MediaDestinationPath & EmbeddedMediaFileNameCleaned).ToString)
 
                             ' replace the media placeholder in the XHTML with HTML5 audio or video
-                            rgx = New Regex("@@@media@@@(.*)@@@", RegexOptions.IgnoreCase)
+                            rgx = New Regex("@@@media@@@(.*?)@@@", RegexOptions.IgnoreCase)
 
                             If MediaExtension = ".mp4" Then
-                                HeadingID = rgx.Replace(HeadingID, "<video src=""../video/" & EmbeddedMediaFileNameCleaned & """ controls=""controls"" aria-label=""" & EmbeddedMediaTitle & """/>", 1)
+                                HeadingID = rgx.Replace(HeadingID, "<video src=""../video/" & escapedName & """ controls=""controls"" aria-label=""" & EmbeddedMediaTitle & """/>", 1)
                                 ' The id uses the count before it is raised below, so the
                                 ' first item gets the starting count.
-                                EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "<item id =""video" & embeddedVideoCount & """ href=""video/" & EmbeddedMediaFileNameCleaned & """ "
+                                If firstUse Then EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "<item id =""video" & embeddedVideoCount & """ href=""video/" & escapedName & """ "
                             Else
-                                HeadingID = rgx.Replace(HeadingID, "<audio src=""../audio/" & EmbeddedMediaFileNameCleaned & """ controls=""controls"" aria-label=""" & EmbeddedMediaTitle & """/>", 1)
-                                EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "<item id =""audio" & embeddedAudioCount & """ href=""audio/" & EmbeddedMediaFileNameCleaned & """ "
+                                HeadingID = rgx.Replace(HeadingID, "<audio src=""../audio/" & escapedName & """ controls=""controls"" aria-label=""" & EmbeddedMediaTitle & """/>", 1)
+                                If firstUse Then EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "<item id =""audio" & embeddedAudioCount & """ href=""audio/" & escapedName & """ "
                             End If
 
                             'add the required manifest data
                             If MediaExtension = ".mp3" Then
-                                EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "media-type=""audio/mpeg""/>" & vbLf
+                                If firstUse Then EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "media-type=""audio/mpeg""/>" & vbLf
                                 embeddedAudioCount += 1
                             ElseIf MediaExtension = ".m4a" Then
-                                EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "media-type=""audio/mp4""/>" & vbLf
+                                If firstUse Then EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "media-type=""audio/mp4""/>" & vbLf
                                 embeddedAudioCount += 1
                             ElseIf MediaExtension = ".mp4" Then
-                                EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "media-type=""video/mp4""/>" & vbLf
+                                If firstUse Then EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "media-type=""video/mp4""/>" & vbLf
                                 embeddedVideoCount += 1
                             End If
 
@@ -943,7 +947,7 @@ Partial Public Class FrmWordToEPUB
                             Logger.Debug("Post processing EPUB- expected media file is missing from temp space: " & EmbeddedMediaFileNameCleaned)
 
                             ' if the expected media file was not extracted from the Word DOCX then just get rid of the string for the media
-                            rgx = New Regex("@@@media@@@(.*)@@@", RegexOptions.IgnoreCase)
+                            rgx = New Regex("@@@media@@@(.*?)@@@", RegexOptions.IgnoreCase)
                             HeadingID = rgx.Replace(HeadingID, "", 1)
                         End If
 
@@ -953,7 +957,7 @@ Partial Public Class FrmWordToEPUB
                     Logger.Debug("Post processing EPUB- cannot find extract media file: " & EmbeddedMediaFileNameCleaned)
 
                     ' if the expected media file was not extracted from the Word DOCX then just get rid of the string for the media
-                    rgx = New Regex("@@@media@@@(.*)@@@", RegexOptions.IgnoreCase)
+                    rgx = New Regex("@@@media@@@(.*?)@@@", RegexOptions.IgnoreCase)
                     HeadingID = rgx.Replace(HeadingID, "", 1)
 
                 End If

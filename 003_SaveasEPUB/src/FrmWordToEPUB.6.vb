@@ -603,13 +603,14 @@ Partial Public Class FrmWordToEPUB
         whtml = objRegExtxt.Replace(whtml, "<ruby>$2<rp>(</rp><rt>$1</rt><rp>)</rp></ruby>")
 
         'Replace embedded media markers with audio and video tags
-        Dim m2 As Match = Regex.Match(whtml, "@@@media@@@(.*)@@@")
+        Dim m2 As Match = Regex.Match(whtml, "@@@media@@@(.*?)@@@")
         ' m2 walks the markers of the string as it was before the loop. Every branch below removes
         ' or replaces the first remaining marker (count 1). Each branch must therefore consume
         ' exactly one marker, or the nth match would stop lining up with the marker being
         ' rewritten.
         While m2.Success
-            Dim ctr As String = m2.Groups(1).Value
+            ' pandoc escapes the marker's text: the file is read under its plain name.
+            Dim ctr As String = Net.WebUtility.HtmlDecode(m2.Groups(1).Value)
             ' need to replace any spaces with _
             Dim dataFile As String = Replace(ctr, " ", "_")
             Dim dataExt As String = Path.GetExtension(dataFile).ToLower
@@ -647,18 +648,18 @@ Partial Public Class FrmWordToEPUB
                         If id3tag = "" Then id3tag = Path.GetFileNameWithoutExtension(ctr)
                         ' NUL characters cannot appear in XML, and the string is parsed as XML
                         ' further down.
-                        id3tag = Replace(id3tag, vbNullChar, "")
+                        id3tag = Security.SecurityElement.Escape(Replace(id3tag, vbNullChar, ""))
                         'write parsed media files to media sub directory - unprocessed in the temp directory
                         File.Copy(TempSpace & "\" & ctr, mediaFolder & dataFile, True)
                         logger.Debug("File " & ctr & " copied as " & dataFile & " successful? " & File.Exists(mediaFolder & dataFile))
 
                         'Add the HTML into the string to replace @@@MEDIA@@@media
-                        Dim objDtaExp As System.Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex("@@@media@@@(.*)@@@", RegexOptions.IgnoreCase)
+                        Dim objDtaExp As System.Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex("@@@media@@@(.*?)@@@", RegexOptions.IgnoreCase)
                         If dataExt = ".mp4" Then
-                            whtml = objDtaExp.Replace(whtml, "<video src=" & Chr(34) & "./video/" & dataFile & Chr(34) & " controls=" & Chr(34) & "controls" & Chr(34) & " aria-label=" & Chr(34) & id3tag & Chr(34) & "/>", 1)
+                            whtml = objDtaExp.Replace(whtml, "<video src=" & Chr(34) & "./video/" & Security.SecurityElement.Escape(dataFile) & Chr(34) & " controls=" & Chr(34) & "controls" & Chr(34) & " aria-label=" & Chr(34) & id3tag & Chr(34) & "/>", 1)
                         Else
                             'Add to HTML <audio src='./audio/$audioFile' controls="controls" aria-label="$id3"/>
-                            whtml = objDtaExp.Replace(whtml, "<audio src=" & Chr(34) & "./audio/" & dataFile & Chr(34) & " controls=" & Chr(34) & "controls" & Chr(34) & " aria-label=" & Chr(34) & id3tag & Chr(34) & "/>", 1)
+                            whtml = objDtaExp.Replace(whtml, "<audio src=" & Chr(34) & "./audio/" & Security.SecurityElement.Escape(dataFile) & Chr(34) & " controls=" & Chr(34) & "controls" & Chr(34) & " aria-label=" & Chr(34) & id3tag & Chr(34) & "/>", 1)
                         End If
 
                         'keep a record for both kindle and epub3 of how many embedded audio or video files have been added to the document
@@ -678,19 +679,19 @@ Partial Public Class FrmWordToEPUB
                     Else
                         'remove the marker tag and bad set-up embedded file
                         logger.Debug("Post processing HTML- expected media file is missing from temp space: " & dataFile)
-                        Dim objDtaExp As System.Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex("@@@media@@@(.*)@@@", RegexOptions.IgnoreCase)
+                        Dim objDtaExp As System.Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex("@@@media@@@(.*?)@@@", RegexOptions.IgnoreCase)
                         whtml = objDtaExp.Replace(whtml, "", 1)
                     End If
                 Else
                     'remove the marker tag and bad unsupported media file embedded file
                     logger.Debug("Post processing HTML- unsupported embedded media file: " & dataFile)
-                    Dim objDtaExp As System.Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex("@@@media@@@(.*)@@@", RegexOptions.IgnoreCase)
+                    Dim objDtaExp As System.Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex("@@@media@@@(.*?)@@@", RegexOptions.IgnoreCase)
                     whtml = objDtaExp.Replace(whtml, "", 1)
                 End If
             Else
                 'remove the marker tag and bad unsupported media file embedded file
                 logger.Debug("Post processing HTML- cannot find extract media file: " & dataFile)
-                Dim objDtaExp As System.Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex("@@@media@@@(.*)@@@", RegexOptions.IgnoreCase)
+                Dim objDtaExp As System.Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex("@@@media@@@(.*?)@@@", RegexOptions.IgnoreCase)
                 whtml = objDtaExp.Replace(whtml, "", 1)
             End If
             m2 = m2.NextMatch()

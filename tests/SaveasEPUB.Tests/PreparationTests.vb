@@ -43,6 +43,52 @@ Public Class PreparationTests
     End Sub
 
     <Fact>
+    Public Sub MediaSideBySideTwiceAndWithAmpersandsAllPlayInAWellFormedEPUBAndHTML()
+        Dim docx = MakeDocument("media2.docx", "# Sounds" & vbLf)
+        Dim mp3(255) As Byte
+        System.Text.Encoding.ASCII.GetBytes("TAGBirds & Bees").CopyTo(mp3, 128)
+        For Each name In {"birdsong.mp3", "clip.mp4", "birdsong.mp3", "Q&A.mp4"}
+            EmbedObject(docx, "Package", Ole10Native(name, If(name.EndsWith("mp3"), mp3, New Byte(99) {})))
+        Next
+        ' The first two side by side: "Both here: [mp3] and [mp4] together."
+        Using doc = WordprocessingDocument.Open(docx, True)
+            Dim runs = doc.MainDocumentPart.Document.Body.Descendants(Of EmbeddedObject).Select(Function(o) o.Parent).ToList
+            Dim words = Function(s As String) New Run(New Text(s) With {.Space = DocumentFormat.OpenXml.SpaceProcessingModeValues.Preserve})
+            runs(1).Parent.Remove() : runs(1).Remove()
+            runs(0).InsertBeforeSelf(words("Both here: "))
+            runs(0).InsertAfterSelf(words(" together."))
+            runs(0).InsertAfterSelf(runs(1))
+            runs(0).InsertAfterSelf(words(" and "))
+        End Using
+        Prepare(docx)
+        Assert.True(Main.ConvertFromWord(True) >= 1)
+        Using zip = IO.Compression.ZipFile.OpenRead(Main.Output)
+            For Each chapter In zip.Entries.Where(Function(e) e.FullName.EndsWith(".xhtml"))
+                Xml.Linq.XDocument.Load(chapter.Open())
+            Next
+            Assert.NotNull(zip.GetEntry("EPUB/video/Q&A.mp4"))
+        End Using
+        Dim opf = ReadEntries(Main.Output, ".opf")
+        Assert.Single(System.Text.RegularExpressions.Regex.Matches(opf, "href=""audio/birdsong.mp3"""))
+        Assert.Contains("href=""video/Q&amp;A.mp4""", opf)
+        Dim epub = ReadEntries(Main.Output, ".xhtml")
+
+        Prepare(docx)
+        Save_as_EPUB.Settings.Default.OfferOtherFormats = True
+        Assert.True(ConvertThroughDialog(Sub(dialog) MakeHTMLFromTheOtherFormatsTab(dialog, dialog.btnMakeHTML)) >= 1)
+        Dim html = File.ReadAllText(Path.Combine(Folder, "media2", "media2.html"))
+        Xml.Linq.XDocument.Parse(html)
+        Assert.True(File.Exists(Path.Combine(Folder, "media2", "video", "Q&A.mp4")))
+        For Each text In {epub, html.Replace("""./", """../")}
+            text = System.Text.RegularExpressions.Regex.Replace(text, "\s+", " ")
+            Assert.Matches("Both here: <audio src=""../audio/birdsong.mp3"" controls=""controls"" aria-label=""Birds &amp; Bees"" ?/> and <video src=""../video/clip.mp4""[^>]*/> together.", text)
+            Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(text, "<audio src=""../audio/birdsong.mp3""").Count)
+            Assert.Contains("<video src=""../video/Q&amp;A.mp4""", text)
+            Assert.DoesNotContain("@@@", text)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ADocumentWithAMalformedHyperlinkConverts()
         Prepare(MakeDocument("badlink.docx", "# Contact" & vbLf & vbLf & "Write [to us](mailto:me@x.com;you@y.com) today." & vbLf))
         Assert.True(Main.ConvertFromWord(True) >= 1)
