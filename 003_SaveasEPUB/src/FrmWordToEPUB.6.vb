@@ -656,10 +656,10 @@ Partial Public Class FrmWordToEPUB
                         'Add the HTML into the string to replace @@@MEDIA@@@media
                         Dim objDtaExp As System.Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex("@@@media@@@(.*?)@@@", RegexOptions.IgnoreCase)
                         If dataExt = ".mp4" Then
-                            whtml = objDtaExp.Replace(whtml, "<video src=" & Chr(34) & "./video/" & Security.SecurityElement.Escape(dataFile) & Chr(34) & " controls=" & Chr(34) & "controls" & Chr(34) & " aria-label=" & Chr(34) & id3tag & Chr(34) & "/>", 1)
+                            whtml = objDtaExp.Replace(whtml, "<video src=" & Chr(34) & "./video/" & Security.SecurityElement.Escape(dataFile) & Chr(34) & " controls=" & Chr(34) & "controls" & Chr(34) & " aria-label=" & Chr(34) & id3tag & Chr(34) & "></video>", 1)
                         Else
-                            'Add to HTML <audio src='./audio/$audioFile' controls="controls" aria-label="$id3"/>
-                            whtml = objDtaExp.Replace(whtml, "<audio src=" & Chr(34) & "./audio/" & Security.SecurityElement.Escape(dataFile) & Chr(34) & " controls=" & Chr(34) & "controls" & Chr(34) & " aria-label=" & Chr(34) & id3tag & Chr(34) & "/>", 1)
+                            'Add to HTML <audio src='./audio/$audioFile' controls="controls" aria-label="$id3"></audio>: HTML does not close it with "/>"
+                            whtml = objDtaExp.Replace(whtml, "<audio src=" & Chr(34) & "./audio/" & Security.SecurityElement.Escape(dataFile) & Chr(34) & " controls=" & Chr(34) & "controls" & Chr(34) & " aria-label=" & Chr(34) & id3tag & Chr(34) & "></audio>", 1)
                         End If
 
                         'keep a record for both kindle and epub3 of how many embedded audio or video files have been added to the document

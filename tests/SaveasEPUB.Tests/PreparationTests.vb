@@ -81,11 +81,13 @@ Public Class PreparationTests
         Assert.True(File.Exists(Path.Combine(Folder, "media2", "video", "Q&A.mp4")))
         For Each text In {epub, html.Replace("""./", """../")}
             text = System.Text.RegularExpressions.Regex.Replace(text, "\s+", " ")
-            Assert.Matches("Both here: <audio src=""../audio/birdsong.mp3"" controls=""controls"" aria-label=""Birds &amp; Bees"" ?/> and <video src=""../video/clip.mp4""[^>]*/> together.", text)
+            Assert.Matches("Both here: <audio src=""../audio/birdsong.mp3"" controls=""controls"" aria-label=""Birds &amp; Bees"" ?(/|></audio)> and <video src=""../video/clip.mp4""[^>]*(/|></video)> together.", text)
             Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(text, "<audio src=""../audio/birdsong.mp3""").Count)
             Assert.Contains("<video src=""../video/Q&amp;A.mp4""", text)
             Assert.DoesNotContain("@@@", text)
         Next
+        ' An HTML reader does not take "/>" as the end of an audio element
+        Assert.Contains("""Birds &amp; Bees""></audio> and <video", System.Text.RegularExpressions.Regex.Replace(html, "\s+", " "))
     End Sub
 
     <Fact>
