@@ -622,8 +622,8 @@ Partial Public Class FrmWordToEPUB
             logger.Debug("When creating folder for HTML : " & ex.Message)
         End Try
 
-        ' Create HTML
-        Dim args As String = "-f docx -t html "
+        ' Create HTML, unwrapped like the EPUB: PostProcessHTML reads the markers line by line
+        Dim args As String = "-f docx -t html --wrap=none "
 
         ' Insert a table of contents
         If My.Settings.HTMLTOC = True Then

@@ -244,6 +244,8 @@ Partial Public Class FrmWordToEPUB
 
             ' From here on the file is handled as a plain string for regex work.
             HeadingID = epubworkingtext.ToString
+            ' A heading whose style is mapped to a class keeps the class: '<p class="x">@@[Heading2]@@' becomes '<h2 class="x">'.
+            HeadingID = Regex.Replace(HeadingID, "<p( [^>]*)>@@\[Heading([1-9])\]@@", "<h$2$1>")
 
             ' put the language code into the XHTML
             Dim removeheader2 As New Regex("<html .*>", RegexOptions.Multiline)

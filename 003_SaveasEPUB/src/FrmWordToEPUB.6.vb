@@ -123,6 +123,8 @@ Partial Public Class FrmWordToEPUB
         'replace alt tag word marker of alt="@@@DECORATIVE@@@" with empty alt tag and role=presentation
         fileContents.Replace("alt=" & Chr(34) & "@@@DECORATIVE@@@" & Chr(34), "alt=" & Chr(34) & Chr(34) & " role=" & Chr(34) & "presentation" & Chr(34))
 
+        ' Self-contained HTML has the quotes inside the markers as &quot;
+        fileContents = New StringBuilder(Regex.Replace(fileContents.ToString, "\{!.[^}]*\}!\}", Function(m) m.Value.Replace("&quot;", Chr(34))))
         'Ensure fix for <p> before block formatting codes e.g. if we wrap a list item in dd and dt then pandoc inserts a <p> before the dd
         fileContents.Replace("<p>{![", "<p ") 'will convert the <p><!p> to a simple <p> so all cases can be oprocessed together below
         ' This runs after the "<p>{![" rule and before the bracket conversions. A subtitle class
@@ -164,6 +166,8 @@ Partial Public Class FrmWordToEPUB
         ' Drops an empty paragraph left after a closing aside.
         fileContents.Replace("</aside><p></p>", "</aside>")
         Dim whtml As String = fileContents.ToString
+        ' A heading whose style is mapped to a class keeps the class: '<p class="x">@@[Heading2]@@' becomes '<h2 class="x">'.
+        whtml = Regex.Replace(whtml, "<p( [^>]*)>@@\[Heading([1-9])\]@@", "<h$2$1>")
         Dim asideCount As Integer = 1
         ' Replace with count 1 labels only the first bare "<aside>", and the labelled tag no
         ' longer matches. The loop therefore ends once every aside is numbered 1, 2, 3 in document

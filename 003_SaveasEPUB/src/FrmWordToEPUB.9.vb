@@ -502,6 +502,8 @@ Partial Public Class FrmWordToEPUB
             For Each marker As String() In markers
                 If marker(0) <> "" AndAlso text.StartsWith(marker(0)) Then
                     ReplaceTextInPara(para, marker(1) & text.Substring(marker(0).Length).Trim)
+                    ' An alignment marker before it would keep the readers from finding it
+                    If para.ParagraphProperties IsNot Nothing Then para.ParagraphProperties.Justification = Nothing
                     Exit For
                 End If
             Next

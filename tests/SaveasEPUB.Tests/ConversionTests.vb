@@ -91,51 +91,55 @@ Public Class ConversionTests
     <Fact>
     Public Sub WordsAsidesDetailsRubyCaptionsAlignmentHeadingsStylesAndColoursReachTheEPUBAndTheHTML()
         Dim docx = MakeMarkedDocument()
-        For Each button In {"OK", "HTML"}
+        For Each button In {"OK", "Self-contained HTML", "HTML"}
             Prepare(docx)
-            Main.MapParaStyleToParaClass = "Note=note"
+            Main.MapParaStyleToParaClass = "Note=note;Part Title=part"
             Main.MapCharStyleToSpanClass = "Key Word=key"
             Save_as_EPUB.Settings.Default.IncludeTextColors = True
             Save_as_EPUB.Settings.Default.OfferOtherFormats = True
+            Save_as_EPUB.Settings.Default.HTMLSelfContained = button = "Self-contained HTML"
             Assert.True(ConvertThroughDialog(Sub(dialog) If button = "OK" Then dialog.btnOK.PerformClick() Else MakeHTMLFromTheOtherFormatsTab(dialog, dialog.btnMakeHTML)) >= 1)
             Dim epub As Boolean = button = "OK"
             Dim text As String = If(epub, ReadEntries(Main.Output, ".xhtml") & ReadEntries(Main.Output, ".ncx") & ReadEntries(Main.Output, ".opf"), File.ReadAllText(Main.Output))
-            Dim css As String = If(epub, ReadEntries(Main.Output, ".css"), File.ReadAllText(Path.Combine(Folder, "marked", "CSS", "wordtoepub.css")))
+            Dim css As String = If(epub, ReadEntries(Main.Output, ".css"), If(button = "HTML", File.ReadAllText(Path.Combine(Folder, "marked", "CSS", "wordtoepub.css")), ""))
             ' Formatted XHTML puts elements and attributes on lines of their own
             text = System.Text.RegularExpressions.Regex.Replace(System.Text.RegularExpressions.Regex.Replace(text, ">\s+<", "><"), "\s+", " ")
             Assert.Contains(If(epub, "<aside aria-label=""Tip"">", "<aside aria-label=""Aside 1"">"), text)
             Assert.Contains(If(epub, "<caption>Numbers</caption>", "<figcaption>Numbers</figcaption>"), text)
-            Assert.Contains("<details><summary>More</summary>", text)
+            Assert.Contains("<details><summary>" & LongText & "</summary><p>Hidden text.</p></details>", text)
             Assert.Contains("<ruby>KAN<rp>(</rp><rt>kan</rt><rp>)</rp></ruby>", text)
             Assert.Contains("<figcaption>A blue sky</figcaption>", text)
             Assert.Contains("style=""text-align:center;"">Chapter One</h1>", text)
             Assert.Contains("<p style=""text-align:center;"">Centred text.</p>", text)
             Assert.Contains("<p style=""text-align:right;"">Right text.</p>", text)
-            Assert.Contains("<h2>Part heading</h2>", text)
-            Assert.Contains("<strong>strong</strong> and <em>stressed</em>", text)
+            Assert.Contains("<h2 class=""part"">Part heading</h2>", text)
+            Assert.Contains("<strong>" & LongText & "</strong> and <em>" & LongText & "</em>", text)
             Assert.Contains("<span class=""key"">mapped</span>", text)
             Assert.Contains("<span class=""color-ff0000"">red</span>", text)
-            Assert.Contains(".color-ff0000 { color: #FF0000; }", css)
+            If css <> "" Then Assert.Contains(".color-ff0000 { color: #FF0000; }", css)
             Assert.Contains("<p class=""note"">Mapped paragraph.</p>", text)
-            Assert.DoesNotMatch("@@|@begin|@end|{!|!}", text)
+            Assert.DoesNotMatch("@@|@begin|@end|{!|!}|<b>|<i>", text)
         Next
     End Sub
 
+    ''' <summary>Longer than a line of HTML as pandoc wraps it</summary>
+    Private Const LongText As String = "More, in words that run on for longer than one line of the HTML that pandoc writes"
+
     ''' <summary>
     ''' Pandoc writes the markers, the styles and the captions (restyled to Word's caption style);
-    ''' Open XML adds the ruby, the alignment, the colour and the heading level of Part Title.
+    ''' Open XML adds the ruby, the alignment, the colour, the heading level of Part Title and the bold and italic of Strong and Emphasis.
     ''' </summary>
     Private Function MakeMarkedDocument() As String
         Dim docx = MakeDocument("marked.docx", "# Chapter One" & vbLf & vbLf & "@begin aside@ Tip" & vbLf & vbLf & "Aside text." & vbLf & vbLf & "@end aside@" & vbLf & vbLf &
-            "@begin details@ More" & vbLf & vbLf & "Hidden text." & vbLf & vbLf & "@end details@" & vbLf & vbLf & "Ruby" & vbLf & vbLf & "Centred text." & vbLf & vbLf & "Right text." & vbLf & vbLf &
+            "@begin details@ " & LongText & vbLf & vbLf & "Hidden text." & vbLf & vbLf & "@end details@" & vbLf & vbLf & "Ruby" & vbLf & vbLf & "Centred text." & vbLf & vbLf & "Right text." & vbLf & vbLf &
             "::: {custom-style=""Part Title""}" & vbLf & "Part heading" & vbLf & ":::" & vbLf & vbLf & "![A blue sky](sky.png)" & vbLf & vbLf &
             "| Name | Value |" & vbLf & "|------|-------|" & vbLf & "| a    | 1     |" & vbLf & vbLf & ": Numbers" & vbLf & vbLf &
-            "A [strong]{custom-style=""Strong""} and [stressed]{custom-style=""Emphasis""} word, [mapped]{custom-style=""Key Word""} and [red]{custom-style=""Red""}." & vbLf & vbLf &
+            "A [" & LongText & "]{custom-style=""Strong""} and [" & LongText & "]{custom-style=""Emphasis""} word, [mapped]{custom-style=""Key Word""} and [red]{custom-style=""Red""}." & vbLf & vbLf &
             "::: {custom-style=""Note""}" & vbLf & "Mapped paragraph." & vbLf & ":::" & vbLf)
         Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(docx, True)
             Dim paras = doc.MainDocumentPart.Document.Body.Descendants(Of W.Paragraph).ToList
             paras.First(Function(p) p.InnerText = "Ruby").AppendChild(New W.Run(New W.Ruby(New W.RubyContent(New W.Run(New W.Text("kan"))), New W.RubyBase(New W.Run(New W.Text("KAN"))))))
-            For Each centred In paras.Where(Function(p) p.InnerText = "Centred text." Or p.InnerText = "Chapter One")
+            For Each centred In paras.Where(Function(p) p.InnerText = "Centred text." Or p.InnerText = "Chapter One" Or p.InnerText.EndsWith(LongText))
                 centred.ParagraphProperties.Justification = New W.Justification With {.Val = W.JustificationValues.Center}
             Next
             paras.First(Function(p) p.InnerText = "Right text.").ParagraphProperties.Justification = New W.Justification With {.Val = W.JustificationValues.Right}
@@ -144,7 +148,10 @@ Public Class ConversionTests
             Next
             doc.MainDocumentPart.Document.Body.Descendants(Of W.TableCaption).First.Remove()
             paras.SelectMany(Function(p) p.Descendants(Of W.Run)).First(Function(r) r.InnerText = "red").RunProperties.Color = New W.Color With {.Val = "FF0000"}
-            doc.MainDocumentPart.StyleDefinitionsPart.Styles.Elements(Of W.Style).First(Function(s) s.StyleId = "PartTitle").StyleParagraphProperties = New W.StyleParagraphProperties(New W.OutlineLevel With {.Val = 1})
+            Dim styles = doc.MainDocumentPart.StyleDefinitionsPart.Styles.Elements(Of W.Style).ToList
+            styles.First(Function(s) s.StyleId = "PartTitle").StyleParagraphProperties = New W.StyleParagraphProperties(New W.OutlineLevel With {.Val = 1})
+            styles.First(Function(s) s.StyleId = "Strong").StyleRunProperties = New W.StyleRunProperties(New W.Bold)
+            styles.First(Function(s) s.StyleId = "Emphasis").StyleRunProperties = New W.StyleRunProperties(New W.Italic)
         End Using
         Return docx
     End Function
