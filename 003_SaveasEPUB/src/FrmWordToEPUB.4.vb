@@ -443,8 +443,12 @@ Partial Public Class FrmWordToEPUB
 
         If File.Exists(MetaFilename) = True Then
             args = args & "--epub-metadata=" & """" & MetaFilename & """" & " "
-            ' The chosen title also takes the place of the document's own, so the title page and toc.ncx carry it
-            args = args & "--metadata title=" & """" & ReplaceAmpersandWithPlus(EPUBmetadataTitle).Replace("""", "\""") & """" & " "
+            ' A chosen title takes the place of the document's own, so the title page and toc.ncx carry it; an empty one leaves the document's own
+            If EPUBmetadataTitle <> "" Then args = args & "--metadata title=" & """" & ReplaceAmpersandWithPlus(EPUBmetadataTitle).Replace("""", "\""") & """" & " "
+            ' The chosen authors go to the title page as template variables: the metadata file alone gives their dc:creator
+            For Each author As String In EPUBmetadataCreator.Split(";"c).Where(Function(a) a.Trim <> "")
+                args = args & "-V author=" & """" & author.Trim.Replace("""", "\""") & """" & " "
+            Next
         Else
             logger.Debug("Metadata file is missing: " & MetaFilename)
         End If

@@ -75,9 +75,9 @@ Partial Public Class FrmWordToEPUB
 
         ' Read the metadata, the counts and the languages from the copy
         VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Opening_a_copy_of_the_document)
-        FixMalformedHyperlinks()
         Dim bodyText As String
         Try
+            FixMalformedHyperlinks()
             Using wordDoc As WordprocessingDocument = WordprocessingDocument.Open(Input, False)
                 VerboseMessage(My.Resources.Resources.ReadingMetadata)
                 With wordDoc.PackageProperties

@@ -38,6 +38,23 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptyTitleLeavesTheDocumentsOwnAndTheTitlePageNamesTheTypedAuthors()
+        Prepare(MakeDocument("authors.docx", Book))
+        Assert.True(ConvertThroughDialog(Sub(dialog)
+                                             dialog.txtTitle.Text = ""
+                                             dialog.txtCreator.Text = "A One; B Two"
+                                             dialog.btnOK.PerformClick()
+                                         End Sub) >= 1)
+        Dim opf = ReadEntries(Main.Output, ".opf"), titlePage = ReadEntries(Main.Output, "title_page.xhtml")
+        Assert.Contains(">Test Book</dc:title>", opf)
+        Assert.DoesNotMatch("<dc:title[^>]*></dc:title>", opf)
+        For Each author In {"A One", "B Two"}
+            Assert.Contains(">" & author & "</p>", titlePage)
+            Assert.Equal(1, System.Text.RegularExpressions.Regex.Matches(opf, author).Count)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ABatchLandsInTheChosenFolderWithoutTheDialog()
         Dim target = Path.Combine(Folder, "batch")
         Directory.CreateDirectory(target)
@@ -48,6 +65,28 @@ Public Class ConversionTests
         Next
         Assert.True(File.Exists(Path.Combine(target, "one.epub")))
         Assert.True(File.Exists(Path.Combine(target, "two.epub")))
+    End Sub
+
+    <Fact>
+    Public Sub ADamagedDocumentInABatchFailsWithItsMessageAndTheNextOneConverts()
+        Dim target = Path.Combine(Folder, "damagedbatch")
+        Directory.CreateDirectory(target)
+        File.WriteAllText(Path.Combine(Folder, "damaged.docx"), "Not a document.")
+        Dim results As New List(Of Integer), console = System.Console.Out, messages As New StringWriter
+        System.Console.SetOut(messages)
+        Try
+            For Each name In {"before.docx", "damaged.docx", "after.docx"}
+                Prepare(If(name = "damaged.docx", Path.Combine(Folder, name), MakeDocument(name, "# " & name & vbLf)), target)
+                Main.TargetFilename = Path.GetFileNameWithoutExtension(name) & ".epub"
+                results.Add(Main.ConvertFromWord(True))
+            Next
+        Finally
+            System.Console.SetOut(console)
+        End Try
+        Assert.Equal(0, results(1))
+        Assert.Contains(Save_as_EPUB.My.Resources.Resources.UnableToOpenTheDocumentItMayBeCorrupt, messages.ToString)
+        Assert.True(results(2) >= 1)
+        Assert.True(File.Exists(Path.Combine(target, "after.epub")))
     End Sub
 
     <Fact>
@@ -223,7 +262,7 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
-    Public Sub ASecondStartHandsItsDocumentToTheCopyAlreadyRunning()
+    Public Sub ASecondStartEndsAndLeavesTheCopyAlreadyRunning()
         ' The copies' own temp folder holds the single-instance pipe, their own home their settings.
         Dim temp = Path.Combine(Folder, "start")
         If Directory.Exists(temp) Then Directory.Delete(temp, True)
