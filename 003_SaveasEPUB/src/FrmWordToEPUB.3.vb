@@ -243,6 +243,9 @@ Partial Public Class FrmWordToEPUB
                     FilesConverted += 1
                     TotalPages += pagenumbers
                     LastOutput = Output
+                Else
+                    ' The summary lists the files that failed
+                    FilesFailed += 1
                 End If
                 ' ConvertFromWord clears Output for every file, so the summary names the last file that converted.
                 Output = LastOutput
