@@ -428,9 +428,6 @@ Partial Module SharedCode
                         ElseIf thisFormat IsNot Nothing AndAlso thisFormat.InnerXml <> prevFormat.InnerXml Then
                             'Format present in both previous and this runs but different
                             coalesceGroup.Add(Interlocked.Increment(groupNumber))
-                        ElseIf child(z).SelectSingleNode("w:br", nsManager) IsNot Nothing Then
-                            'Run contains a break
-                            coalesceGroup.Add(Interlocked.Increment(groupNumber))
                         Else
                             'Format same so add to current group
                             coalesceGroup.Add(groupNumber)
