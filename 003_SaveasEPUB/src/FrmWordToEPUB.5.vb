@@ -901,7 +901,7 @@ Partial Public Class FrmWordToEPUB
 
                             ' strip off any trailing null to prevent any null exception when converting to XML.
                             EmbeddedMediaTitle = Security.SecurityElement.Escape(Replace(EmbeddedMediaTitle, vbNullChar, ""))
-                            Dim escapedName As String = Security.SecurityElement.Escape(EmbeddedMediaFileNameCleaned)
+                            Dim escapedName As String = Security.SecurityElement.Escape(EmbeddedMediaFileNameCleaned), manifestItem As String
 
                             ' copy the embedded media file to the appropriate directory to get ready to re-zip the EPUB;
                             ' a file embedded again is copied and listed in the manifest once, and plays in both places
@@ -916,23 +916,24 @@ Partial Public Class FrmWordToEPUB
                                 HeadingID = rgx.Replace(HeadingID, "<video src=""../video/" & escapedName & """ controls=""controls"" aria-label=""" & EmbeddedMediaTitle & """/>", 1)
                                 ' The id uses the count before it is raised below, so the
                                 ' first item gets the starting count.
-                                If firstUse Then EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "<item id =""video" & embeddedVideoCount & """ href=""video/" & escapedName & """ "
+                                manifestItem = "<item id =""video" & embeddedVideoCount & """ href=""video/" & escapedName & """ "
                             Else
                                 HeadingID = rgx.Replace(HeadingID, "<audio src=""../audio/" & escapedName & """ controls=""controls"" aria-label=""" & EmbeddedMediaTitle & """/>", 1)
-                                If firstUse Then EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "<item id =""audio" & embeddedAudioCount & """ href=""audio/" & escapedName & """ "
+                                manifestItem = "<item id =""audio" & embeddedAudioCount & """ href=""audio/" & escapedName & """ "
                             End If
 
                             'add the required manifest data
                             If MediaExtension = ".mp3" Then
-                                If firstUse Then EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "media-type=""audio/mpeg""/>" & vbLf
+                                manifestItem &= "media-type=""audio/mpeg""/>" & vbLf
                                 embeddedAudioCount += 1
                             ElseIf MediaExtension = ".m4a" Then
-                                If firstUse Then EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "media-type=""audio/mp4""/>" & vbLf
+                                manifestItem &= "media-type=""audio/mp4""/>" & vbLf
                                 embeddedAudioCount += 1
                             ElseIf MediaExtension = ".mp4" Then
-                                If firstUse Then EmbeddedMediaStringforManifest = EmbeddedMediaStringforManifest & "media-type=""video/mp4""/>" & vbLf
+                                manifestItem &= "media-type=""video/mp4""/>" & vbLf
                                 embeddedVideoCount += 1
                             End If
+                            If firstUse Then EmbeddedMediaStringforManifest &= manifestItem
 
 
 
