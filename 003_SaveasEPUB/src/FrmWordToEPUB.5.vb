@@ -218,6 +218,9 @@ Partial Public Class FrmWordToEPUB
 
             'get the match markers converted back without disrupting the structure of the XHTML file
             epubworkingtext.Replace("<p>{![", "<p ")
+            ' A heading pandoc sees keeps a mapped class beside its own: '<h1 class="x">{![class="y"}!}'
+            ' becomes '<h1 class="x y">', and '<h1>{![class="y"}!}' becomes '<h1 class="y">'.
+            epubworkingtext = New StringBuilder(Regex.Replace(Regex.Replace(epubworkingtext.ToString, "<h([1-9])([^>]*) class=""([^""]*)""([^>]*)>\{!\[class=""([^""]*)""\}!\}", "<h$1$2 class=""$3 $5""$4>"), "<h([1-9])([^>]*)>\{!\[class=""([^""]*)""\}!\}", "<h$1 class=""$3""$2>"))
             epubworkingtext.Replace("{!{", "<")
             epubworkingtext.Replace("}!}", ">")
 
@@ -1536,7 +1539,7 @@ Partial Public Class FrmWordToEPUB
             End Try
 
             'remove any rubbish
-            rgx = New Regex("{!{(.*?)}!}", RegexOptions.IgnoreCase)
+            rgx = New Regex("{![{[](.*?)}!}", RegexOptions.IgnoreCase)
             HeadingID = rgx.Replace(HeadingID, "")
 
             If GeneratePageNumbersFrom <> "NoPageNumbers" Then
@@ -1617,7 +1620,7 @@ Partial Public Class FrmWordToEPUB
             rgx = New Regex("@@@right@@@", RegexOptions.IgnoreCase)
             HeadingID = rgx.Replace(HeadingID, "")
             ' cleaning
-            rgx = New Regex("{!{(.*?)}!}", RegexOptions.IgnoreCase)
+            rgx = New Regex("{![{[](.*?)}!}", RegexOptions.IgnoreCase)
             HeadingID = rgx.Replace(HeadingID, "")
             File.WriteAllText(ExpandedPath & "\EPUB\toc.ncx", HeadingID)
             Logger.Debug("Just wrote a cleaned TOC.ncx")

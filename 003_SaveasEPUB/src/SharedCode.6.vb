@@ -267,7 +267,13 @@ Partial Module SharedCode
                                    addnamespace As Boolean) As String
         Try
             Dim sb As New System.Text.StringBuilder()
-            Dim xEle As XElement = XElement.Parse(incomingXML)
+            Dim xEle As XElement = XElement.Parse(incomingXML, LoadOptions.PreserveWhitespace)
+            ' Whitespace between two inline elements is a space the reader shows, as in
+            ' "<strong>a</strong> <em>b</em>", and stays; other whitespace-only text is layout and
+            ' goes, so that the writer can indent.
+            Dim inline As String() = {"a", "abbr", "b", "bdi", "bdo", "cite", "code", "dfn", "em", "i", "img", "kbd", "mark", "math", "q", "ruby", "s", "samp", "small", "span", "strong", "sub", "sup", "time", "u", "var", "audio", "video"}
+            xEle.DescendantNodes.OfType(Of XText).Where(Function(t) t.NodeType = Xml.XmlNodeType.Text AndAlso t.Value.Trim(" "c, vbTab(0), vbCr(0), vbLf(0)) = "" AndAlso
+                Not (TypeOf t.PreviousNode Is XElement AndAlso TypeOf t.NextNode Is XElement AndAlso inline.Contains(CType(t.PreviousNode, XElement).Name.LocalName) AndAlso inline.Contains(CType(t.NextNode, XElement).Name.LocalName))).ToList.Remove()
             ' The writer emits no declaration; the Encoding setting does not change the string
             ' built in sb.
             Dim xWriterSetting As XmlWriterSettings = New XmlWriterSettings() With {

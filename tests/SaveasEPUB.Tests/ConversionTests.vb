@@ -132,17 +132,18 @@ Public Class ConversionTests
         Dim docx = MakeMarkedDocument()
         For Each button In {"OK", "Self-contained HTML", "HTML"}
             Prepare(docx)
-            Main.MapParaStyleToParaClass = "Note=note;Part Title=part"
+            Main.MapParaStyleToParaClass = "Note=note;Part Title=part;Book Part=part"
             Main.MapCharStyleToSpanClass = "Key Word=key"
             Save_as_EPUB.Settings.Default.IncludeTextColors = True
             Save_as_EPUB.Settings.Default.OfferOtherFormats = True
+            Save_as_EPUB.Settings.Default.HTMLTOC = True
             Save_as_EPUB.Settings.Default.HTMLSelfContained = button = "Self-contained HTML"
             Assert.True(ConvertThroughDialog(Sub(dialog) If button = "OK" Then dialog.btnOK.PerformClick() Else MakeHTMLFromTheOtherFormatsTab(dialog, dialog.btnMakeHTML)) >= 1)
             Dim epub As Boolean = button = "OK"
             Dim text As String = If(epub, ReadEntries(Main.Output, ".xhtml") & ReadEntries(Main.Output, ".ncx") & ReadEntries(Main.Output, ".opf"), File.ReadAllText(Main.Output))
             Dim css As String = If(epub, ReadEntries(Main.Output, ".css"), If(button = "HTML", File.ReadAllText(Path.Combine(Folder, "marked", "CSS", "wordtoepub.css")), ""))
             ' Formatted XHTML puts elements and attributes on lines of their own
-            text = System.Text.RegularExpressions.Regex.Replace(System.Text.RegularExpressions.Regex.Replace(text, ">\s+<", "><"), "\s+", " ")
+            text = System.Text.RegularExpressions.Regex.Replace(System.Text.RegularExpressions.Regex.Replace(text, ">\s*\n\s*<", "><"), "\s+", " ")
             Assert.Contains(If(epub, "<aside aria-label=""Tip"">", "<aside aria-label=""Aside 1"">"), text)
             Assert.Contains(If(epub, "<caption>Numbers</caption>", "<figcaption>Numbers</figcaption>"), text)
             Assert.Contains("<details><summary>" & LongText & "</summary><p>Hidden text.</p></details>", text)
@@ -152,6 +153,8 @@ Public Class ConversionTests
             Assert.Contains("<p style=""text-align:center;"">Centred text.</p>", text)
             Assert.Contains("<p style=""text-align:right;"">Right text.</p>", text)
             Assert.Contains("<h2 class=""part"">Part heading</h2>", text)
+            Assert.Matches("<h1 [^>]*class=""([^""]* )?part[ ""][^>]*>Book heading</h1>", text)
+            Assert.Contains("<strong>bold</strong> <em>italic</em>", text)
             Assert.Contains("<strong>" & LongText & "</strong> and <em>" & LongText & "</em>", text)
             Assert.Contains("<span class=""key"">mapped</span>", text)
             Assert.Contains("<span class=""color-ff0000"">red</span>", text)
@@ -166,12 +169,12 @@ Public Class ConversionTests
 
     ''' <summary>
     ''' Pandoc writes the markers, the styles and the captions (restyled to Word's caption style);
-    ''' Open XML adds the ruby, the alignment, the colour, the heading level of Part Title and the bold and italic of Strong and Emphasis.
+    ''' Open XML adds the ruby, the alignment, the colour, the heading level of Part Title, Heading 1 under Book Part and the bold and italic of Strong and Emphasis.
     ''' </summary>
     Private Function MakeMarkedDocument() As String
         Dim docx = MakeDocument("marked.docx", "# Chapter One" & vbLf & vbLf & "@begin aside@ Tip" & vbLf & vbLf & "Aside text." & vbLf & vbLf & "@end aside@" & vbLf & vbLf &
             "@begin details@ " & LongText & vbLf & vbLf & "Hidden text." & vbLf & vbLf & "@end details@" & vbLf & vbLf & "Ruby" & vbLf & vbLf & "Centred text." & vbLf & vbLf & "Right text." & vbLf & vbLf &
-            "::: {custom-style=""Part Title""}" & vbLf & "Part heading" & vbLf & ":::" & vbLf & vbLf & "![A blue sky](sky.png)" & vbLf & vbLf &
+            "::: {custom-style=""Part Title""}" & vbLf & "Part heading" & vbLf & ":::" & vbLf & vbLf & "::: {custom-style=""Book Part""}" & vbLf & "Book heading" & vbLf & ":::" & vbLf & vbLf & "A [bold]{custom-style=""Strong""} [italic]{custom-style=""Emphasis""} end." & vbLf & vbLf & "![A blue sky](sky.png)" & vbLf & vbLf &
             "| Name | Value |" & vbLf & "|------|-------|" & vbLf & "| a    | 1     |" & vbLf & vbLf & ": Numbers" & vbLf & vbLf &
             "A [" & LongText & "]{custom-style=""Strong""} and [" & LongText & "]{custom-style=""Emphasis""} word, [mapped]{custom-style=""Key Word""} and [red]{custom-style=""Red""}." & vbLf & vbLf &
             "::: {custom-style=""Note""}" & vbLf & "Mapped paragraph." & vbLf & ":::" & vbLf)
@@ -189,6 +192,7 @@ Public Class ConversionTests
             paras.SelectMany(Function(p) p.Descendants(Of W.Run)).First(Function(r) r.InnerText = "red").RunProperties.Color = New W.Color With {.Val = "FF0000"}
             Dim styles = doc.MainDocumentPart.StyleDefinitionsPart.Styles.Elements(Of W.Style).ToList
             styles.First(Function(s) s.StyleId = "PartTitle").StyleParagraphProperties = New W.StyleParagraphProperties(New W.OutlineLevel With {.Val = 1})
+            styles.First(Function(s) s.StyleId = "BookPart").BasedOn = New W.BasedOn With {.Val = "Heading1"}
             styles.First(Function(s) s.StyleId = "Strong").StyleRunProperties = New W.StyleRunProperties(New W.Bold)
             styles.First(Function(s) s.StyleId = "Emphasis").StyleRunProperties = New W.StyleRunProperties(New W.Italic)
         End Using
