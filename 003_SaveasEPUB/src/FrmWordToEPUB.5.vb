@@ -218,9 +218,7 @@ Partial Public Class FrmWordToEPUB
 
             'get the match markers converted back without disrupting the structure of the XHTML file
             epubworkingtext.Replace("<p>{![", "<p ")
-            ' A heading pandoc sees keeps a mapped class beside its own: '<h1 class="x">{![class="y"}!}'
-            ' becomes '<h1 class="x y">', and '<h1>{![class="y"}!}' becomes '<h1 class="y">'.
-            epubworkingtext = New StringBuilder(Regex.Replace(Regex.Replace(epubworkingtext.ToString, "<h([1-9])([^>]*) class=""([^""]*)""([^>]*)>\{!\[class=""([^""]*)""\}!\}", "<h$1$2 class=""$3 $5""$4>"), "<h([1-9])([^>]*)>\{!\[class=""([^""]*)""\}!\}", "<h$1 class=""$3""$2>"))
+            epubworkingtext = New StringBuilder(MappedClassOnHeadings(epubworkingtext.ToString))
             epubworkingtext.Replace("{!{", "<")
             epubworkingtext.Replace("}!}", ">")
 

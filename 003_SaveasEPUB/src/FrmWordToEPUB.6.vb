@@ -131,10 +131,8 @@ Partial Public Class FrmWordToEPUB
         ' directly after "<p>" becomes a class on that paragraph, and one anywhere else is
         ' removed. Example: '<p>{![class="x"}!}Text' ends as '<p class="x">Text'.
         fileContents.Replace("{![class=" & Chr(34) & "subtitle" & Chr(34) & "}!}", "")
-        ' A heading pandoc sees keeps a mapped class beside its own: '<h1 class="x">{![class="y"}!}'
-        ' becomes '<h1 class="x y">', and '<h1>{![class="y"}!}' becomes '<h1 class="y">'.
-        fileContents = New StringBuilder(Regex.Replace(Regex.Replace(fileContents.ToString, "<h([1-9])([^>]*) class=""([^""]*)""([^>]*)>\{!\[class=""([^""]*)""\}!\}", "<h$1$2 class=""$3 $5""$4>"), "<h([1-9])([^>]*)>\{!\[class=""([^""]*)""\}!\}", "<h$1 class=""$3""$2>"))
-        ' The table of contents names such a heading without its marker.
+        fileContents = New StringBuilder(MappedClassOnHeadings(fileContents.ToString))
+        ' The table of contents names a mapped heading without its marker.
         fileContents = New StringBuilder(Regex.Replace(fileContents.ToString, "(<a [^>]*>)\{!\[[^}]*\}!\}", "$1"))
         fileContents.Replace("{!{", "<")
         fileContents.Replace("}!}", ">")

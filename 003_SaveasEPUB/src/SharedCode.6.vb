@@ -272,8 +272,9 @@ Partial Module SharedCode
             ' "<strong>a</strong> <em>b</em>", and stays; other whitespace-only text is layout and
             ' goes, so that the writer can indent.
             Dim inline As String() = {"a", "abbr", "b", "bdi", "bdo", "cite", "code", "dfn", "em", "i", "img", "kbd", "mark", "math", "q", "ruby", "s", "samp", "small", "span", "strong", "sub", "sup", "time", "u", "var", "audio", "video"}
+            Dim isInline = Function(node As XNode) TypeOf node Is XElement AndAlso inline.Contains(CType(node, XElement).Name.LocalName)
             xEle.DescendantNodes.OfType(Of XText).Where(Function(t) t.NodeType = Xml.XmlNodeType.Text AndAlso t.Value.Trim(" "c, vbTab(0), vbCr(0), vbLf(0)) = "" AndAlso
-                Not (TypeOf t.PreviousNode Is XElement AndAlso TypeOf t.NextNode Is XElement AndAlso inline.Contains(CType(t.PreviousNode, XElement).Name.LocalName) AndAlso inline.Contains(CType(t.NextNode, XElement).Name.LocalName))).ToList.Remove()
+                Not (isInline(t.PreviousNode) AndAlso isInline(t.NextNode))).ToList.Remove()
             ' The writer emits no declaration; the Encoding setting does not change the string
             ' built in sb.
             Dim xWriterSetting As XmlWriterSettings = New XmlWriterSettings() With {
@@ -309,6 +310,15 @@ Partial Module SharedCode
             ' that formatting failed.
             Return incomingXML
         End Try
+    End Function
+
+    ''' <summary>
+    ''' A heading pandoc sees keeps a mapped class beside its own: '<h1 class="x">{![class="y"}!}'
+    ''' becomes '<h1 class="x y">', and '<h1>{![class="y"}!}' becomes '<h1 class="y">'.
+    ''' </summary>
+    Public Function MappedClassOnHeadings(xhtml As String) As String
+        xhtml = Regex.Replace(xhtml, "<h([1-9])([^>]*) class=""([^""]*)""([^>]*)>\{!\[class=""([^""]*)""\}!\}", "<h$1$2 class=""$3 $5""$4>")
+        Return Regex.Replace(xhtml, "<h([1-9])([^>]*)>\{!\[class=""([^""]*)""\}!\}", "<h$1 class=""$3""$2>")
     End Function
 
     Public Function OldFormatXML(ByVal incomingXML As String,
