@@ -493,6 +493,8 @@ Partial Public Class FrmWordToEPUB
                 'Begin main process
                 logger.Debug("Start process")
                 p.Start()
+                ' Standard error is read while pandoc runs: a pipe left full would stop it.
+                Dim errorReading = p.StandardError.ReadToEndAsync()
                 logger.Debug("Process started")
                 ' If pandoc finished before this check, the wait loop is skipped and timeOutLoop
                 ' stays 0 in the log below.
@@ -570,10 +572,9 @@ Partial Public Class FrmWordToEPUB
                 End If
 
                 Dim pandocCompletionMessage As String
-                ' Standard error is read only after the process has exited. With --verbose it
-                ' holds the pandoc log, which goes to the debug log.
+                ' With --verbose standard error holds the pandoc log, which goes to the debug log.
                 Using responseStream As StreamReader = p.StandardError
-                    pandocCompletionMessage = responseStream.ReadToEnd
+                    pandocCompletionMessage = errorReading.Result
                 End Using
 
                 logger.Debug("Messages from Pandoc: " & pandocCompletionMessage)
@@ -600,6 +601,7 @@ Partial Public Class FrmWordToEPUB
         Catch ex As Exception
 
             logger.Debug("Exception thrown in makeepub: " & ex.Message)
+            exitValue = -1
 
         End Try
 
@@ -894,6 +896,7 @@ Partial Public Class FrmWordToEPUB
 
         Catch ex As Exception
             logger.Debug("When creating HTML with Pandoc: " & ex.Message)
+            exitValue = -1
         End Try
 
         Return exitValue

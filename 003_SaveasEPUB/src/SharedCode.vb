@@ -113,7 +113,8 @@ Partial Module SharedCode
         strLocalFilePath = Environ("OneDriveCommercial")
         strLocalFilePath = Left(strLocalFilePath, InStr(1, strLocalFilePath, "OneDrive - ") - 1) & Right(strLocalFilePath, Len(strLocalFilePath) - (InStr(1, strLocalFilePath, "OneDrive - ") + Len("OneDrive - ") - 1)) _
                 & "\" & strLocalPathEnding
-        strLocalFullPath = strLocalFilePath & "\" & strLocalPathEnding & "\" & strBookTitle
+        ' strLocalFilePath already ends with the path ending, which holds the file name.
+        strLocalFullPath = strLocalFilePath
         FrmWordToEPUB.logger.Debug("Sharepoint Full Name: " & FilePath)
         FrmWordToEPUB.logger.Debug("File Name: " & strBookTitle)
         FrmWordToEPUB.logger.Debug("File Name w/o Ext: " & strFileNameWOExt)

@@ -46,7 +46,7 @@ Namespace My
                         ' DeletePermanently skips the Recycle Bin, and OnlyErrorDialogs shows a
                         ' dialog only if the delete fails.
                         My.Computer.FileSystem.DeleteFile(path, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently, FileIO.UICancelOption.DoNothing)
-                    Catch deleteExcp As ConfigurationErrorsException
+                    Catch deleteExcp As Exception
                         FrmWordToEPUB.logger.Debug("Exception when attempting to delete settings file: " & deleteExcp.Message)
                     End Try
                     ' Success is judged by whether the file still exists, not by whether the
