@@ -1171,20 +1171,20 @@ Partial Public Class FrmWordToEPUB
                             Else
                                 transform = "transform:"
                             End If
-                            A = System.Text.RegularExpressions.Regex.Match(Details, "rot=""(.*)""") ' parse the rot= value out of the alt text
+                            A = System.Text.RegularExpressions.Regex.Match(Details, "rot=""(.*?)""") ' parse the rot= value out of the alt text
                             If A.Success Then ' there is an rot=" attribute that <may> need stichin
                                 rot = A.Groups(1).Value
                                 Try
                                     ' rot is in 60,000ths of a degree, so rot="5400000" alone
-                                    ' gives 90 and "rotate(90deg);". A value CInt cannot read
+                                    ' gives 90 and "rotate(90deg) ". A value CInt cannot read
                                     ' gives no rotation.
                                     Dim newrot As Double = CInt(rot) / 60000 ' get the number of degrees to adjust
-                                    rot = newrot.ToString()
+                                    rot = newrot.ToString(Globalization.CultureInfo.InvariantCulture)
                                 Catch
                                     rot = ""
                                 End Try
                             End If
-                            If rot <> "" Then rot = "rotate(" & rot & "deg);"
+                            If rot <> "" Then rot = "rotate(" & rot & "deg) "
 
                             A = System.Text.RegularExpressions.Regex.Match(Details, "flipH=""1""") ' parse the horizontal flip out of the alt text
                             If A.Success Then
@@ -1195,9 +1195,8 @@ Partial Public Class FrmWordToEPUB
                                 If fliph = "" Then
                                     fliph = "scaleY(-1);"
                                 Else
-                                    fliph = "scaleY(-1);"
+                                    fliph = "scale(-1, -1);"
                                 End If
-                                fliph = "scale(-1, -1);"
                             End If
                             ' fix the style attribute with any transform required.
                             transform = transform & rot
@@ -1372,20 +1371,21 @@ Partial Public Class FrmWordToEPUB
                 If DoneSomethingRequiringUpdateOfManifest Then
                     Logger.Debug("fix the ids and references in the manifest to point to new versions of converted images")
                     ' Ids follow the form fileN_ext with href media/fileN.ext. Entries named
-                    ' any other way stay unchanged.
+                    ' any other way stay unchanged. wmf, emf, tif and bmp entries name the
+                    ' converted file: webp in WebP mode, else jpg.
+                    Dim convertedItem As String = If(EPUBDefaultImageConversionType = "WebP", "id=""file$1_webp"" href=""media/file$1.webp"" media-type=""image/webp"" />", "id=""file$1_jpg"" href=""media/file$1.jpg"" media-type=""image/jpeg"" />")
                     rgx = New Regex("id=""file([0-9]+)_wmf"" href=""media\/file([0-9]+).wmf"" media-type=""image\/x-wmf"" />", RegexOptions.IgnoreCase)
-                    TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "id=""file$1_jpg"" href=""media/file$1.jpg"" media-type=""image/jpeg"" />")
+                    TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, convertedItem)
                     rgx = New Regex("id=""file([0-9]+)_emf"" href=""media\/file([0-9]+).emf"" media-type=""image\/x-emf"" />", RegexOptions.IgnoreCase)
-                    TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "id=""file$1_jpg"" href=""media/file$1.jpg"" media-type=""image/jpeg"" />")
+                    TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, convertedItem)
                     rgx = New Regex("id=""file([0-9]+)_tif+"" href=""media\/file([0-9]+).tif+"" media-type=""image\/tif+"" />", RegexOptions.IgnoreCase)
-                    TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "id=""file$1_jpg"" href=""media/file$1.jpg"" media-type=""image/jpeg"" />")
-                    rgx = New Regex("id=""file([0-9]+)_bmp"" href=""media\/file([0-9]+).bmp"" media-type=""image\/bmp"" />", RegexOptions.IgnoreCase)
-                    TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "id=""file$1_jpg"" href=""media/file$1.jpg"" media-type=""image/jpeg"" />")
+                    TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, convertedItem)
+                    ' pandoc types a bmp image/bmp or image/x-ms-bmp.
+                    rgx = New Regex("id=""file([0-9]+)_bmp"" href=""media\/file([0-9]+).bmp"" media-type=""image\/(x-ms-)?bmp"" />", RegexOptions.IgnoreCase)
+                    TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, convertedItem)
 
 
-                    ' In WebP mode these rules run after the ones above. The old wmf, emf, tif
-                    ' and bmp entries, already rewritten to jpg, are therefore carried on to
-                    ' webp.
+                    ' In WebP mode these rules run after the ones above.
                     If convertAllImages Then
                         If EPUBDefaultImageConversionType = "WebP" Then
                             ' change references at default conversion
@@ -1397,7 +1397,7 @@ Partial Public Class FrmWordToEPUB
                             TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "id=""file$1_webp"" href=""media/file$1.webp"" media-type=""image/webp"" />")
                             rgx = New Regex("id=""file([0-9]+)_jpg"" href=""media\/file[0-9]+\.jpg"" media-type=""image\/jpeg"" \/>", RegexOptions.IgnoreCase)
                             TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "id=""file$1_webp"" href=""media/file$1.webp"" media-type=""image/webp"" />")
-                            rgx = New Regex("<meta name=""cover"" content=""cover_png"" \/>", RegexOptions.IgnoreCase)
+                            rgx = New Regex("<meta name=""cover"" content=""cover_(png|jpg)"" \/>", RegexOptions.IgnoreCase)
                             TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "<meta content=""cover_webp"" name=""cover"" />")
                             rgx = New Regex("<item properties=""cover-image"" id=""cover_png"" href=""media\/cover.png"" media-type=""image\/png"" \/>", RegexOptions.IgnoreCase)
                             TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "<item properties=""cover-image"" id=""cover_webp"" href=""media/cover.webp"" media-type=""image/webp"" />")

@@ -818,17 +818,18 @@ Partial Public Class FrmWordToEPUB
                     'Update the image paths for those extended on conversion
                     If fileConvertedImage Then
                         'Image conversion
-                        'In all cases replace wmf/emf/bmp/tiff with jpg because web browsers do not support them
+                        'In all cases replace wmf/emf/bmp/tiff with jpg (webp in WebP mode) because web browsers do not support them
                         'pandoc no longer converts emf or wmf so jpgs have now been replaced by whatever the original vector graphic conversion is
+                        Dim converted As String = If(EPUBDefaultImageConversionType = "WebP", "/$1.webp", "/$1.jpg")
                         Dim objRegex As System.Text.RegularExpressions.Regex = New Regex("/(.*?)\.wmf", RegexOptions.IgnoreCase)
-                        img = objRegex.Replace(img, "/$1.jpg")
+                        img = objRegex.Replace(img, converted)
                         objRegex = New Regex("/(.*?)\.emf", RegexOptions.IgnoreCase)
-                        img = objRegex.Replace(img, "/$1.jpg")
+                        img = objRegex.Replace(img, converted)
                         ' "tiff?" matches both .tif and .tiff.
                         objRegex = New Regex("/(.*?)\.tiff?", RegexOptions.IgnoreCase)
-                        img = objRegex.Replace(img, "/$1.jpg")
+                        img = objRegex.Replace(img, converted)
                         objRegex = New Regex("/(.*?)\.bmp", RegexOptions.IgnoreCase)
-                        img = objRegex.Replace(img, "/$1.jpg")
+                        img = objRegex.Replace(img, converted)
                         If convertAllImages Then
                             If EPUBDefaultImageConversionType = "WebP" Then
                                 objRegex = New Regex("/(.*?)\.png", RegexOptions.IgnoreCase)
@@ -888,7 +889,7 @@ Partial Public Class FrmWordToEPUB
                         End If
 
                         'parse for CSS transformations add to revised style
-                        altMatch = Regex.Match(fmat, "rot=" & Chr(34) & "(.*)" & Chr(34))
+                        altMatch = Regex.Match(fmat, "rot=" & Chr(34) & "(.*?)" & Chr(34))
                         If altMatch.Success Then
                             'Rotate the image where encoded from MSO
                             rotate = altMatch.Groups(1).Value
@@ -897,12 +898,12 @@ Partial Public Class FrmWordToEPUB
                                 ' -0.005. A value that is not an integer, or is outside Int32,
                                 ' ends in the Catch, and the image is not rotated.
                                 Dim d As Double = CInt(rotate) / 60000 'degrees recorded in 60000 segments - 60000=1 degree
-                                rotate = d.ToString
+                                rotate = d.ToString(Globalization.CultureInfo.InvariantCulture)
                             Catch
                                 rotate = ""
                             End Try
                         End If
-                        If rotate <> "" Then rotate = "rotate(" & rotate & "deg);"
+                        If rotate <> "" Then rotate = "rotate(" & rotate & "deg) "
                         Dim scaleHV As String = ""
                         altMatch = Regex.Match(fmat, "flipH=" & Chr(34) & "1" & Chr(34))
                         If altMatch.Success Then scaleHV = "scaleX(-1);" 'Flip image horizontally (mirror) if required

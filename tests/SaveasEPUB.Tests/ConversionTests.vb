@@ -6,9 +6,12 @@ Public Class ConversionTests
 
     <Fact>
     Public Sub OneDocumentThroughTheDialogBecomesAnEPUBWithItsHeadingsAndTheTypedMetadata()
-        Dim docx = MakeDocument("book.docx", Book)
+        ' A bitmap, always converted (here to WebP), and a picture flipped upside down
+        Dim docx = MakeDocument("book.docx", Book & vbLf & "Boxes: ![A green box](box.bmp) ![Upside down[{[flipV=\""1\""]}]](sun.png)" & vbLf)
         MarkDecorative(docx, "")
         Prepare(docx)
+        Main.convertAllImages = False
+        Main.EPUBDefaultImageConversionType = "WebP"
         Dim pages = ConvertThroughDialog(Sub(dialog)
                                              dialog.txtTitle.Text = "Typed Title"
                                              dialog.txtCreator.Text = "Typed Author"
@@ -33,7 +36,14 @@ Public Class ConversionTests
         Assert.Contains("alt=""A blue sky""", text)
         Assert.Contains("role=""presentation""", text)
         Assert.Contains("<table", text)
-        Assert.Equal(1, Main.altImageCount)
+        Assert.Matches("style=""[^""]*transform:scaleY\(-1\);""\s+alt=""Upside down""", text)
+        Using zip = ZipFile.OpenRead(Main.Output)
+            For Each item As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(opf, "href=""(media/[^""]*)""")
+                Assert.NotNull(zip.GetEntry("EPUB/" & item.Groups(1).Value))
+            Next
+        End Using
+        Assert.Matches("href=""media/file[0-9]+\.webp""", opf)
+        Assert.Equal(3, Main.altImageCount)
         Assert.Equal(1, Main.decImageCount)
     End Sub
 
@@ -98,20 +108,27 @@ Public Class ConversionTests
 
     <Fact>
     Public Sub TheHTMLButtonsWriteTheHTMLAndTheZip()
-        Dim docx = MakeDocument("page.docx", "# Web heading" & vbLf & vbLf & "Web text." & vbLf & vbLf & "![A blue sky](sky.png)" & vbLf)
+        Dim docx = MakeDocument("page.docx", "# Web heading" & vbLf & vbLf & "Web text." & vbLf & vbLf & "![A blue sky](sky.png)" & vbLf & vbLf & "A bitmap: ![A green box](box.bmp)" & vbLf)
         Prepare(docx)
         Save_as_EPUB.Settings.Default.OfferOtherFormats = True
         Assert.True(ConvertThroughDialog(Sub(dialog) MakeHTMLFromTheOtherFormatsTab(dialog, dialog.btnMakeHTML)) >= 1)
         Dim html = Path.Combine(Folder, "page", "page.html")
         Assert.Contains("Web text.", File.ReadAllText(html))
         Prepare(docx)
+        ' The bitmap, always converted, is converted to WebP
+        Main.convertAllImages = False
+        Main.EPUBDefaultImageConversionType = "WebP"
         Assert.True(ConvertThroughDialog(Sub(dialog) MakeHTMLFromTheOtherFormatsTab(dialog, dialog.btnMakeHTMLzip)) >= 1)
         Assert.Equal("HTMLzip", Main.outputFormat)
         Assert.Contains("Web text.", ReadEntries(Path.Combine(Folder, "page.zip"), "page.html"))
-        ' The picture's link leads to the picture inside the zip
-        Dim src = Text.RegularExpressions.Regex.Match(ReadEntries(Path.Combine(Folder, "page.zip"), "page.html"), "<img[^>]*?src=""([^""]*)""").Groups(1).Value
+        ' Each picture's link leads to the picture inside the zip
+        Dim sources = Text.RegularExpressions.Regex.Matches(ReadEntries(Path.Combine(Folder, "page.zip"), "page.html"), "<img[^>]*?src=""([^""]*)""")
+        Assert.Equal(2, sources.Count)
+        Assert.EndsWith(".webp", sources(1).Groups(1).Value)
         Using zip = ZipFile.OpenRead(Path.Combine(Folder, "page.zip"))
-            Assert.NotNull(zip.GetEntry(Path.Combine("page", src).Replace("/./", "/")))
+            For Each src As Text.RegularExpressions.Match In sources
+                Assert.NotNull(zip.GetEntry(Path.Combine("page", src.Groups(1).Value).Replace("/./", "/")))
+            Next
         End Using
     End Sub
 

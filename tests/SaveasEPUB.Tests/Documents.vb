@@ -14,14 +14,14 @@ Friend Module Documents
         End Get
     End Property
 
-    ''' <summary>Writes the markdown, makes two pictures beside it and has pandoc make the document.</summary>
+    ''' <summary>Writes the markdown, makes three pictures beside it and has pandoc make the document.</summary>
     Friend Function MakeDocument(name As String, markdown As String) As String
         Directory.CreateDirectory(Folder)
-        For Each pic In {({"sky.png", Color.SkyBlue}), ({"sun.png", Color.Orange})}
+        For Each pic In {({"sky.png", Color.SkyBlue}), ({"sun.png", Color.Orange}), ({"box.bmp", Color.Green})}
             If Not File.Exists(Path.Combine(Folder, pic(0))) Then
                 Using bmp As New Bitmap(120, 90), g = Graphics.FromImage(bmp)
                     g.Clear(pic(1))
-                    bmp.Save(Path.Combine(Folder, pic(0)), Drawing.Imaging.ImageFormat.Png)
+                    bmp.Save(Path.Combine(Folder, pic(0)), If(pic(0).EndsWith(".bmp"), Drawing.Imaging.ImageFormat.Bmp, Drawing.Imaging.ImageFormat.Png))
                 End Using
             End If
         Next
