@@ -686,6 +686,7 @@ Public Class ConversionChoices
             Else
                 picCoverImage.ClientSize = New Size(FrmWordToEPUB.CoverThumbHeight * coverwidth / coverhite, FrmWordToEPUB.CoverThumbHeight)
             End If
+            If picCoverImage.Image IsNot Nothing Then picCoverImage.Image.Dispose()
             picCoverImage.Image = coverImage
             picCoverImage.Refresh()
             lblImageInfo.Text = coverImage.Width.ToString & " x " & coverImage.Height.ToString & " px"

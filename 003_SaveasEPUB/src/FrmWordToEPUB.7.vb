@@ -131,6 +131,7 @@ Partial Public Class FrmWordToEPUB
                 picCoverImage.ClientSize = New System.Drawing.Size(CInt(CoverThumbHeight * origW / origH), CoverThumbHeight)
             End If
 
+            If picCoverImage.Image IsNot Nothing Then picCoverImage.Image.Dispose()
             picCoverImage.Image = CType(bm, System.Drawing.Image)
 
             stream1.Close()

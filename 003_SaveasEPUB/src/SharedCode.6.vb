@@ -85,9 +85,10 @@ Partial Module SharedCode
         ' log line.
         If File.Exists(FrmWordToEPUB.TempSpace & "\DOCXexpanded\docProps\thumbnail.emf") Then
             Try
-                Dim thumbImage As ImageMagick.MagickImage = New ImageMagick.MagickImage(FrmWordToEPUB.TempSpace & "\DOCXexpanded\docProps\thumbnail.emf")
+                Using thumbImage As New ImageMagick.MagickImage(FrmWordToEPUB.TempSpace & "\DOCXexpanded\docProps\thumbnail.emf")
                 ' The output format follows the .jpg extension of the target path.
                 thumbImage.Write(FrmWordToEPUB.TempSpace & "\CoverThumbnail.jpg")
+                End Using
                 FrmWordToEPUB.logger.Debug("Thumbnail extracted")
             Catch emfExceptn As Exception
                 FrmWordToEPUB.logger.Debug("Exception when converting thumbnail - " & emfExceptn.Message)

@@ -164,6 +164,7 @@ Partial Module SharedCode
             ' compositing.
             thisTextImage = New MagickImage(String.Format("caption:{0}", thisTitle), thisSettings)
             thisImage.Composite(thisTextImage, captionX, titleY, CompositeOperator.Over)
+            thisTextImage.Dispose()
 
             ' The same settings object is reused for the author, so the font and FillColor set for
             ' the title still apply here unless overwritten.
@@ -196,8 +197,10 @@ Partial Module SharedCode
 
             thisAuthorImage = New MagickImage(String.Format("caption:{0}", thisAuthor), thisSettings)
             thisImage.Composite(thisAuthorImage, authorCaptionX, authorY, CompositeOperator.Over)
+            thisAuthorImage.Dispose()
             ' Output is always JPEG, whatever the extension of newCover.
             IO.File.WriteAllBytes(newCover, thisImage.ToByteArray(MagickFormat.Jpg))
+            thisImage.Dispose()
 
             If System.IO.File.Exists(newCover) Then
                 FrmWordToEPUB.logger.Debug("Made a new cover: " & newCover)
@@ -218,8 +221,7 @@ Partial Module SharedCode
 
         Try
 
-            Dim thisMagickImage As MagickImage
-            thisMagickImage = New MagickImage(IO.File.ReadAllBytes(inputimage))
+            Using thisMagickImage As New MagickImage(IO.File.ReadAllBytes(inputimage))
             With thisMagickImage
                 .Quality = 85
                 .Settings.Interlace = Interlace.Jpeg    ' For progressive JPGs
@@ -232,6 +234,7 @@ Partial Module SharedCode
             thisMagickImage.Alpha(AlphaOption.Remove)
             thisMagickImage.Alpha(AlphaOption.Off)
             IO.File.WriteAllBytes(outputimage, thisMagickImage.ToByteArray())
+            End Using
 
             If System.IO.File.Exists(outputimage) Then
                 ConvertImageToJPG = True
@@ -251,8 +254,7 @@ Partial Module SharedCode
 
         Try
 
-            Dim thisMagickImage As MagickImage
-            thisMagickImage = New MagickImage(IO.File.ReadAllBytes(inputimage))
+            Using thisMagickImage As New MagickImage(IO.File.ReadAllBytes(inputimage))
             With thisMagickImage
                 .Quality = 85
                 .ColorSpace = ColorSpace.sRGB
@@ -262,6 +264,7 @@ Partial Module SharedCode
             thisMagickImage.Alpha(AlphaOption.Remove)
             thisMagickImage.Alpha(AlphaOption.Off)
             IO.File.WriteAllBytes(outputimage, thisMagickImage.ToByteArray())
+            End Using
 
             If System.IO.File.Exists(outputimage) Then
                 ConvertImageToWebP = True
@@ -281,7 +284,7 @@ Partial Module SharedCode
         imagePart = wpd.MainDocumentPart.AddImagePart(ImagePartType.Jpeg)
 
         ' A missing file throws here, and this function does not catch it.
-        Using stream As IO.FileStream = New IO.FileStream(filepath, IO.FileMode.Open)
+        Using stream As IO.FileStream = New IO.FileStream(filepath, IO.FileMode.Open, IO.FileAccess.Read)
             ' An empty file returns String.Empty, which callers must treat as no image. The image
             ' part has already been added by this point.
             If stream.Length = 0 Then
