@@ -86,8 +86,8 @@ Partial Module SharedCode
         If File.Exists(FrmWordToEPUB.TempSpace & "\DOCXexpanded\docProps\thumbnail.emf") Then
             Try
                 Using thumbImage As New ImageMagick.MagickImage(FrmWordToEPUB.TempSpace & "\DOCXexpanded\docProps\thumbnail.emf")
-                ' The output format follows the .jpg extension of the target path.
-                thumbImage.Write(FrmWordToEPUB.TempSpace & "\CoverThumbnail.jpg")
+                    ' The output format follows the .jpg extension of the target path.
+                    thumbImage.Write(FrmWordToEPUB.TempSpace & "\CoverThumbnail.jpg")
                 End Using
                 FrmWordToEPUB.logger.Debug("Thumbnail extracted")
             Catch emfExceptn As Exception

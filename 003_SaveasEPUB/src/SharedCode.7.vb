@@ -222,18 +222,18 @@ Partial Module SharedCode
         Try
 
             Using thisMagickImage As New MagickImage(IO.File.ReadAllBytes(inputimage))
-            With thisMagickImage
-                .Quality = 85
-                .Settings.Interlace = Interlace.Jpeg    ' For progressive JPGs
-                .ColorSpace = ColorSpace.sRGB
-                .Format = MagickFormat.Jpeg
-                ' Alpha removal flattens onto BackgroundColor, so white must be set before the
-                ' Alpha calls; transparent areas become white.
-                .BackgroundColor = MagickColors.White
-            End With
-            thisMagickImage.Alpha(AlphaOption.Remove)
-            thisMagickImage.Alpha(AlphaOption.Off)
-            IO.File.WriteAllBytes(outputimage, thisMagickImage.ToByteArray())
+                With thisMagickImage
+                    .Quality = 85
+                    .Settings.Interlace = Interlace.Jpeg    ' For progressive JPGs
+                    .ColorSpace = ColorSpace.sRGB
+                    .Format = MagickFormat.Jpeg
+                    ' Alpha removal flattens onto BackgroundColor, so white must be set before the
+                    ' Alpha calls; transparent areas become white.
+                    .BackgroundColor = MagickColors.White
+                End With
+                thisMagickImage.Alpha(AlphaOption.Remove)
+                thisMagickImage.Alpha(AlphaOption.Off)
+                IO.File.WriteAllBytes(outputimage, thisMagickImage.ToByteArray())
             End Using
 
             If System.IO.File.Exists(outputimage) Then
@@ -255,15 +255,15 @@ Partial Module SharedCode
         Try
 
             Using thisMagickImage As New MagickImage(IO.File.ReadAllBytes(inputimage))
-            With thisMagickImage
-                .Quality = 85
-                .ColorSpace = ColorSpace.sRGB
-                .Format = MagickFormat.WebP
-                .BackgroundColor = MagickColors.White
-            End With
-            thisMagickImage.Alpha(AlphaOption.Remove)
-            thisMagickImage.Alpha(AlphaOption.Off)
-            IO.File.WriteAllBytes(outputimage, thisMagickImage.ToByteArray())
+                With thisMagickImage
+                    .Quality = 85
+                    .ColorSpace = ColorSpace.sRGB
+                    .Format = MagickFormat.WebP
+                    .BackgroundColor = MagickColors.White
+                End With
+                thisMagickImage.Alpha(AlphaOption.Remove)
+                thisMagickImage.Alpha(AlphaOption.Off)
+                IO.File.WriteAllBytes(outputimage, thisMagickImage.ToByteArray())
             End Using
 
             If System.IO.File.Exists(outputimage) Then
