@@ -1073,7 +1073,8 @@ Partial Public Class FrmWordToEPUB
                                     Next
                                     If inDL = True Then
                                         'In DL element of string of dd or dt elements where these were the first elements of the section.
-                                        ' Nothing required except to register that this string has been processed and ready for the next one
+                                        ' No element precedes them, so the dl goes first in the section.
+                                        SecondLev.AddFirst(dlElement)
                                         inDL = False
                                     End If
                                 End If

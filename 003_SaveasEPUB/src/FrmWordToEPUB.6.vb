@@ -791,7 +791,8 @@ Partial Public Class FrmWordToEPUB
                                     End If
                                 Next
                                 If inddList Then
-                                    'Finished reversing but still in list so nothing to do
+                                    'Finished reversing but still in list: the items opened the section, so the dl goes first
+                                    section.AddFirst(xElt)
                                     inddList = False
                                 End If
                             End If

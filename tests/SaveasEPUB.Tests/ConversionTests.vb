@@ -160,6 +160,8 @@ Public Class ConversionTests
             Assert.Contains("<span class=""color-ff0000"">red</span>", text)
             If css <> "" Then Assert.Contains(".color-ff0000 { color: #FF0000; }", css)
             Assert.Contains("<p class=""note"">Mapped paragraph.</p>", text)
+            ' A definition list right after an empty heading, which is dropped, opens its section
+            If epub Then Assert.Contains("<dl><dt>Term</dt><dd>Meaning</dd></dl>", text)
             Assert.DoesNotMatch("@@|@begin|@end|{!|!}|<b>|<i>", text)
         Next
     End Sub
@@ -177,7 +179,7 @@ Public Class ConversionTests
             "::: {custom-style=""Part Title""}" & vbLf & "Part heading" & vbLf & ":::" & vbLf & vbLf & "::: {custom-style=""Book Part""}" & vbLf & "Book heading" & vbLf & ":::" & vbLf & vbLf & "A [bold]{custom-style=""Strong""} [italic]{custom-style=""Emphasis""} end." & vbLf & vbLf & "![A blue sky](sky.png)" & vbLf & vbLf &
             "| Name | Value |" & vbLf & "|------|-------|" & vbLf & "| a    | 1     |" & vbLf & vbLf & ": Numbers" & vbLf & vbLf &
             "A [" & LongText & "]{custom-style=""Strong""} and [" & LongText & "]{custom-style=""Emphasis""} word, [mapped]{custom-style=""Key Word""} and [red]{custom-style=""Red""}." & vbLf & vbLf &
-            "::: {custom-style=""Note""}" & vbLf & "Mapped paragraph." & vbLf & ":::" & vbLf)
+            "::: {custom-style=""Note""}" & vbLf & "Mapped paragraph." & vbLf & ":::" & vbLf & vbLf & "#" & vbLf & vbLf & "{!{dt}!}Term{!{/dt}!}" & vbLf & vbLf & "{!{dd}!}Meaning{!{/dd}!}" & vbLf)
         Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(docx, True)
             Dim paras = doc.MainDocumentPart.Document.Body.Descendants(Of W.Paragraph).ToList
             paras.First(Function(p) p.InnerText = "Ruby").AppendChild(New W.Run(New W.Ruby(New W.RubyContent(New W.Run(New W.Text("kan"))), New W.RubyBase(New W.Run(New W.Text("KAN"))))))
