@@ -512,11 +512,12 @@ Partial Public Class FrmWordToEPUB
                     Next
                 End If
 
-                ' Each pass turns the first remaining "{{{{" into a page break. The cursor
-                ' moves only when a marker has no closing within reach (by 10) or when none
-                ' are left (jump to the end), so the loop always ends.
+                ' Each pass turns the first remaining "{{{{" after the cursor into a page break.
+                ' The cursor moves only when a marker has no closing within reach (onto that
+                ' marker, so the search goes on past it) or when none are left (jump to the
+                ' end), so the loop always ends.
                 Do While ChapterNumberReplacementString < HeadingID.Length  ' go through and find all the page numbers
-                    p = InStr(HeadingID, EndOfTheFile)
+                    p = InStr(ChapterNumberReplacementString + 1, HeadingID, EndOfTheFile)
                     If p > 0 Then
                         q = 20
                         Rest = ""
@@ -529,14 +530,14 @@ Partial Public Class FrmWordToEPUB
                         Loop
                         If InStr(Rest, EndOfFileToHere) > 0 Then
                             If Microsoft.VisualBasic.Left(Rest, 7) = "<br />" & vbLf Then
-                                Rest = Microsoft.VisualBasic.Right(Rest, 30 - Microsoft.VisualBasic.Len("<br />" & vbLf))
+                                Rest = Microsoft.VisualBasic.Mid(Rest, Microsoft.VisualBasic.Len("<br />" & vbLf) + 1)
                             End If
                             Rest = Microsoft.VisualBasic.Left(Rest, InStr(Rest, EndOfFileToHere) - 1)
-                            ' The length to remove is measured before tags are stripped, so
-                            ' markup inside the marker goes too. For example,
+                            ' The length to remove runs from p through the closing marker, so
+                            ' markup inside the marker, and a line break opening it, goes too. For example,
                             ' "{{{{<b>12</b>}}}}" gives Rest "<b>12</b>" (9) and q 17, and
                             ' after the next line the page number is "12".
-                            q = Microsoft.VisualBasic.Len(EndOfTheFile) + Microsoft.VisualBasic.Len(Rest) + Microsoft.VisualBasic.Len(EndOfFileToHere)
+                            q = InStr(Microsoft.VisualBasic.Mid(HeadingID, p), EndOfFileToHere) - 1 + Microsoft.VisualBasic.Len(EndOfFileToHere)
                             Rest = New Regex("<(.*?)>", RegexOptions.IgnoreCase).Replace(Rest, "")
 
                             ' if a new page number occurs at end of documents then do not put the remains of the page number in.
@@ -567,7 +568,7 @@ Partial Public Class FrmWordToEPUB
                             HeadingID = Microsoft.VisualBasic.Left(HeadingID, p - 1) & PageNumberReplacementString _
                                                                 & Microsoft.VisualBasic.Mid(HeadingID, p + q)
                         Else
-                            ChapterNumberReplacementString = ChapterNumberReplacementString + 10
+                            ChapterNumberReplacementString = p
                         End If
                     Else
                         ChapterNumberReplacementString = HeadingID.Length

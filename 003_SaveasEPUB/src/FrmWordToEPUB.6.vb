@@ -381,12 +381,12 @@ Partial Public Class FrmWordToEPUB
                 Next headingMatch
             End If
 
-            ' Each pass finds the first remaining "{{{{" from the start of the string, since
-            ' replaced markers no longer match. pdX only serves as the loop bound. It grows by 10
-            ' when no closing tag is found and jumps to the length when no opening tag is left, so
-            ' the loop always ends.
+            ' Each pass finds the first remaining "{{{{" after pdX, since replaced markers no
+            ' longer match. pdX moves onto a marker that has no closing tag, so the search goes on
+            ' past it, and jumps to the length when no opening tag is left, so the loop always
+            ' ends.
             Do While pdX < whtml.Length
-                Dim pdX2 As Integer = InStr(whtml, stTag)
+                Dim pdX2 As Integer = InStr(pdX + 1, whtml, stTag)
                 If pdX2 > 0 Then
                     ' The window after "{{{{" grows 20 characters at a time, starting at 40 and
                     ' stopping at 320.
@@ -399,13 +399,13 @@ Partial Public Class FrmWordToEPUB
                     Loop
                     If InStr(s, enTag) > 0 Then
                         'first a sense check using heuristics on the page number found to value in case this is inline code
-                        If Strings.Left(s, 7) = "<br />" & vbLf Then s = Strings.Right(s, 30 - Len("<br />" & vbLf))
+                        If Strings.Left(s, 7) = "<br />" & vbLf Then s = Mid(s, Len("<br />" & vbLf) + 1)
                         s = Strings.Left(s, InStr(s, enTag) - 1)
-                        ' rLen is measured before tags are stripped from s, so the replaced range
-                        ' covers the raw marker including any inner markup. Example: "{{{{12}}}}"
-                        ' gives 4 + 2 + 4 = 10, and Mid(pdX2 + 10) resumes after the closing
-                        ' braces.
-                        Dim rLen As Integer = Len(stTag) + Len(s) + Len(enTag)
+                        ' rLen runs from pdX2 through the closing tag, so the replaced range
+                        ' covers the raw marker including any inner markup and a line break that
+                        ' opens it. Example: "{{{{12}}}}" gives 6 + 4 = 10, and Mid(pdX2 + 10)
+                        ' resumes after the closing braces.
+                        Dim rLen As Integer = InStr(Mid(whtml, pdX2), enTag) - 1 + Len(enTag)
                         'remove any enclosed tags <anything></anything) and replace inner HTML
                         Dim objRegEx As Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex("<(.*?)>", RegexOptions.IgnoreCase)
                         s = objRegEx.Replace(s, "")
@@ -419,7 +419,7 @@ Partial Public Class FrmWordToEPUB
                         End If
                         whtml = Strings.Left(whtml, pdX2 - 1) & AnchorTag & Mid(whtml, pdX2 + rLen)
                     Else
-                        pdX += 10
+                        pdX = pdX2
                     End If
                 Else
                     pdX = whtml.Length

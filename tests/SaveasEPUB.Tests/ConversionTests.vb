@@ -207,13 +207,16 @@ Public Class ConversionTests
         For page = 1 To 4
             markdown &= "# Chapter " & page & vbLf & vbLf & "::: {custom-style=""PageNumberDAISY""}" & vbLf & page & vbLf & ":::" & vbLf & vbLf & "Page text." & vbLf & vbLf
         Next
-        Prepare(MakeDocument("paged.docx", markdown))
+        ' A marker typed in the text, opening with a line break
+        Prepare(MakeDocument("paged.docx", markdown & "{{{{\" & vbLf & "5}}}}" & vbLf))
         Main.GeneratePageNumbersFrom = "PNDAISY"
         Assert.True(Main.ConvertFromWord(True) >= 1)
         Assert.True(Main.PagesMarked)
         Dim text = ReadEntries(Path.Combine(Folder, "paged.epub"), ".xhtml")
         Assert.Contains("epub:type=""pagebreak""", text)
         Assert.Contains("id=""page2""", text)
+        Assert.Contains("id=""page5""", text)
+        Assert.DoesNotContain("}}}}", text)
         Dim pageList = ReadEntries(Path.Combine(Folder, "paged.epub"), "nav.xhtml")
         pageList = pageList.Substring(pageList.IndexOf("id=""page-list"""))
         Assert.Equal({1, 2, 3, 4}, {1, 2, 3, 4}.OrderBy(Function(page) pageList.IndexOf("#page" & page & """")))
