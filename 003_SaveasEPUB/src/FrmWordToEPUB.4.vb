@@ -76,7 +76,7 @@ Partial Public Class FrmWordToEPUB
             If EPUBmetadataSource.Trim IsNot "" Then
                 tempSource = SharedCode.ReplaceAmpersandWithPlus(EPUBmetadataSource)
             Else
-                tempSource = "Pagination source: Word document- " & EPUBmetadataTitle & ". " & EPUBmetadataCreator & ". " & EPUBmetadataDate & "."
+                tempSource = SharedCode.ReplaceAmpersandWithPlus("Pagination source: Word document- " & EPUBmetadataTitle & ". " & EPUBmetadataCreator & ". " & EPUBmetadataDate & ".")
             End If
             publicationMetadata = publicationMetadata & "<dc:source id = ""src-id"" >" & tempSource & "</dc:source>"
             ' source-of and the date below refine src-id, so the ids must stay in step with the

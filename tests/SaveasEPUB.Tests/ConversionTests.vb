@@ -210,8 +210,11 @@ Public Class ConversionTests
         ' A marker typed in the text, opening with a line break
         Prepare(MakeDocument("paged.docx", markdown & "{{{{\" & vbLf & "5}}}}" & vbLf))
         Main.GeneratePageNumbersFrom = "PNDAISY"
+        Main.EPUBmetadataTitle = "Cats & Dogs"
         Assert.True(Main.ConvertFromWord(True) >= 1)
         Assert.True(Main.PagesMarked)
+        ' The pagination source names the title
+        Assert.Contains("Word document- Cats + Dogs.", Xml.Linq.XDocument.Parse(ReadEntries(Path.Combine(Folder, "paged.epub"), ".opf")).ToString)
         Dim text = ReadEntries(Path.Combine(Folder, "paged.epub"), ".xhtml")
         Assert.Contains("epub:type=""pagebreak""", text)
         Assert.Contains("id=""page2""", text)
