@@ -682,7 +682,7 @@ Partial Public Class FrmWordToEPUB
 
                 Logger.Debug(sNewHeading)
                 rgx = New Regex("<title>(.*)</title>", RegexOptions.IgnoreCase)
-                HeadingID = rgx.Replace(HeadingID, "<title>" & sNewHeading & "</title>")
+                HeadingID = rgx.Replace(HeadingID, "<title>" & sNewHeading.Replace("$", "$$") & "</title>")
 
                 ' cover page and information page headers are usually localized from the Word Interface language
                 If sNewHeading = My.Resources.InformationAboutThisDigitalVersion Then
@@ -1009,7 +1009,7 @@ Partial Public Class FrmWordToEPUB
                                     ' preceedingHeading is cleared after any non-heading, so a
                                     ' subtitle is wrapped only when it directly follows a
                                     ' heading.
-                                    For Each ThirdLev As XElement In SecondLev.Elements() 'contents of sectionss
+                                    For Each ThirdLev As XElement In SecondLev.Elements().ToList() 'contents of sectionss
                                         If "|h1|h2|h3|h4|h5||h6|".Contains("|" & ThirdLev.Name.LocalName & "|") Then
                                             preceedingHeading = ThirdLev
                                         Else

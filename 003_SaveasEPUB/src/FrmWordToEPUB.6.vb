@@ -471,7 +471,7 @@ Partial Public Class FrmWordToEPUB
         If st <> "" Then
             logger.Debug(st)
             Dim objtReplace As Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex("<title>(.*)</title>", RegexOptions.IgnoreCase)
-            whtml = objtReplace.Replace(whtml, "<title>" & st & "</title>")
+            whtml = objtReplace.Replace(whtml, "<title>" & st.Replace("$", "$$") & "</title>")
         Else
             logger.Debug("No heading found in this file")
         End If
@@ -724,7 +724,7 @@ Partial Public Class FrmWordToEPUB
                         For Each section As XElement In rdrow.Elements
                             If section.Name.LocalName = "section" Then
                                 Dim formerXElt As XElement = Nothing
-                                For Each sectdiv As XElement In section.Elements
+                                For Each sectdiv As XElement In section.Elements.ToList
                                     'If we find a subtitle record the last element
                                     If "|h1|h2|h3|h4|h5||h6|".Contains("|" & sectdiv.Name.LocalName & "|") Then
                                         formerXElt = sectdiv
