@@ -152,6 +152,7 @@ Public Class ConversionTests
             Assert.Contains("style=""text-align:center;"">Chapter One</h1>", text)
             Assert.Contains("<p style=""text-align:center;"">Centred text.</p>", text)
             Assert.Contains("<p style=""text-align:right;"">Right text.</p>", text)
+            Assert.Contains("style=""text-align:right;"">Right heading</h2>", text)
             Assert.Contains("<h2 class=""part"">Part heading</h2>", text)
             Assert.Matches("<h1 [^>]*class=""([^""]* )?part[ ""][^>]*>Book heading</h1>", text)
             Assert.Contains("<strong>bold</strong> <em>italic</em>", text)
@@ -179,13 +180,14 @@ Public Class ConversionTests
             "::: {custom-style=""Part Title""}" & vbLf & "Part heading" & vbLf & ":::" & vbLf & vbLf & "::: {custom-style=""Book Part""}" & vbLf & "Book heading" & vbLf & ":::" & vbLf & vbLf & "A [bold]{custom-style=""Strong""} [italic]{custom-style=""Emphasis""} end." & vbLf & vbLf & "![A blue sky](sky.png)" & vbLf & vbLf &
             "| Name | Value |" & vbLf & "|------|-------|" & vbLf & "| a    | 1     |" & vbLf & vbLf & ": Numbers" & vbLf & vbLf &
             "A [" & LongText & "]{custom-style=""Strong""} and [" & LongText & "]{custom-style=""Emphasis""} word, [mapped]{custom-style=""Key Word""} and [red]{custom-style=""Red""}." & vbLf & vbLf &
-            "::: {custom-style=""Note""}" & vbLf & "Mapped paragraph." & vbLf & ":::" & vbLf & vbLf & "#" & vbLf & vbLf & "{!{dt}!}Term{!{/dt}!}" & vbLf & vbLf & "{!{dd}!}Meaning{!{/dd}!}" & vbLf)
+            "::: {custom-style=""Note""}" & vbLf & "Mapped paragraph." & vbLf & ":::" & vbLf & vbLf & "## Right heading" & vbLf & vbLf & "#" & vbLf & vbLf & "{!{dt}!}Term{!{/dt}!}" & vbLf & vbLf & "{!{dd}!}Meaning{!{/dd}!}" & vbLf)
         Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(docx, True)
             Dim paras = doc.MainDocumentPart.Document.Body.Descendants(Of W.Paragraph).ToList
             paras.First(Function(p) p.InnerText = "Ruby").AppendChild(New W.Run(New W.Ruby(New W.RubyContent(New W.Run(New W.Text("kan"))), New W.RubyBase(New W.Run(New W.Text("KAN"))))))
             For Each centred In paras.Where(Function(p) p.InnerText = "Centred text." Or p.InnerText = "Chapter One" Or p.InnerText.EndsWith(LongText))
                 centred.ParagraphProperties.Justification = New W.Justification With {.Val = W.JustificationValues.Center}
             Next
+            paras.First(Function(p) p.InnerText = "Right heading").ParagraphProperties.Justification = New W.Justification With {.Val = W.JustificationValues.Right}
             paras.First(Function(p) p.InnerText = "Right text.").ParagraphProperties.Justification = New W.Justification With {.Val = W.JustificationValues.Right}
             For Each caption In paras.Where(Function(p) p.InnerText = "A blue sky" Or p.InnerText = "Numbers")
                 caption.ParagraphProperties.ParagraphStyleId.Val = "Caption"
