@@ -169,6 +169,7 @@ Public Class ConversionTests
             Assert.Contains("style=""text-align:center;"">Chapter One</h1>", text)
             Assert.Contains("<p style=""text-align:center;"">Centred text.</p>", text)
             Assert.Contains("<p style=""text-align:right;"">Right text.</p>", text)
+            Assert.Contains("style=""text-align:right;"">Right heading</h2>", text)
             Assert.Contains("<h2 class=""part"">Part heading</h2>", text)
             Assert.Matches("<h1 [^>]*class=""([^""]* )?part[ ""][^>]*>Book heading</h1>", text)
             Assert.Contains("<strong>bold</strong> <em>italic</em>", text)
@@ -177,6 +178,8 @@ Public Class ConversionTests
             Assert.Contains("<span class=""color-ff0000"">red</span>", text)
             If css <> "" Then Assert.Contains(".color-ff0000 { color: #FF0000; }", css)
             Assert.Contains("<p class=""note"">Mapped paragraph.</p>", text)
+            ' A definition list right after an empty heading, which is dropped, opens its section
+            If epub Then Assert.Contains("<dl><dt>Term</dt><dd>Meaning</dd></dl>", text)
             Assert.DoesNotMatch("@@|@begin|@end|{!|!}|<b>|<i>", text)
         Next
     End Sub
@@ -194,13 +197,14 @@ Public Class ConversionTests
             "::: {custom-style=""Part Title""}" & vbLf & "Part heading" & vbLf & ":::" & vbLf & vbLf & "::: {custom-style=""Book Part""}" & vbLf & "Book heading" & vbLf & ":::" & vbLf & vbLf & "A [bold]{custom-style=""Strong""} [italic]{custom-style=""Emphasis""} end." & vbLf & vbLf & "![A blue sky](sky.png)" & vbLf & vbLf &
             "| Name | Value |" & vbLf & "|------|-------|" & vbLf & "| a    | 1     |" & vbLf & vbLf & ": Numbers" & vbLf & vbLf &
             "A [" & LongText & "]{custom-style=""Strong""} and [" & LongText & "]{custom-style=""Emphasis""} word, [mapped]{custom-style=""Key Word""} and [red]{custom-style=""Red""}." & vbLf & vbLf &
-            "::: {custom-style=""Note""}" & vbLf & "Mapped paragraph." & vbLf & ":::" & vbLf)
+            "::: {custom-style=""Note""}" & vbLf & "Mapped paragraph." & vbLf & ":::" & vbLf & vbLf & "## Right heading" & vbLf & vbLf & "#" & vbLf & vbLf & "{!{dt}!}Term{!{/dt}!}" & vbLf & vbLf & "{!{dd}!}Meaning{!{/dd}!}" & vbLf)
         Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(docx, True)
             Dim paras = doc.MainDocumentPart.Document.Body.Descendants(Of W.Paragraph).ToList
             paras.First(Function(p) p.InnerText = "Ruby").AppendChild(New W.Run(New W.Ruby(New W.RubyContent(New W.Run(New W.Text("kan"))), New W.RubyBase(New W.Run(New W.Text("KAN"))))))
             For Each centred In paras.Where(Function(p) p.InnerText = "Centred text." Or p.InnerText = "Chapter One" Or p.InnerText.EndsWith(LongText))
                 centred.ParagraphProperties.Justification = New W.Justification With {.Val = W.JustificationValues.Center}
             Next
+            paras.First(Function(p) p.InnerText = "Right heading").ParagraphProperties.Justification = New W.Justification With {.Val = W.JustificationValues.Right}
             paras.First(Function(p) p.InnerText = "Right text.").ParagraphProperties.Justification = New W.Justification With {.Val = W.JustificationValues.Right}
             For Each caption In paras.Where(Function(p) p.InnerText = "A blue sky" Or p.InnerText = "Numbers")
                 caption.ParagraphProperties.ParagraphStyleId.Val = "Caption"
@@ -222,13 +226,19 @@ Public Class ConversionTests
         For page = 1 To 4
             markdown &= "# Chapter " & page & vbLf & vbLf & "::: {custom-style=""PageNumberDAISY""}" & vbLf & page & vbLf & ":::" & vbLf & vbLf & "Page text." & vbLf & vbLf
         Next
-        Prepare(MakeDocument("paged.docx", markdown))
+        ' A marker typed in the text, opening with a line break
+        Prepare(MakeDocument("paged.docx", markdown & "{{{{\" & vbLf & "5}}}}" & vbLf))
         Main.GeneratePageNumbersFrom = "PNDAISY"
+        Main.EPUBmetadataTitle = "Cats & Dogs"
         Assert.True(Main.ConvertFromWord(True) >= 1)
         Assert.True(Main.PagesMarked)
+        ' The pagination source names the title
+        Assert.Contains("Word document- Cats + Dogs.", Xml.Linq.XDocument.Parse(ReadEntries(Path.Combine(Folder, "paged.epub"), ".opf")).ToString)
         Dim text = ReadEntries(Path.Combine(Folder, "paged.epub"), ".xhtml")
         Assert.Contains("epub:type=""pagebreak""", text)
         Assert.Contains("id=""page2""", text)
+        Assert.Contains("id=""page5""", text)
+        Assert.DoesNotContain("}}}}", text)
         Dim pageList = ReadEntries(Path.Combine(Folder, "paged.epub"), "nav.xhtml")
         pageList = pageList.Substring(pageList.IndexOf("id=""page-list"""))
         Assert.Equal({1, 2, 3, 4}, {1, 2, 3, 4}.OrderBy(Function(page) pageList.IndexOf("#page" & page & """")))
