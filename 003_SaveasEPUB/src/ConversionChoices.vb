@@ -844,10 +844,10 @@ Public Class ConversionChoices
             ' reports has its own skipped flag.
             If FrmWordToEPUB.skippedHeadingsH6 Then
                 'Warn the user on the tab if there are skipped headings
-                tabMoreOptions.TabPages("pageHeadings").Text = "* " & headingTabLabel
+                pageHeadings.Text = "* " & headingTabLabel
             Else
                 'No skipped headings
-                tabMoreOptions.TabPages("pageHeadings").Text = headingTabLabel
+                pageHeadings.Text = headingTabLabel
             End If
         Else
 
@@ -856,9 +856,9 @@ Public Class ConversionChoices
 
             If FrmWordToEPUB.skippedHeadings Then
                 'Warn the user about skipped headings on the heading report tab
-                tabMoreOptions.TabPages("pageHeadings").Text = "* " & headingTabLabel
+                pageHeadings.Text = "* " & headingTabLabel
             Else
-                tabMoreOptions.TabPages("pageHeadings").Text = headingTabLabel
+                pageHeadings.Text = headingTabLabel
             End If
 
         End If
@@ -1102,7 +1102,7 @@ Public Class ConversionChoices
     End Sub
 
     Private Sub tabMoreOptions_SelectedIndexChanged(sender As Object, e As EventArgs) Handles tabMoreOptions.SelectedIndexChanged
-        If tabMoreOptions.SelectedIndex = 5 Then
+        If tabMoreOptions.SelectedTab Is pageHeadings Then
             loadHeadingsReport()
         End If
     End Sub

@@ -113,6 +113,14 @@ Public Class ConversionTests
         Using zip = ZipFile.OpenRead(Path.Combine(Folder, "page.zip"))
             Assert.NotNull(zip.GetEntry(Path.Combine("page", src).Replace("/./", "/")))
         End Using
+        ' Without headings the headings tab is gone: the h6 page numbers and the tab now in its place load no report
+        Prepare(MakeDocument("noheadings.docx", "Web text." & vbLf))
+        Assert.True(ConvertThroughDialog(Sub(dialog)
+                                             dialog.radH6.Checked = True
+                                             dialog.radNoPageNumbers.Checked = True
+                                             MakeHTMLFromTheOtherFormatsTab(dialog, dialog.btnMakeHTML)
+                                         End Sub) >= 1)
+        Assert.Contains("Web text.", File.ReadAllText(Path.Combine(Folder, "noheadings", "noheadings.html")))
     End Sub
 
     <Fact>
