@@ -239,7 +239,7 @@ Partial Module SharedCode
 
     ''' <summary>
     ''' Returns 3 when the name does not end in ".odt", and 1 when a stale working file cannot be
-    ''' removed. It returns 2 when no converted file appears, and 0 on success.
+    ''' removed. It returns 2 when the copy fails or no converted file appears, and 0 on success.
     ''' </summary>
     Public Function ConvertAndCopyWriterDocumentToTemp(ByVal filename As String, ByVal tempFolder As String) As Integer
 
@@ -269,9 +269,10 @@ Partial Module SharedCode
 
         '--- Copy Writer file to temp working directory
         Try
-            System.IO.File.Copy(filename, tempFolder & "\WordToEPUB.odt")
+            System.IO.File.Copy(filename, tempFolder & "\WordToEPUB.odt", True)
         Catch ex As Exception
             VerboseMessage(ex.Message)
+            Return 2
         End Try
 
         '--- Convert odt to the useful docx format

@@ -94,6 +94,9 @@ Public Class ConversionTests
         Prepare(MakeDocument("writer.odt", "# Writer heading" & vbLf & vbLf & "Writer text." & vbLf))
         Assert.True(Main.ConvertFromWord(True) >= 1)
         Assert.Contains("Writer text.", ReadEntries(Path.Combine(Folder, "writer.epub"), ".xhtml"))
+        ' The working copy of the last document is still in the temp folder: the next document replaces it
+        Assert.Equal(0, SharedCode.ConvertAndCopyWriterDocumentToTemp(MakeDocument("writer2.odt", "Second text." & vbLf), Main.TempSpace))
+        Assert.Contains("Second text.", ReadEntries(Main.Input, "document.xml"))
     End Sub
 
     <Fact>
