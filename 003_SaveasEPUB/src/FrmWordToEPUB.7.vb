@@ -207,7 +207,7 @@ Partial Public Class FrmWordToEPUB
             buffer = tagOpenStartMarker + name + tagEndMarker
         End If
 
-        For Each element In run.ChildElements
+        For Each element In run.ChildElements.ToList()
             If element.GetType = GetType(Text) Then
                 ' Every Text child of the run is wrapped separately, so a run with two Text
                 ' elements gets two open and close tag pairs.

@@ -501,7 +501,7 @@ Partial Module SharedCode
 
         End If
         '--- Insert it
-        For Each child In run.ChildElements
+        For Each child In run.ChildElements.ToList()
             ' Only Text elements directly under the run are changed; tabs, breaks and other
             ' children are left alone. A run with two Text elements gets two separate tag pairs.
             If child.GetType Is GetType(DocumentFormat.OpenXml.Wordprocessing.Text) Then

@@ -13,8 +13,8 @@ Partial Module SharedCode
     'Get dictionary of paragraph style names and language 
     Public Function GetStylesInfo(ByVal filename As String) As Boolean
         ' Fills paraStyleLang, runStyleLang, paragraphStyles and characterStyles from the styles
-        ' part. paraStyleLang and runStyleLang must already be created, and ParaStyleID needs an
-        ' entry at index 6. Any exception ends the work and returns False.
+        ' part. paraStyleLang and runStyleLang must already be created. Any exception ends the
+        ' work and returns False.
         FrmWordToEPUB.logger.Debug("Getting styles info")
         Try
 
@@ -28,7 +28,7 @@ Partial Module SharedCode
 
             defaultParaLang = ""
 
-            Using wDoc As Package = Package.Open(filename, FileMode.Open, FileAccess.Read)
+            Using wDoc As Package = Package.Open(filename, FileMode.Open, FileAccess.Read, FileShare.Read)
                 Dim docPart As PackageRelationship =
             wDoc.GetRelationshipsByType(
                 "http://schemas.openxmlformats.org/officeDocument/2006/relationships/" &
@@ -137,7 +137,7 @@ Partial Module SharedCode
                         langTag = "bidi_"
                     Else
                         Dim langRegex3 As Regex =
-                                New Regex("<w:lang.*w:eastasia=""([^""]*).*"" \/>") ' Chinese/Japanese characters
+                                New Regex("<w:lang.*w:eastAsia=""([^""]*).*"" \/>") ' Chinese/Japanese characters
                         langMatch = langRegex3.Match(sParas)
                         If langMatch.Success Then
                             langTag = "east_"
@@ -217,7 +217,7 @@ Partial Module SharedCode
                     langMatch = langRegex2.Match(sRuns)
                     If Not langMatch.Success Then
                         ' Not found so look for East European etc language
-                        Dim langRegex3 As Regex = New Regex("<w:lang w:eastasia=""([^""]*)"" \/>")
+                        Dim langRegex3 As Regex = New Regex("<w:lang w:eastAsia=""([^""]*)"" \/>")
                         langMatch = langRegex3.Match(sRuns)
                     End If
                 End If
@@ -240,10 +240,10 @@ Partial Module SharedCode
                 Dim linkMatch As Match = linkRegex.Match(sRuns)
                 If linkMatch.Success Then
                     Dim linkedStyle As String = linkMatch.Groups(1).Value
-                    ' ParaStyleID(6) holds "|"-terminated IDs, and Contains is a plain substring
-                    ' test. Example: "Heading6|" with link "Heading6" becomes
-                    ' "Heading6|Heading6Char|".
-                    If ParaStyleID(6).Contains(linkedStyle) Then
+                    ' ParaStyleID(6) holds "|"-terminated IDs (Nothing until the heading styles are
+                    ' read), and Contains is a plain substring test. Example: "Heading6|" with link
+                    ' "Heading6" becomes "Heading6|Heading6Char|".
+                    If ParaStyleID(6) IsNot Nothing AndAlso ParaStyleID(6).Contains(linkedStyle) Then
                         ParaStyleID(6) &= rStyleID & "|"
                         FrmWordToEPUB.logger.Debug("*** New character style " & rStyleID & " added to the list for outline level 6 because it is linked to " & linkedStyle)
                     End If

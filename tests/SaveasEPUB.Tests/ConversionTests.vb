@@ -256,6 +256,29 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub DetectedChangesOfLanguageAreMarkedFromTheRunsAndTheirStyles()
+        Dim docx = MakeDocument("languages.docx", "# Chapter" & vbLf & vbLf & "English words, more of them than all the other words together." & vbLf & vbLf &
+            "::: {custom-style=""Japanese Note""}" & vbLf & "にほんご" & vbLf & ":::" & vbLf & vbLf & "A [ひらがな]{custom-style=""Japanese Word""} word." & vbLf & vbLf & "French." & vbLf)
+        Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(docx, True)
+            ' East Asian language given by a paragraph style and by a character style alone
+            For Each style In doc.MainDocumentPart.StyleDefinitionsPart.Styles.Elements(Of W.Style).Where(Function(s) s.StyleId.Value.StartsWith("Japanese"))
+                style.StyleRunProperties = New W.StyleRunProperties(New W.Languages With {.EastAsia = "ja-JP"})
+            Next
+            ' A French run with two texts, either side of a break
+            Dim french = doc.MainDocumentPart.Document.Body.Descendants(Of W.Paragraph).First(Function(p) p.InnerText = "French.")
+            french.RemoveAllChildren(Of W.Run)()
+            french.Append(New W.Run(New W.RunProperties(New W.Languages With {.Val = "fr-FR"}), New W.Text("Bonjour"), New W.Break, New W.Text("Au revoir")))
+        End Using
+        Prepare(docx)
+        Main.detectLanguages = True
+        Assert.True(Main.ConvertFromWord(True) >= 1)
+        Dim text = System.Text.RegularExpressions.Regex.Replace(ReadEntries(Main.Output, ".xhtml"), "\s+", " ")
+        For Each marked In {"ja-jp"">にほんご<", "ja-jp"">ひらがな<", "fr-fr"">Bonjour<", "fr-fr"">Au revoir<"}
+            Assert.Contains(" lang=""" & marked, text)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub CancellingTheDialogEndsWithoutOutput()
         Prepare(MakeDocument("cancelled.docx", "Nothing to see." & vbLf))
         Assert.Equal(-2, ConvertThroughDialog(Sub(dialog) dialog.btnCancel.PerformClick()))
