@@ -14,7 +14,7 @@ Partial Module SharedCode
     Public Function GetStylesInfo(ByVal filename As String) As Boolean
         ' Fills paraStyleLang, runStyleLang, paragraphStyles and characterStyles from the styles
         ' part. paraStyleLang and runStyleLang must already be created. Any exception ends the
-        ' work and returns False.
+        ' work and returns False; otherwise it returns True.
         FrmWordToEPUB.logger.Debug("Getting styles info")
         Try
 
@@ -251,9 +251,11 @@ Partial Module SharedCode
 
             Next
 
+            blnFound = True
             Return blnFound
 
         Catch ex As Exception
+            FrmWordToEPUB.logger.Debug("Exception thrown when reading the styles: " & ex.Message)
             Return False
         End Try
     End Function

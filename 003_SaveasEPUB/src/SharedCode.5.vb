@@ -125,7 +125,7 @@ Partial Module SharedCode
             paraStyleLang.TryGetValue(prevStyleID, styleLangTag)
             For Each run In para.Descendants(Of Wordprocessing.Run)
                 runLangTag = ""
-                If Not Trim(run.InnerText) Is Nothing Then
+                If Trim(run.InnerText) <> "" Then
                     'Determine Unicde range
                     Dim runText = Trim(run.InnerText)
                     Dim runStyleName = ""
@@ -329,7 +329,7 @@ Partial Module SharedCode
                                 If runLangTag <> FrmWordToEPUB.EPUBmetadataLanguageCode And Left(runText, 2) <> "@@" Then
                                     ' The span carries the same tag in both xml:lang and lang.
                                     InsertTag(run, "span", String.Format("xml:lang=""{0}"" lang=""{0}""", runLangTag))
-                                    If Not FrmWordToEPUB.OtherLanguages.Contains(runLangTag) Then
+                                    If Not Split(FrmWordToEPUB.OtherLanguages, ", ").Contains(runLangTag) Then
                                         If FrmWordToEPUB.OtherLanguages = "" Then
                                             FrmWordToEPUB.OtherLanguages = runLangTag
                                         Else
@@ -466,7 +466,7 @@ Partial Module SharedCode
                     ' Without xml:space="preserve", a leading or trailing space in w:t is dropped
                     ' when read as WordprocessingML. Only the space character is tested, not tabs
                     ' or other white space.
-                    If combinedText(0) = Chr(32) OrElse combinedText(combinedText.Length - 1) = Chr(32) Then
+                    If combinedText.Length > 0 AndAlso (combinedText(0) = Chr(32) OrElse combinedText(combinedText.Length - 1) = Chr(32)) Then
                         Dim xmlSpaceAttr As XmlAttribute = doc.CreateAttribute("xml", "space", "http://www.w3.org/XML/1998/namespace")
                         xmlSpaceAttr.Value = "preserve"
                         wt.Attributes.Append(xmlSpaceAttr)
