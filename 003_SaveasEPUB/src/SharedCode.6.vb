@@ -39,7 +39,7 @@ Partial Module SharedCode
     ''' <param name="wordDoc">Open WordprocessingDocument</param>
     Public Sub CoalesceText(ByRef wordDoc As WordprocessingDocument)
         Try
-            Dim xmlDoc As XmlDocument = GetXmlDocument(wordDoc.MainDocumentPart.DocumentSettingsPart)
+            Dim xmlDoc As XmlDocument = New XmlDocument()
             Dim nsMgr As XmlNamespaceManager = New XmlNamespaceManager(xmlDoc.NameTable)
             nsMgr.AddNamespace("w", "http://schemas.openxmlformats.org/wordprocessingml/2006/main")
 
@@ -328,7 +328,7 @@ Partial Module SharedCode
             If prettify = True Then
                 results = XDocument.Parse(incomingXML).ToString()
             Else
-                results = XDocument.Parse(incomingXML).ToString()
+                results = XDocument.Parse(incomingXML).ToString(SaveOptions.DisableFormatting)
             End If
             Return results
 
@@ -361,12 +361,13 @@ Partial Module SharedCode
     Public Function ClipboardHistory() As Boolean
         Try
             ' Clipboard history is enabled at all times system-wide, if the EnableClipboardHistory is present and set to 1.
-            Dim clpBrd As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Clipboard", True)
-            ' A missing value reads as Nothing and counts as disabled; any exception also leads to
-            ' False.
-            If clpBrd.GetValue("EnableClipboardHistory") = 1 Then
-                Return True
-            End If
+            Using clpBrd As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Clipboard")
+                ' A missing value reads as Nothing and counts as disabled; any exception also leads to
+                ' False.
+                If clpBrd.GetValue("EnableClipboardHistory") = 1 Then
+                    Return True
+                End If
+            End Using
         Catch ex As Exception
             FrmWordToEPUB.logger.Debug("Exception when reading from the registry: " & ex.Message)
         End Try
@@ -448,15 +449,11 @@ Partial Module SharedCode
     Public Function CheckDocumentCustomProperty(fileName As String, thisProperty As String, thisValue As String) As Boolean
         Dim propValue As String
         Try
-            ' Open the document for editing.
-            Using myDoc As WordprocessingDocument = WordprocessingDocument.Open(fileName, True)
+            ' Open the document for reading.
+            Using myDoc As WordprocessingDocument = WordprocessingDocument.Open(fileName, False)
                 Dim myCustomProps As CustomFilePropertiesPart = myDoc.CustomFilePropertiesPart
-                If myCustomProps Is Nothing Then
-                    ' No custom properties? Add the part, and the collection of properties now.
-                    myCustomProps = myDoc.AddCustomFilePropertiesPart
-                    myCustomProps.Properties = New CustomProperties.Properties()
-                End If
-                Dim props As CustomProperties.Properties = myCustomProps.Properties
+                ' No custom properties part: no property is set.
+                Dim props As CustomProperties.Properties = myCustomProps?.Properties
                 If props IsNot Nothing Then
                     ' This will trigger an exception if the property exists without a value
                     Dim prop As OpenXmlElement = props.Where(Function(p) CType(p, CustomProperties.CustomDocumentProperty).Name = thisProperty).FirstOrDefault()
