@@ -104,6 +104,9 @@ Public Class ConversionTests
         Prepare(MakeDocument("writer.odt", "# Writer heading" & vbLf & vbLf & "Writer text." & vbLf))
         Assert.True(Main.ConvertFromWord(True) >= 1)
         Assert.Contains("Writer text.", ReadEntries(Path.Combine(Folder, "writer.epub"), ".xhtml"))
+        ' The working copy of the last document is still in the temp folder: the next document replaces it
+        Assert.Equal(0, SharedCode.ConvertAndCopyWriterDocumentToTemp(MakeDocument("writer2.odt", "Second text." & vbLf), Main.TempSpace))
+        Assert.Contains("Second text.", ReadEntries(Main.Input, "document.xml"))
     End Sub
 
     <Fact>
@@ -130,6 +133,14 @@ Public Class ConversionTests
                 Assert.NotNull(zip.GetEntry(Path.Combine("page", src.Groups(1).Value).Replace("/./", "/")))
             Next
         End Using
+        ' Without headings the headings tab is gone: the h6 page numbers and the tab now in its place load no report
+        Prepare(MakeDocument("noheadings.docx", "Web text." & vbLf))
+        Assert.True(ConvertThroughDialog(Sub(dialog)
+                                             dialog.radH6.Checked = True
+                                             dialog.radNoPageNumbers.Checked = True
+                                             MakeHTMLFromTheOtherFormatsTab(dialog, dialog.btnMakeHTML)
+                                         End Sub) >= 1)
+        Assert.Contains("Web text.", File.ReadAllText(Path.Combine(Folder, "noheadings", "noheadings.html")))
     End Sub
 
     <Fact>
@@ -269,6 +280,29 @@ Public Class ConversionTests
             Threading.Thread.CurrentThread.CurrentCulture = culture
         End Try
         Assert.Contains(">de-de</dc:language>", ReadEntries(Path.Combine(Folder, "nolanguage.epub"), ".opf"))
+    End Sub
+
+    <Fact>
+    Public Sub DetectedChangesOfLanguageAreMarkedFromTheRunsAndTheirStyles()
+        Dim docx = MakeDocument("languages.docx", "# Chapter" & vbLf & vbLf & "English words, more of them than all the other words together." & vbLf & vbLf &
+            "::: {custom-style=""Japanese Note""}" & vbLf & "にほんご" & vbLf & ":::" & vbLf & vbLf & "A [ひらがな]{custom-style=""Japanese Word""} word." & vbLf & vbLf & "French." & vbLf)
+        Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(docx, True)
+            ' East Asian language given by a paragraph style and by a character style alone
+            For Each style In doc.MainDocumentPart.StyleDefinitionsPart.Styles.Elements(Of W.Style).Where(Function(s) s.StyleId.Value.StartsWith("Japanese"))
+                style.StyleRunProperties = New W.StyleRunProperties(New W.Languages With {.EastAsia = "ja-JP"})
+            Next
+            ' A French run with two texts, either side of a break
+            Dim french = doc.MainDocumentPart.Document.Body.Descendants(Of W.Paragraph).First(Function(p) p.InnerText = "French.")
+            french.RemoveAllChildren(Of W.Run)()
+            french.Append(New W.Run(New W.RunProperties(New W.Languages With {.Val = "fr-FR"}), New W.Text("Bonjour"), New W.Break, New W.Text("Au revoir")))
+        End Using
+        Prepare(docx)
+        Main.detectLanguages = True
+        Assert.True(Main.ConvertFromWord(True) >= 1)
+        Dim text = System.Text.RegularExpressions.Regex.Replace(ReadEntries(Main.Output, ".xhtml"), "\s+", " ")
+        For Each marked In {"ja-jp"">にほんご<", "ja-jp"">ひらがな<", "fr-fr"">Bonjour<", "fr-fr"">Au revoir<"}
+            Assert.Contains(" lang=""" & marked, text)
+        Next
     End Sub
 
     <Fact>
