@@ -122,15 +122,15 @@ Public Class frmEPUBToWord
     ''' <summary>
     ''' Converts one EPUB with Pandoc and returns 0 only when Pandoc exits with 0 and the .docx
     ''' exists. Otherwise it returns 1 if Pandoc was still running and responding, 2 if it was
-    ''' killed or not found, 3 if it exited with 0 but wrote no file, or else Pandoc's own exit
-    ''' code. Callers count only 0 as success.
+    ''' killed, not found or could not be run, 3 if it exited with 0 but wrote no file, or else
+    ''' Pandoc's own exit code. Callers count only 0 as success.
     ''' </summary>
     Function MakeDocxFromEPUB(EPUBFile As String, docxFile As String) As Integer
         Dim PandocExe As String = Application.StartupPath & "\pandoc.exe"
         ' Looks in the program's own folder first, then the two DAISY WordToEPUB folders. The
         ' error message shows the last path tried.
         If Not File.Exists(PandocExe) Then PandocExe = My.Computer.FileSystem.SpecialDirectories.ProgramFiles & "\DAISY\WordToEPUB\pandoc.exe"
-        If Not File.Exists(PandocExe) Then PandocExe = My.Computer.FileSystem.SpecialDirectories.Programs & "\DAISY\WordToEPUB\pandoc.exe"
+        If Not File.Exists(PandocExe) Then PandocExe = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86) & "\DAISY\WordToEPUB\pandoc.exe"
         If File.Exists(PandocExe) Then
             txtAbout.Text = String.Format(My.Resources.Converting0To1, EPUBFile, docxFile)
             ' One first wait plus up to RetryTimeout more, at 250 ms each, gives about 101 × 250
@@ -202,7 +202,7 @@ Public Class frmEPUBToWord
                             MakeDocxFromEPUB = p.ExitCode
                         Else
                             If Not File.Exists(docxFile) Then
-                                MsgBox("Debugging message- pandoc exit code was 0 but the file was not created - " & Chr(34) & MakeDocxFromEPUB & Chr(34))
+                                MsgBox("Debugging message- pandoc exit code was 0 but the file was not created - " & Chr(34) & docxFile & Chr(34))
                                 MakeDocxFromEPUB = 3
                             Else
                                 MakeDocxFromEPUB = 0
@@ -212,6 +212,8 @@ Public Class frmEPUBToWord
                     p.Dispose()
                 End Using
             Catch ex As Exception
+                MsgBox(ex.Message, Title:=My.Resources.ErrorMessages)
+                Return 2
             End Try
         Else
             ' Pandoc converter exe is not found

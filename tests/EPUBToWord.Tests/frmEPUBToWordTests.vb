@@ -28,6 +28,19 @@ Public Class frmEPUBToWordTests
         Using zip = ZipFile.OpenRead(Path.Combine(Folder, "book.docx")), reader As New StreamReader(zip.GetEntry("word/document.xml").Open())
             Assert.Contains("The quick brown fox jumps over the lazy dog.", reader.ReadToEnd())
         End Using
+        ' A pandoc.exe that can't be run is a failed conversion, not a converted document.
+        Dim pandoc As String = Path.Combine(Application.StartupPath, "pandoc.exe")
+        File.Move(pandoc, pandoc & ".away")
+        Try
+            File.WriteAllText(pandoc, "not a program")
+            Using f As New frmEPUBToWord
+                f.Show()
+                Assert.Equal(2, f.MakeDocxFromEPUB(Folder & "\book.epub", Folder & "\again.docx"))
+            End Using
+        Finally
+            File.Delete(pandoc)
+            File.Move(pandoc & ".away", pandoc)
+        End Try
     End Sub
 
     <Fact>
