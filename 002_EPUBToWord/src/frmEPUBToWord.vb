@@ -5,7 +5,7 @@ Public Class frmEPUBToWord
     ''' Shown in the About box.
     ''' </summary>
     Private Const EPUBToWordVersion = "1.1.1"
-    Private Sub frmEPUBToWord_Shown(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmEPUBToWord_Load(sender As Object, e As EventArgs) Handles Me.Load
         txtAbout.Text = My.Resources.Step1guidance
         txtAbout.Select(0, 0)
 
@@ -45,10 +45,9 @@ Public Class frmEPUBToWord
                 If MsgBox(My.Resources.MultipleEPUBFilesSelected, MsgBoxStyle.OkCancel, My.Resources.EPUBToWordCreateWordDocumentsFromEPUBs) = MsgBoxResult.Ok Then
                     Dim multiConvertedNames As String = ""
                     Dim countConverted As Integer = 0
-                    For Each fname As String In dlgBrowseForEPUB.FileNames
+                    For Each Source As String In dlgBrowseForEPUB.FileNames
                         Try
-                            If File.Exists(fname) AndAlso Path.GetExtension(fname).ToLower = ".epub" Then
-                                Dim Source As String = fname
+                            If File.Exists(Source) AndAlso Path.GetExtension(Source).ToLower = ".epub" Then
                                 Dim Target As String = Path.GetDirectoryName(Source) & "\" & Path.GetFileNameWithoutExtension(Source) & ".docx"
                                 If 0 = MakeDocxFromEPUB(Source, Target) Then
                                     countConverted += 1
@@ -133,15 +132,15 @@ Public Class frmEPUBToWord
         If Not File.Exists(PandocExe) Then PandocExe = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86) & "\DAISY\WordToEPUB\pandoc.exe"
         If File.Exists(PandocExe) Then
             txtAbout.Text = String.Format(My.Resources.Converting0To1, EPUBFile, docxFile)
-            ' One first wait plus up to RetryTimeout more, at 250 ms each, gives about 101 × 250
+            ' One first wait plus up to MaxRetries more, at 250 ms each, gives about 101 × 250
             ' ms = 25.25 seconds before giving up.
-            Dim Timeouts As Integer = 250 'milliseconds
-            Dim RetryTimeout As Integer = 100
+            Dim WaitMilliseconds As Integer = 250
+            Dim MaxRetries As Integer = 100
             Dim arguments As String
             Try
                 Using p As New Process
                     Dim retry As Integer
-                    Dim y As String
+                    Dim errorText As String
                     ' Paths are quoted so spaces survive. -s makes a standalone document, and
                     ' Pandoc picks the output format from the .docx extension.
                     arguments = """" & EPUBFile & """ "
@@ -158,19 +157,19 @@ Public Class frmEPUBToWord
                     p.Start()
                     If Not p.HasExited Then
                         ' Give it chance to run/exit
-                        p.WaitForExit(Timeouts)
+                        p.WaitForExit(WaitMilliseconds)
                         retry = 1
-                        Do While retry <= RetryTimeout And p.HasExited = False
+                        Do While retry <= MaxRetries And p.HasExited = False
                             ' Adds one box per wait as a rough progress bar.
                             txtAbout.Text &= "□"
-                            p.WaitForExit(Timeouts)
+                            p.WaitForExit(WaitMilliseconds)
                             retry += 1
                         Loop
                     End If
                     ' Stderr is read only after the waits. Any text is shown to the user even if
                     ' the exit code is 0.
                     Using textReader As StreamReader = p.StandardError
-                        y = textReader.ReadToEnd()
+                        errorText = textReader.ReadToEnd()
                     End Using
                     ' Pandoc is still running after the full wait, so the conversion counts as
                     ' failed.
@@ -184,8 +183,8 @@ Public Class frmEPUBToWord
                             Return 2
                         End If
                     Else
-                        If y <> "" Then
-                            MsgBox(String.Format(My.Resources.ErrorsWhenConverting, y, EPUBFile), MsgBoxStyle.OkCancel, My.Resources.ErrorMessages)
+                        If errorText <> "" Then
+                            MsgBox(String.Format(My.Resources.ErrorsWhenConverting, errorText, EPUBFile), MsgBoxStyle.OkCancel, My.Resources.ErrorMessages)
                         End If
                         If p.ExitCode <> 0 Then
                             ' http://pandoc.org/MANUAL.html
