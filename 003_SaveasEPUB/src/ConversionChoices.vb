@@ -12,7 +12,7 @@ Public Class ConversionChoices
     Private headingTabLabel As String
     Public UserChangedCustomCoverImageOptions As Boolean    'a flag set if the user have used the cover designer to make custom changes to the cover options to make a custom cover image
 
-    Private Sub Form2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ConversionChoices_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With FrmWordToEPUB
             'Load values from the parent form
 
@@ -441,7 +441,7 @@ Public Class ConversionChoices
             ' Same rule as the TOC depth: a split level of 0 becomes 1.
             If Convert.ToInt16(.EPUBHTMLSplit) = 0 Then .EPUBHTMLSplit = 1
             ' At most one of these radios is checked; if none is, GeneratePageNumbersFrom keeps
-            ' the value it had, including a value Form2_Load did not recognise.
+            ' the value it had, including a value ConversionChoices_Load did not recognise.
             If radWordPageNumbers.Checked Then .GeneratePageNumbersFrom = "Word"
             If radHeadersFooters.Checked Then .GeneratePageNumbersFrom = "WordHeadersAndFooters"
             If radH6.Checked Then .GeneratePageNumbersFrom = "H6"
@@ -498,7 +498,7 @@ Public Class ConversionChoices
             tabMoreOptions.Enabled = True
             tabMoreOptions.Visible = True
             ' Remove first and then re-insert at the end so pageOtherOutputs appears at most once
-            ' and always as the last tab, whatever was removed in Form2_Load.
+            ' and always as the last tab, whatever was removed in ConversionChoices_Load.
             tabMoreOptions.TabPages.Remove(pageOtherOutputs)
             If My.Settings.OfferOtherFormats Then
                 tabMoreOptions.TabPages.Insert(tabMoreOptions.TabPages.Count, pageOtherOutputs) ' Add at end
@@ -566,7 +566,7 @@ Public Class ConversionChoices
         End If
     End Sub
 
-    Private Sub Form2_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub ConversionChoices_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         'Handle the event where the user closes the form using the system menu (Mono also raises it, as UserClosing, when a button has already hidden the dialog)
         If e.CloseReason = CloseReason.UserClosing AndAlso Me.Visible Then
             ' Cancelling the close keeps this form instance alive for reuse; a close from the
@@ -634,7 +634,7 @@ Public Class ConversionChoices
             FrmWordToEPUB.EPUBCoverImageSource = "UseTitleAndAuthor"
 
             ' Generation is skipped unless the cover tab is in front, so changes made in code,
-            ' such as in Form2_Load, only show the placeholder.
+            ' such as in ConversionChoices_Load, only show the placeholder.
             If tabMoreOptions.SelectedTab Is pageCoverImage Then
 
                 ' Until the cover designer has been used, the cover text follows the current title
@@ -995,7 +995,7 @@ Public Class ConversionChoices
 
     Private Sub txtTitle_TextChanged(sender As Object, e As EventArgs) Handles txtTitle.TextChanged
         ' The probe opens the file, so it only runs while the button is still hidden; once shown,
-        ' later keystrokes skip it. Filling these boxes in Form2_Load also fires these handlers.
+        ' later keystrokes skip it. Filling these boxes in ConversionChoices_Load also fires these handlers.
         If btnSaveMetadataToDocument.Visible = False Then MaybeShowSaveMetadataButton()
     End Sub
 

@@ -23,7 +23,7 @@ Partial Public Class FrmSettings
     Private Sub btnResetPreferences_Click(sender As Object, e As EventArgs) Handles btnResetPreferences.Click
         ' FilePath names the user.config file, so going up two levels reaches the folder holding
         ' its version folder, and the delete clears stored settings for every version.
-        Dim settingFileName As String = Path.GetFullPath(Path.Combine(ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.PerUserRoamingAndLocal).FilePath, "..\..\"))
+        Dim settingsFolder As String = Path.GetFullPath(Path.Combine(ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.PerUserRoamingAndLocal).FilePath, "..\..\"))
 
         If (MessageBox.Show(My.Resources.ResetPreferencesToDefault, "WordToEPUB Preferences", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes) Then
 
@@ -31,7 +31,7 @@ Partial Public Class FrmSettings
             ' logged, skipping the remaining steps.
             Try
                 ' A folder that does not exist (no settings saved there yet) has nothing to delete.
-                If Directory.Exists(settingFileName) Then System.IO.Directory.Delete(settingFileName, True)
+                If Directory.Exists(settingsFolder) Then System.IO.Directory.Delete(settingsFolder, True)
                 LoadInitialSettings(True) ' writes settings to XML
                 My.Settings.Save()
                 LoadInitialSettings(False) ' reloads settings from file

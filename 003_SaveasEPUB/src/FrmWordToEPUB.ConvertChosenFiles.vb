@@ -56,10 +56,10 @@ Partial Public Class FrmWordToEPUB
                 .FileName = ""
             End With
 
-            Dim OkPressed As Boolean
+            Dim FolderDialogCancelled As Boolean
 
             Do
-                OkPressed = False
+                FolderDialogCancelled = False
                 If DlgBrowseWordFiles.ShowDialog() = DialogResult.OK Then
                     Try
                         ' A failure to remember the folder is ignored so the conversion still goes
@@ -88,9 +88,8 @@ Partial Public Class FrmWordToEPUB
                         End With
                         With Me
                             .TopMost = True
-                            ' OkPressed is True when the folder dialog is cancelled, which makes
-                            ' the loop show the file picker again.
-                            OkPressed = (DlgBrowseBatchTargetFolder.ShowDialog(Me) = DialogResult.Cancel)
+                            ' Cancelling the folder dialog makes the loop show the file picker again.
+                            FolderDialogCancelled = (DlgBrowseBatchTargetFolder.ShowDialog(Me) = DialogResult.Cancel)
                         End With
                     End If
                 Else
@@ -98,7 +97,7 @@ Partial Public Class FrmWordToEPUB
                     ' Cancelling the file picker ends the whole program.
                     Environment.Exit(0)
                 End If
-            Loop While OkPressed
+            Loop While FolderDialogCancelled
             ' For a single file the folder dialog is never shown; TargetFolder is set again later
             ' for that case from the settings or the source folder.
             TargetFolder = DlgBrowseBatchTargetFolder.SelectedPath
@@ -325,8 +324,7 @@ Partial Public Class FrmWordToEPUB
             End If
 
             'Check the file size of the ePub
-            Dim info = New FileInfo(Output)
-            Dim FileSize As Long = info.Length
+            Dim FileSize As Long = New FileInfo(Output).Length
             ' 100,000,000 bytes, that is 100 MB in decimal units.
             If FileSize > 100000000 Then
                 conversionWarnings &= My.Resources.Resources.WarningTheEPUBFileSizeIsVeryLarge100MB & vbCrLf

@@ -488,8 +488,6 @@ Partial Public Class FrmWordToEPUB
                 Dim timeOutLoop As Integer
 
 
-                Dim windir As String = Environment.GetFolderPath(Environment.SpecialFolder.System)
-
                 'Begin main process
                 logger.Debug("Start process")
                 p.Start()
@@ -803,7 +801,6 @@ Partial Public Class FrmWordToEPUB
                 Dim exitProcessCriteriaInMilliSeconds As Integer = 1000 'milliseconds to wait for process to exit
                 Dim timeOutLoop As Integer
 
-                Dim windir As String = Environment.GetFolderPath(Environment.SpecialFolder.System)
 
                 'Begin main process
                 logger.Debug("Start Pandoc HTML process")

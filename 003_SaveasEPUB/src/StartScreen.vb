@@ -26,8 +26,7 @@ Public Class StartScreen
         ' stays.
         If File.Exists(startMessageFile) Then
 
-            Dim startText As String = My.Computer.FileSystem.ReadAllText(startMessageFile)
-            txtStartMessage.Text = startText
+            txtStartMessage.Text = My.Computer.FileSystem.ReadAllText(startMessageFile)
         End If
 
         Dim startImageFile As String = Application.StartupPath & "\Custom\StartImage.png"
@@ -55,7 +54,7 @@ Public Class StartScreen
         txtVersion.Select(0, 0)
     End Sub
 
-    Private Sub txtFromDAISY_Enter(sender As Object, e As EventArgs) Handles txtStartMessage.Enter
+    Private Sub txtStartMessage_Enter(sender As Object, e As EventArgs) Handles txtStartMessage.Enter
         txtStartMessage.Select(0, 0)
     End Sub
 
@@ -79,7 +78,7 @@ Public Class StartScreen
 
     End Sub
 
-    Private Sub txtFromDAISY_TextChanged(sender As Object, e As EventArgs) Handles txtStartMessage.TextChanged
+    Private Sub txtStartMessage_TextChanged(sender As Object, e As EventArgs) Handles txtStartMessage.TextChanged
 
     End Sub
 End Class
