@@ -21,11 +21,11 @@ Partial Public Class FrmWordToEPUB
         Dim Filelist As String = "|"
         Dim MetadataFile As String = ""
         Dim p, q As Integer
-        Dim HeadingID As String = "empty"
+        Dim fileText As String = "empty"
         Dim LandmarksList As String = ""
         Dim epubworkingtext As StringBuilder
         Dim CoverPageDoc As String
-        Dim MetadataItem, SubTitleItem As String
+        Dim originalOpfText, publicationMetadata As String
         Dim objReader As StreamReader
         Dim ImageInCover As String
         Dim CoverPage As XElement
@@ -37,7 +37,7 @@ Partial Public Class FrmWordToEPUB
         Dim MediaDestinationPath As String
         Dim EmbeddedMediaStringforManifest As String = ""
         Dim DoneSomethingRequiringUpdateOfManifest As Boolean = False
-        Dim x As Integer = 0
+        Dim splitHeadingLevel As Integer = 0
         Dim ExpandedPath As String = TempSpace & "\EPUBexpanded"
 
         'remove the directory if it already exists - left lying about rom an earlier execution
@@ -62,7 +62,7 @@ Partial Public Class FrmWordToEPUB
                 If fil.Extension = ".wmf" Or fil.Extension = ".emf" Or fil.Extension = ".tif" Or fil.Extension = ".tiff" Or fil.Extension = ".bmp" _
                     Or convertAllImages And (fil.Extension = ".png" Or fil.Extension = ".gif") _
                     Or convertAllImages And EPUBDefaultImageConversionType = "WebP" And (fil.Extension = ".png" Or fil.Extension = ".jpg" Or fil.Extension = ".jpeg" Or fil.Extension = ".gif") Then
-                    Dim FilePath As String = fil.FullName & ""
+                    Dim FilePath As String = fil.FullName
                     If EPUBDefaultImageConversionType = "WebP" Then
                         Dim newFilePath As String = System.IO.Path.GetDirectoryName(FilePath) & "\" & System.IO.Path.GetFileNameWithoutExtension(FilePath) & ".webp"
                         ' On a failed conversion the original stays and nothing is marked for
@@ -116,16 +116,16 @@ Partial Public Class FrmWordToEPUB
                     CoverPageDoc = Replace(CoverPageDoc, "<link rel=""stylesheet"" type=""text/css"" href=""../styles/stylesheet1.css"" />", String.Concat("<link rel=""stylesheet"" type=""text/css"" href=""../styles/", Path.GetFileName(EPUBCSS), """ />"))
 
                     'remove epub markers (should not be any)
-                    Dim regex3 As New Regex("{!{.*?}!}", RegexOptions.IgnoreCase)
-                    CoverPageDoc = regex3.Replace(CoverPageDoc, "")
-                    Dim SW1 As New StreamWriter(FileToOpen)
+                    Dim markerRegex As New Regex("{!{.*?}!}", RegexOptions.IgnoreCase)
+                    CoverPageDoc = markerRegex.Replace(CoverPageDoc, "")
+                    Dim coverWriter As New StreamWriter(FileToOpen)
 
                     ' final check of formatting of XHTML cover page
                     CoverPageDoc = FormatXML(CoverPageDoc, My.Settings.FormatXHTML, True)
 
                     logger.Debug("New cover doc: " & vbCrLf & CoverPageDoc)
-                    SW1.WriteLine(CoverPageDoc)
-                    SW1.Close()
+                    coverWriter.WriteLine(CoverPageDoc)
+                    coverWriter.Close()
 
                 End If
             End If
@@ -139,7 +139,7 @@ Partial Public Class FrmWordToEPUB
         '(2) Fix up the text documents to be formatted properly
 
         Dim nav As String = "" ' to hold the pagelist nav as local string
-        Dim TitleStringforMetadata As String = ""
+        Dim opfText As String = ""
         Dim textfiles() As FileInfo
         Dim k As Integer
         Dim rgx As Regex
@@ -149,16 +149,16 @@ Partial Public Class FrmWordToEPUB
         Dim PreviousPara As Integer
         Dim FirstString As String
         Dim PageNumberReplacementString As String = ""
-        Dim ChapterNumberReplacementString As Integer
+        Dim pageMarkerPos As Integer
         Dim fixCaption As Boolean = False
-        Dim EndOfTheFile As String
-        Dim EndOfFileToHere As String
+        Dim pageMarkerStart As String
+        Dim pageMarkerEnd As String
         Dim titleitem As String
         Dim HTMLtitle As String
         Dim lines() As String
         Dim line As String
         Dim aCount As Integer = 1
-        Dim ln3 As Integer = 1
+        Dim asideCount As Integer = 1
         Dim workingstring As String
 
         epubworkingtext = New StringBuilder()
@@ -244,42 +244,42 @@ Partial Public Class FrmWordToEPUB
             Next
 
             ' From here on the file is handled as a plain string for regex work.
-            HeadingID = epubworkingtext.ToString
+            fileText = epubworkingtext.ToString
             ' A heading whose style is mapped to a class keeps the class: '<p class="x">@@[Heading2]@@' becomes '<h2 class="x">'.
-            HeadingID = Regex.Replace(HeadingID, "<p( [^>]*)>@@\[Heading([1-9])\]@@", "<h$2$1>")
+            fileText = Regex.Replace(fileText, "<p( [^>]*)>@@\[Heading([1-9])\]@@", "<h$2$1>")
 
             ' put the language code into the XHTML
-            Dim removeheader2 As New Regex("<html .*>", RegexOptions.Multiline)
-            HeadingID = removeheader2.Replace(HeadingID, "<html xmlns=""http://www.w3.org/1999/xhtml"" " _
+            Dim htmlTagRegex As New Regex("<html .*>", RegexOptions.Multiline)
+            fileText = htmlTagRegex.Replace(fileText, "<html xmlns=""http://www.w3.org/1999/xhtml"" " _
                                                          & "xmlns:epub=""http://www.idpf.org/2007/ops"" xml:lang=""" _
                                                          & EPUBmetadataLanguageCode & """ lang=""" _
                                                          & EPUBmetadataLanguageCode & """  " & PageDirectionText & " >")
 
             ' handle @FirstSplitHere@
-            If InStr(HeadingID, "@FirstSplitHere@") > 0 Then Logger.Debug("First split found")
+            If InStr(fileText, "@FirstSplitHere@") > 0 Then Logger.Debug("First split found")
             ' EPUBHTMLSplit sets the deepest level (1 to 3) whose heading may be joined to the
             ' split paragraph.
-            If InStr(HeadingID, "@FirstSplitHere@") > 0 Then
+            If InStr(fileText, "@FirstSplitHere@") > 0 Then
 
                 ' capture the highest level headings between start of file and the FirstSplitHere marker
                 workingstring = ""
-                lines = Split(HeadingID, vbLf)
+                lines = Split(fileText, vbLf)
                 For Each line In lines
                     ' On each line, h1 is tested before h2 and h3. The first line with any
-                    ' allowed closing tag ends the scan, and x records its level.
+                    ' allowed closing tag ends the scan, and splitHeadingLevel records its level.
                     If EPUBHTMLSplit > 0 And line.Contains("</h1>") Then
                         workingstring = line
-                        x = 1
+                        splitHeadingLevel = 1
                         Exit For
                     End If
                     If EPUBHTMLSplit > 1 And line.Contains("</h2>") Then
                         workingstring = line
-                        x = 2
+                        splitHeadingLevel = 2
                         Exit For
                     End If
                     If EPUBHTMLSplit > 2 And line.Contains("</h3>") Then
                         workingstring = line
-                        x = 3
+                        splitHeadingLevel = 3
                         Exit For
                     End If
                 Next
@@ -290,32 +290,32 @@ Partial Public Class FrmWordToEPUB
                     Logger.Debug("Found heading split : " & workingstring)
                     ' For example, "<h1>Part</h1>" is removed here, and "<p>@FirstSplitHere@
                     ' continued</p>" ends up as "<h1>Part continued</h1>".
-                    HeadingID = HeadingID.Replace(workingstring, "") ' remove the earlier higher level heading from the string that will be continued in the line anyway
+                    fileText = fileText.Replace(workingstring, "") ' remove the earlier higher level heading from the string that will be continued in the line anyway
                     ' extract the stripped text from the higher level heading
                     workingstring = New Regex("<h[1-3].*?>(.*)</h[1-3]>", RegexOptions.IgnoreCase).Replace(workingstring, "$1")
                     ' transform the paragraph containing the split into a heading
-                    HeadingID = New Regex("<p>(.*)@FirstSplitHere@(.*)</p>", RegexOptions.None).Replace(HeadingID, "<h" & x & ">$1@FirstSplitHere@$2</h" & x & ">")
+                    fileText = New Regex("<p>(.*)@FirstSplitHere@(.*)</p>", RegexOptions.None).Replace(fileText, "<h" & splitHeadingLevel & ">$1@FirstSplitHere@$2</h" & splitHeadingLevel & ">")
                     ' put the stripped text from the earlier higher level heading in front of the line in which the FirstSplitHere occurs
                     ' the result is that thw heading gets put back in the TOC. 
-                    HeadingID = HeadingID.Replace("@FirstSplitHere@", workingstring)
+                    fileText = fileText.Replace("@FirstSplitHere@", workingstring)
                 End If
             End If
             ' Any marker still left is removed, whether or not a heading was joined.
-            HeadingID = HeadingID.Replace("@FirstSplitHere@", "")
+            fileText = fileText.Replace("@FirstSplitHere@", "")
 
             ' replace any asides in headings
-            While InStr(HeadingID, "<aside>") > 0
-                HeadingID = Replace(HeadingID, "<aside>", "<aside aria-label=""" & LocalDocumentText(EPUBmetadataLanguageCode, "aside") & " " & ln3 & """>", 1, 1)
-                ln3 = ln3 + 1
+            While InStr(fileText, "<aside>") > 0
+                fileText = Replace(fileText, "<aside>", "<aside aria-label=""" & LocalDocumentText(EPUBmetadataLanguageCode, "aside") & " " & asideCount & """>", 1, 1)
+                asideCount = asideCount + 1
             End While
 
             'pandoc writes a column width themesetting in tables. This supresses it so that all tables have the same properties. Tables are wider in MS Word than browser screens. 
-            HeadingID = HeadingID.Replace("<table style=""width:100%;"">", "<table>")
+            fileText = fileText.Replace("<table style=""width:100%;"">", "<table>")
 
 
             ' fix captions
             ' except covers and figures with just an image in them
-            CaptionStart = InStr(HeadingID, "@@@CAPTION@@@")
+            CaptionStart = InStr(fileText, "@@@CAPTION@@@")
             While CaptionStart > 0
 
                 fixCaption = False
@@ -325,42 +325,42 @@ Partial Public Class FrmWordToEPUB
                 ' last 47 characters are kept, giving 87. The marker is always removed here,
                 ' so every pass shortens the text and the loop ends even when no caption rule
                 ' below applies. Such a caption stays an ordinary paragraph.
-                HeadingID = Microsoft.VisualBasic.Left(HeadingID, CaptionStart - 1) & Microsoft.VisualBasic.Right(HeadingID, HeadingID.Length - CaptionStart - 12)
+                fileText = Microsoft.VisualBasic.Left(fileText, CaptionStart - 1) & Microsoft.VisualBasic.Right(fileText, fileText.Length - CaptionStart - 12)
                 ' After the cut, CaptionStart read as a 0-based index points one past the
                 ' caption text, at the "<" of its closing </p>. The caption paragraph is
                 ' therefore the last "<p>" before it.
-                PreviousPara = HeadingID.LastIndexOf("<p>", CaptionStart)
+                PreviousPara = fileText.LastIndexOf("<p>", CaptionStart)
                 ' The caption text runs from just after "<p>" up to where the marker was, so
                 ' the marker is expected at the very end of the caption paragraph.
-                ExtractedNonImageCaption = HeadingID.Substring(PreviousPara + 3, CaptionStart - PreviousPara - 4)
+                ExtractedNonImageCaption = fileText.Substring(PreviousPara + 3, CaptionStart - PreviousPara - 4)
 
                 ' is next an image?
-                If Not fixCaption AndAlso HeadingID.Substring(CaptionStart + 3, 14) = vbLf & "<p><img src=""" Then
+                If Not fixCaption AndAlso fileText.Substring(CaptionStart + 3, 14) = vbLf & "<p><img src=""" Then
                     ' Skips the line feed and "<p>" to land on "<img".
                     Dim tagStart As Integer = CaptionStart + 7
-                    Dim tagEnd As Integer = HeadingID.IndexOf(">", tagStart + 4)
-                    Dim SrcImgLink As String = HeadingID.Substring(tagStart, tagEnd - tagStart + 1)
+                    Dim tagEnd As Integer = fileText.IndexOf(">", tagStart + 4)
+                    Dim SrcImgLink As String = fileText.Substring(tagStart, tagEnd - tagStart + 1)
                     Dim newFigure As String = "<figure><figcaption>" & ExtractedNonImageCaption & "</figcaption>" & SrcImgLink & "</figure>"
                     ' When the image is alone in its paragraph, its "</p>" (ending at
                     ' tagEnd+4) is dropped too. Otherwise the text after the image stays in a
                     ' reopened paragraph after the figure.
-                    If HeadingID.Substring(tagEnd + 1, 4) = "</p>" Then
+                    If fileText.Substring(tagEnd + 1, 4) = "</p>" Then
                         ' Everything from the caption's "<p>" to the end of the image
                         ' paragraph is replaced by the figure, with the caption first.
-                        HeadingID = Microsoft.VisualBasic.Left(HeadingID, PreviousPara) & newFigure & Microsoft.VisualBasic.Right(HeadingID, HeadingID.Length - tagEnd - 5)
+                        fileText = Microsoft.VisualBasic.Left(fileText, PreviousPara) & newFigure & Microsoft.VisualBasic.Right(fileText, fileText.Length - tagEnd - 5)
                     Else
-                        HeadingID = Microsoft.VisualBasic.Left(HeadingID, PreviousPara) & newFigure & "<p>" & Microsoft.VisualBasic.Right(HeadingID, HeadingID.Length - tagEnd - 1)
+                        fileText = Microsoft.VisualBasic.Left(fileText, PreviousPara) & newFigure & "<p>" & Microsoft.VisualBasic.Right(fileText, fileText.Length - tagEnd - 1)
                     End If
                     fixCaption = True
                 End If
 
                 ' The 9 characters (quote, space, "/>", "</p>" and a line feed) mean the line
                 ' before the caption ends with a self-closed image inside a paragraph.
-                If Not fixCaption AndAlso HeadingID.Substring(PreviousPara - 9, 9) = """ /></p>" & vbLf Then
-                    Dim tagCap As Integer = HeadingID.LastIndexOf("<p>", PreviousPara - 9)
+                If Not fixCaption AndAlso fileText.Substring(PreviousPara - 9, 9) = """ /></p>" & vbLf Then
+                    Dim tagCap As Integer = fileText.LastIndexOf("<p>", PreviousPara - 9)
                     ' The length stops one short of PreviousPara to leave out the line feed
                     ' between the two paragraphs.
-                    Dim ParaBeforeCaption As String = HeadingID.Substring(tagCap, PreviousPara - tagCap - 1)
+                    Dim ParaBeforeCaption As String = fileText.Substring(tagCap, PreviousPara - tagCap - 1)
                     Dim tagStart As Integer = ParaBeforeCaption.LastIndexOf("<img src=""")
                     If tagStart > -1 Then
                         ' Drops the trailing "</p>" (4 characters) so only the image tag
@@ -375,7 +375,7 @@ Partial Public Class FrmWordToEPUB
                             ' tagStart is relative to ParaBeforeCaption, which starts at
                             ' tagCap, so this is the paragraph's text before the image,
                             ' including its "<p>".
-                            Dim Start As String = HeadingID.Substring(tagCap, tagStart)
+                            Dim Start As String = fileText.Substring(tagCap, tagStart)
                             Dim StartPara As String = ""
                             Dim EndPara As String = ""
                             ' Text ahead of the image is kept as a paragraph inside the
@@ -384,7 +384,7 @@ Partial Public Class FrmWordToEPUB
                             Dim newFigure As String = "<figure>" & StartPara & SrcImgLink & EndPara & "<figcaption>" & ExtractedNonImageCaption & "</figcaption></figure>"
                             ' Replaces from the image paragraph through the caption's "</p>".
                             ' The remainder starts at the line feed after it.
-                            HeadingID = Microsoft.VisualBasic.Left(HeadingID, tagCap) & newFigure & Microsoft.VisualBasic.Right(HeadingID, HeadingID.Length - CaptionStart - 3)
+                            fileText = Microsoft.VisualBasic.Left(fileText, tagCap) & newFigure & Microsoft.VisualBasic.Right(fileText, fileText.Length - CaptionStart - 3)
                             fixCaption = True
                         End If
                     End If
@@ -392,20 +392,20 @@ Partial Public Class FrmWordToEPUB
 
                 ' The 8 characters are a line feed and "<table>", meaning the table directly
                 ' follows the caption.
-                If Not fixCaption AndAlso HeadingID.Substring(CaptionStart + 3, 8) = vbLf & "<table>" Then
+                If Not fixCaption AndAlso fileText.Substring(CaptionStart + 3, 8) = vbLf & "<table>" Then
                     Dim tagStart As Integer = CaptionStart + 4
                     If tagStart > -1 Then
                         ' IndexOf gives -1 when no closing tag exists, which makes tagEnd 7;
                         ' hence the > 8 test. Otherwise tagEnd is just past "</table>".
-                        Dim tagEnd As Integer = HeadingID.IndexOf("</table>", tagStart) + 8
+                        Dim tagEnd As Integer = fileText.IndexOf("</table>", tagStart) + 8
                         If tagEnd > 8 Then
                             ' Takes the table plus the one character after "</table>".
                             ' Right(..., Length-7) then drops the opening "<table>" so the
                             ' table can be rewritten with the caption as its first child.
-                            Dim TableMaterial As String = HeadingID.Substring(tagStart, tagEnd - tagStart + 1)
+                            Dim TableMaterial As String = fileText.Substring(tagStart, tagEnd - tagStart + 1)
                             Dim newTable As String = "<table><caption>" & ExtractedNonImageCaption & "</caption>" _
                                                      & Microsoft.VisualBasic.Right(TableMaterial, TableMaterial.Length - 7)
-                            HeadingID = Microsoft.VisualBasic.Left(HeadingID, PreviousPara) & newTable & Microsoft.VisualBasic.Right(HeadingID, HeadingID.Length - tagEnd - 1)
+                            fileText = Microsoft.VisualBasic.Left(fileText, PreviousPara) & newTable & Microsoft.VisualBasic.Right(fileText, fileText.Length - tagEnd - 1)
                         End If
                         ' Set even when no closing tag was found, so the rule for a table
                         ' before the caption is not tried for this caption.
@@ -415,31 +415,31 @@ Partial Public Class FrmWordToEPUB
 
                 ' "</table>" plus a line feed (9 characters) means the table directly precedes
                 ' the caption paragraph.
-                If Not fixCaption AndAlso HeadingID.Substring(PreviousPara - 9, 9) = "</table>" & vbLf Then
-                    Dim tagTbl As Integer = HeadingID.LastIndexOf("<table>", PreviousPara - 9)
+                If Not fixCaption AndAlso fileText.Substring(PreviousPara - 9, 9) = "</table>" & vbLf Then
+                    Dim tagTbl As Integer = fileText.LastIndexOf("<table>", PreviousPara - 9)
                     If tagTbl > -1 Then
                         ' Stops before the line feed ahead of the caption paragraph. The
                         ' caption paragraph itself is replaced, and the text resumes at the
                         ' line feed after its "</p>".
-                        Dim TableMaterial As String = HeadingID.Substring(tagTbl, PreviousPara - tagTbl - 1)
+                        Dim TableMaterial As String = fileText.Substring(tagTbl, PreviousPara - tagTbl - 1)
                         Dim newTable As String = "<table><caption>" & ExtractedNonImageCaption & "</caption>" _
                                                  & Microsoft.VisualBasic.Right(TableMaterial, TableMaterial.Length - 7)
-                        HeadingID = Microsoft.VisualBasic.Left(HeadingID, tagTbl) & newTable & Microsoft.VisualBasic.Right(HeadingID, HeadingID.Length - CaptionStart - 3)
+                        fileText = Microsoft.VisualBasic.Left(fileText, tagTbl) & newTable & Microsoft.VisualBasic.Right(fileText, fileText.Length - CaptionStart - 3)
                         fixCaption = True
                     End If
                 End If
 
-                CaptionStart = InStr(HeadingID, "@@@CAPTION@@@")
+                CaptionStart = InStr(fileText, "@@@CAPTION@@@")
             End While
 
             ' convert the headers of tables - should be an HTML table but just in case
-            p = InStr(HeadingID, "<table>")
+            p = InStr(fileText, "<table>")
             While p > 0
-                q = InStr(p, HeadingID, "</table>")
+                q = InStr(p, fileText, "</table>")
                 ' p and q are 1-based, so this takes "<table>" through "</table>" plus one
                 ' following character (8+1). For example, p=101 and q=201 take 109 characters,
                 ' 0-based 100 to 208, and Mid(q+9) resumes at 0-based 209.
-                Dim thisTable As String = HeadingID.Substring(p - 1, q - p + 9)
+                Dim thisTable As String = fileText.Substring(p - 1, q - p + 9)
 
                 ' A caption beginning with tblHeader is a request for a header row. The
                 ' caption is dropped and each th gets scope="col".
@@ -450,7 +450,7 @@ Partial Public Class FrmWordToEPUB
                     thisTable = New Regex("(.*)<caption>tblHeader(.*)</caption>(.*)", RegexOptions.IgnoreCase).Replace(thisTable, "$1$3")
                     thisTable = New Regex("<th>", RegexOptions.IgnoreCase).Replace(thisTable, "<th scope=""col"">")
                     Logger.Debug("*** After: " & thisTable)
-                    HeadingID = Microsoft.VisualBasic.Left(HeadingID, p - 1) & thisTable & Mid(HeadingID, q + 9)
+                    fileText = Microsoft.VisualBasic.Left(fileText, p - 1) & thisTable & Mid(fileText, q + 9)
                 ElseIf thisTable.Contains("<thead>") Then
                     ' if no caption that requests a table header then remove the header row markup if necessary
                     Logger.Debug("Removing header row from table")
@@ -464,38 +464,38 @@ Partial Public Class FrmWordToEPUB
                     thisTable = thisTable.Replace("<th ", "<td ")
                     thisTable = thisTable.Replace("</th>", "</td>")
                     thisTable = thisTable.Replace("<tr class=""header"">", "<tr class=""even"">")
-                    HeadingID = Microsoft.VisualBasic.Left(HeadingID, p - 1) & thisTable & Mid(HeadingID, q + 9)
+                    fileText = Microsoft.VisualBasic.Left(fileText, p - 1) & thisTable & Mid(fileText, q + 9)
                 Else
-                    HeadingID = Microsoft.VisualBasic.Left(HeadingID, p - 1) & thisTable & Mid(HeadingID, q + 9)
+                    fileText = Microsoft.VisualBasic.Left(fileText, p - 1) & thisTable & Mid(fileText, q + 9)
                 End If
                 ' Searches on from just past the current table start. Every branch writes the
                 ' table back, so text before p keeps its positions.
-                p = InStr(p + 8, HeadingID, "<table>")
+                p = InStr(p + 8, fileText, "<table>")
             End While
 
             If GeneratePageNumbersFrom <> "NoPageNumbers" Then
                 ' make page numbers valid
-                EndOfTheFile = "{{{{"
-                EndOfFileToHere = "}}}}"
+                pageMarkerStart = "{{{{"
+                pageMarkerEnd = "}}}}"
                 ' A page marker at the very start of the title is cut out. Left keeps
                 ' everything through "<title>" (7 characters from the found position), and
                 ' Right resumes after the first "}}}}" in the file. For example, a title at 50
                 ' with "}}}}" at 60 keeps 56 characters and continues from position 64. This
                 ' relies on the title's marker holding the first closing marker of the file.
-                ChapterNumberReplacementString = InStr(HeadingID, "<title>" & EndOfTheFile, CompareMethod.Binary)
+                pageMarkerPos = InStr(fileText, "<title>" & pageMarkerStart, CompareMethod.Binary)
                 ' The value also seeds the scan cursor of the loop below; it is 0 when the
                 ' title has no leading marker.
-                If ChapterNumberReplacementString > 0 Then
-                    HeadingID = Microsoft.VisualBasic.Left(HeadingID, ChapterNumberReplacementString + 6) & Microsoft.VisualBasic.Right(HeadingID, Microsoft.VisualBasic.Len(HeadingID) - InStr(HeadingID, EndOfFileToHere) - 3)
+                If pageMarkerPos > 0 Then
+                    fileText = Microsoft.VisualBasic.Left(fileText, pageMarkerPos + 6) & Microsoft.VisualBasic.Right(fileText, Microsoft.VisualBasic.Len(fileText) - InStr(fileText, pageMarkerEnd) - 3)
                 End If
-                If Regex.Matches(HeadingID, EndOfTheFile & ".*" & EndOfFileToHere).Count > 0 Then
+                If Regex.Matches(fileText, pageMarkerStart & ".*" & pageMarkerEnd).Count > 0 Then
                     ' fix any page numbers that are not in a heading
-                    Dim workingstring0 As String = HeadingID
+                    Dim workingstring0 As String = fileText
                     ' A page marker inside a heading is moved out into its own paragraph in
                     ' front of the heading. This keeps the heading text, which feeds the title
                     ' and the TOC, free of it.
                     For Each hdr As Match In Regex.Matches(workingstring0, "<h[1-6].*?</h[1-6]>", RegexOptions.Singleline) ' go through the headings
-                        Dim matchpagenumber As MatchCollection = Regex.Matches(hdr.Value, EndOfTheFile & "(.*)" & EndOfFileToHere)
+                        Dim matchpagenumber As MatchCollection = Regex.Matches(hdr.Value, pageMarkerStart & "(.*)" & pageMarkerEnd)
                         If matchpagenumber.Count > 0 Then
                             ' Group 0 is the whole match, braces included, so the marker is
                             ' carried over unchanged. The loop below then turns it into a page
@@ -507,7 +507,7 @@ Partial Public Class FrmWordToEPUB
                             Logger.Debug("Replacement " & replacetext)
                             ' Replaces every identical copy of this heading, not only this
                             ' match.
-                            HeadingID = HeadingID.Replace(hdr.Value, replacetext)  'put the page number outside the heading
+                            fileText = fileText.Replace(hdr.Value, replacetext)  'put the page number outside the heading
                         End If
                     Next
                 End If
@@ -516,32 +516,32 @@ Partial Public Class FrmWordToEPUB
                 ' The cursor moves only when a marker has no closing within reach (onto that
                 ' marker, so the search goes on past it) or when none are left (jump to the
                 ' end), so the loop always ends.
-                Do While ChapterNumberReplacementString < HeadingID.Length  ' go through and find all the page numbers
-                    p = InStr(ChapterNumberReplacementString + 1, HeadingID, EndOfTheFile)
+                Do While pageMarkerPos < fileText.Length  ' go through and find all the page numbers
+                    p = InStr(pageMarkerPos + 1, fileText, pageMarkerStart)
                     If p > 0 Then
                         q = 20
                         Rest = ""
                         ' The window after the opening marker grows through 40, 60 and up to
                         ' 320 characters. A closing "}}}}" must lie within it, or the marker
                         ' is left as it is.
-                        Do Until InStr(Rest, EndOfFileToHere) > 0 Or q > 300
+                        Do Until InStr(Rest, pageMarkerEnd) > 0 Or q > 300
                             q = q + 20
-                            Rest = Mid(HeadingID, p + 4, q)
+                            Rest = Mid(fileText, p + 4, q)
                         Loop
-                        If InStr(Rest, EndOfFileToHere) > 0 Then
+                        If InStr(Rest, pageMarkerEnd) > 0 Then
                             If Microsoft.VisualBasic.Left(Rest, 7) = "<br />" & vbLf Then
                                 Rest = Microsoft.VisualBasic.Mid(Rest, Microsoft.VisualBasic.Len("<br />" & vbLf) + 1)
                             End If
-                            Rest = Microsoft.VisualBasic.Left(Rest, InStr(Rest, EndOfFileToHere) - 1)
+                            Rest = Microsoft.VisualBasic.Left(Rest, InStr(Rest, pageMarkerEnd) - 1)
                             ' The length to remove runs from p through the closing marker, so
                             ' markup inside the marker, and a line break opening it, goes too. For example,
                             ' "{{{{<b>12</b>}}}}" gives Rest "<b>12</b>" (9) and q 17, and
                             ' after the next line the page number is "12".
-                            q = InStr(Microsoft.VisualBasic.Mid(HeadingID, p), EndOfFileToHere) - 1 + Microsoft.VisualBasic.Len(EndOfFileToHere)
+                            q = InStr(Microsoft.VisualBasic.Mid(fileText, p), pageMarkerEnd) - 1 + Microsoft.VisualBasic.Len(pageMarkerEnd)
                             Rest = New Regex("<(.*?)>", RegexOptions.IgnoreCase).Replace(Rest, "")
 
                             ' if a new page number occurs at end of documents then do not put the remains of the page number in.
-                            If XHTMLfile.Name = "cover.xhtml" Or XHTMLfile.Name = "title_page.xhtml" Or Mid(HeadingID, p - 8, 8) = "<title> " Then
+                            If XHTMLfile.Name = "cover.xhtml" Or XHTMLfile.Name = "title_page.xhtml" Or Mid(fileText, p - 8, 8) = "<title> " Then
                                 PageNumberReplacementString = ""
                             Else
                                 If EPUBVisiblePageNumbers Then
@@ -565,13 +565,13 @@ Partial Public Class FrmWordToEPUB
 
                             ' Removes the q characters of the marker starting at p and puts
                             ' the page break in their place.
-                            HeadingID = Microsoft.VisualBasic.Left(HeadingID, p - 1) & PageNumberReplacementString _
-                                                                & Microsoft.VisualBasic.Mid(HeadingID, p + q)
+                            fileText = Microsoft.VisualBasic.Left(fileText, p - 1) & PageNumberReplacementString _
+                                                                & Microsoft.VisualBasic.Mid(fileText, p + q)
                         Else
-                            ChapterNumberReplacementString = p
+                            pageMarkerPos = p
                         End If
                     Else
-                        ChapterNumberReplacementString = HeadingID.Length
+                        pageMarkerPos = fileText.Length
                     End If
                 Loop
             End If
@@ -591,15 +591,15 @@ Partial Public Class FrmWordToEPUB
                 Dim opendelimiter As String = Microsoft.VisualBasic.Left(tag, 1)
                 ' Landmark markers are removed from the title element so they cannot end up in
                 ' the document title.
-                HeadingID = New Regex("<title>" & tag & ".*" & opendelimiter & ".*" & opendelimiter).Replace(HeadingID, "<title>")
-                p = InStr(HeadingID, "<title>" & tag, CompareMethod.Binary)
+                fileText = New Regex("<title>" & tag & ".*" & opendelimiter & ".*" & opendelimiter).Replace(fileText, "<title>")
+                p = InStr(fileText, "<title>" & tag, CompareMethod.Binary)
 
                 ' A marker at the start of a heading is moved in front of the heading as its
                 ' own paragraph. The anchor then lands before the heading and the heading text
                 ' stays clean.
-                HeadingID = New Regex("<h([1-6])(.*)>" & tag & "(.*)" & opendelimiter & "(.*)" & opendelimiter, RegexOptions.IgnoreCase).Replace(HeadingID, "<p>" & tag & "$3" & opendelimiter & "$4" & opendelimiter & "</p>" & "<h$1$2>")
+                fileText = New Regex("<h([1-6])(.*)>" & tag & "(.*)" & opendelimiter & "(.*)" & opendelimiter, RegexOptions.IgnoreCase).Replace(fileText, "<p>" & tag & "$3" & opendelimiter & "$4" & opendelimiter & "</p>" & "<h$1$2>")
 
-                Dim tagstandardlandmarks As MatchCollection = Regex.Matches(HeadingID, tag & "(.*)" & opendelimiter & "(.*)" & opendelimiter)
+                Dim tagstandardlandmarks As MatchCollection = Regex.Matches(fileText, tag & "(.*)" & opendelimiter & "(.*)" & opendelimiter)
                 If tagstandardlandmarks.Count > 0 Then
 
                     ' Matches were taken before any replacement. Each Replace below changes
@@ -614,13 +614,13 @@ Partial Public Class FrmWordToEPUB
                         ' link text.
                         If landmarktext.Contains("</span>") Then
                             landmarktext = landmarktext.Replace("</span>", "")
-                            Dim outputpagenumber As New Regex(tag & "(.*)" & opendelimiter & "(.*)" & opendelimiter, RegexOptions.IgnoreCase)
-                            HeadingID = outputpagenumber.Replace(HeadingID, "<a id=""customlandmark" & aCount & """ /></span>", 1)
+                            Dim landmarkRegex As New Regex(tag & "(.*)" & opendelimiter & "(.*)" & opendelimiter, RegexOptions.IgnoreCase)
+                            fileText = landmarkRegex.Replace(fileText, "<a id=""customlandmark" & aCount & """ /></span>", 1)
 
 
                         Else
-                            Dim outputpagenumber As New Regex(tag & "(.*)" & opendelimiter & "(.*)" & opendelimiter, RegexOptions.IgnoreCase)
-                            HeadingID = outputpagenumber.Replace(HeadingID, "<a id=""customlandmark" & aCount & """ />", 1)
+                            Dim landmarkRegex As New Regex(tag & "(.*)" & opendelimiter & "(.*)" & opendelimiter, RegexOptions.IgnoreCase)
+                            fileText = landmarkRegex.Replace(fileText, "<a id=""customlandmark" & aCount & """ />", 1)
 
                         End If
                         LandmarksList = LandmarksList _
@@ -639,7 +639,7 @@ Partial Public Class FrmWordToEPUB
             'remove empty headings
             Logger.Debug("Removing empty headings")
             rgx = New Regex("<h[1-9][^>]*></h[1-9]>", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "")
+            fileText = rgx.Replace(fileText, "")
             Dim sNewHeading As String = ""
 
             'get the title from the document
@@ -648,9 +648,9 @@ Partial Public Class FrmWordToEPUB
             ' Looks for the first closing h1 anywhere in the file, then h2, and so on up to
             ' h9. An h1 later in the file therefore wins over an earlier h2.
             Do Until sNewHeading <> "" Or q1 > 9
-                k = HeadingID.IndexOf("</h" & q1.ToString & ">")
+                k = fileText.IndexOf("</h" & q1.ToString & ">")
                 If k > 0 Then
-                    sNewHeading = Trim(Microsoft.VisualBasic.Left(HeadingID, k))
+                    sNewHeading = Trim(Microsoft.VisualBasic.Left(fileText, k))
                     rgx = New Regex("<br />", RegexOptions.IgnoreCase)
                     sNewHeading = rgx.Replace(sNewHeading, " ")
                     ' Trailing tags are peeled off and only the text after the last ">" is
@@ -682,14 +682,14 @@ Partial Public Class FrmWordToEPUB
 
                 Logger.Debug(sNewHeading)
                 rgx = New Regex("<title>(.*)</title>", RegexOptions.IgnoreCase)
-                HeadingID = rgx.Replace(HeadingID, "<title>" & sNewHeading.Replace("$", "$$") & "</title>")
+                fileText = rgx.Replace(fileText, "<title>" & sNewHeading.Replace("$", "$$") & "</title>")
 
                 ' cover page and information page headers are usually localized from the Word Interface language
                 If sNewHeading = My.Resources.InformationAboutThisDigitalVersion Then
                     MetadataFile = XHTMLfile.Name
                     Logger.Debug("The file with the metadata is " & MetadataFile)
                     rgx = New Regex("<body epub:type=""bodymatter"">", RegexOptions.IgnoreCase)
-                    HeadingID = rgx.Replace(HeadingID, "<body epub:type=""backmatter"">")
+                    fileText = rgx.Replace(fileText, "<body epub:type=""backmatter"">")
                 End If
 
 
@@ -705,104 +705,104 @@ Partial Public Class FrmWordToEPUB
             rgx = New Regex("@@rubycontent@@(.*?)@@rubybase@@(.*?)@@", RegexOptions.IgnoreCase)
             ' For example, "@@rubycontent@@A@@rubybase@@B@@" becomes
             ' "<ruby>B<rp>(</rp><rt>A</rt><rp>)</rp></ruby>".
-            HeadingID = rgx.Replace(HeadingID, "<ruby>$2<rp>(</rp><rt>$1</rt><rp>)</rp></ruby>")
+            fileText = rgx.Replace(fileText, "<ruby>$2<rp>(</rp><rt>$1</rt><rp>)</rp></ruby>")
 
             ' change alignment markers to CSS
             rgx = New Regex("<p>@@@center@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<p style=""text-align:center;"">")
+            fileText = rgx.Replace(fileText, "<p style=""text-align:center;"">")
             ' Headings keep their attributes, such as pandoc's data-number.
             rgx = New Regex("<h([1-9])([^>]*)>@@@center@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<h$1$2 style=""text-align:center;"">")
+            fileText = rgx.Replace(fileText, "<h$1$2 style=""text-align:center;"">")
             rgx = New Regex("<figcaption>@@@center@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<figcaption style=""text-align:center;"">")
+            fileText = rgx.Replace(fileText, "<figcaption style=""text-align:center;"">")
 
             rgx = New Regex("<p>@@@left@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<p style=""text-align:left;"">")
+            fileText = rgx.Replace(fileText, "<p style=""text-align:left;"">")
             rgx = New Regex("<h([1-9])([^>]*)>@@@left@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<h$1$2 style=""text-align:left;"">")
+            fileText = rgx.Replace(fileText, "<h$1$2 style=""text-align:left;"">")
             rgx = New Regex("<figcaption>@@@left@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<figcaption style=""text-align:left;"">")
+            fileText = rgx.Replace(fileText, "<figcaption style=""text-align:left;"">")
 
             rgx = New Regex("<p>@@@right@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<p style=""text-align:right;"">")
+            fileText = rgx.Replace(fileText, "<p style=""text-align:right;"">")
             rgx = New Regex("<h([1-9])([^>]*)>@@@right@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<h$1$2 style=""text-align:right;"">")
+            fileText = rgx.Replace(fileText, "<h$1$2 style=""text-align:right;"">")
             rgx = New Regex("<figcaption>@@@right@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<figcaption style=""text-align:right;"">")
+            fileText = rgx.Replace(fileText, "<figcaption style=""text-align:right;"">")
 
             ' remove any other remaining alignment markers
             rgx = New Regex("@@@center@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "")
+            fileText = rgx.Replace(fileText, "")
             rgx = New Regex("@@@left@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "")
+            fileText = rgx.Replace(fileText, "")
             rgx = New Regex("@@@right@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "")
+            fileText = rgx.Replace(fileText, "")
 
             ' OOXML does not go in for fine distinction between bold and strong and italic or emphasized.
             ' Nav just requires the regex to be replaced by the b or i form
             rgx = New Regex("<strong>", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<b>")
+            fileText = rgx.Replace(fileText, "<b>")
             rgx = New Regex("</strong>", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "</b>")
+            fileText = rgx.Replace(fileText, "</b>")
             rgx = New Regex("<em>", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<i>")
+            fileText = rgx.Replace(fileText, "<i>")
             rgx = New Regex("</em>", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "</i>")
+            fileText = rgx.Replace(fileText, "</i>")
 
             ' back to text only strong tests
             rgx = New Regex("<b><strong-w2e>(.*?)</strong-w2e></b>", RegexOptions.IgnoreCase)
             ' For example, "<strong><strong-w2e>x</strong-w2e></strong>" is
             ' "<b><strong-w2e>x</strong-w2e></b>" by now and becomes "<strong>x</strong>".
-            HeadingID = rgx.Replace(HeadingID, "<strong>$1</strong>")
+            fileText = rgx.Replace(fileText, "<strong>$1</strong>")
             rgx = New Regex("strong-w2e>", RegexOptions.IgnoreCase)
             ' Any -w2e tag not wrapped as above is renamed in place.
-            HeadingID = rgx.Replace(HeadingID, "strong>")
+            fileText = rgx.Replace(fileText, "strong>")
             rgx = New Regex("<i><emphasis-w2e>(.*?)</emphasis-w2e></i>", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<em>$1</em>")
+            fileText = rgx.Replace(fileText, "<em>$1</em>")
             rgx = New Regex("emphasis-w2e>", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "em>")
+            fileText = rgx.Replace(fileText, "em>")
 
             ' highlight where notes are endnotes or footnotes
             rgx = New Regex("role=\x22doc-noteref\x22>([a-zA-Z0-9]+)</a>", RegexOptions.IgnoreCase)
             ' Letter or digit note references get a sup inside the link.
-            HeadingID = rgx.Replace(HeadingID, "role=""doc-noteref""><sup>$1</sup></a>")
+            fileText = rgx.Replace(fileText, "role=""doc-noteref""><sup>$1</sup></a>")
 
             ' use the preferred stylesheet
-            HeadingID = Replace(HeadingID, "<link rel=""stylesheet"" type=""text/css"" href=""../styles/stylesheet1.css"" />", String.Concat("<link rel=""stylesheet"" type=""text/css"" href=""../styles/", Path.GetFileName(EPUBCSS), """ />"))
+            fileText = Replace(fileText, "<link rel=""stylesheet"" type=""text/css"" href=""../styles/stylesheet1.css"" />", String.Concat("<link rel=""stylesheet"" type=""text/css"" href=""../styles/", Path.GetFileName(EPUBCSS), """ />"))
 
             ' handle details/summary markup
             rgx = New Regex("<p>@@details@@(.*)</p>", RegexOptions.IgnoreCase)
             ' Greedy and on one line: the text after the marker up to the last "</p>" on that
             ' line becomes the summary.
-            HeadingID = rgx.Replace(HeadingID, "<details><summary>$1</summary>")
+            fileText = rgx.Replace(fileText, "<details><summary>$1</summary>")
             rgx = New Regex("<p>@@/details@@(.*)</p>", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "</details>")
+            fileText = rgx.Replace(fileText, "</details>")
 
             ' handle asides
             rgx = New Regex("<p>(.*?)@@aside@@(.*)</p>", RegexOptions.IgnoreCase)
             ' For example, "<p>Intro@@aside@@Tip</p>" becomes 'Intro<aside aria-label="Tip">'.
             ' The closing marker paragraph ends the aside.
-            HeadingID = rgx.Replace(HeadingID, "$1<aside aria-label=""$2"">")
+            fileText = rgx.Replace(fileText, "$1<aside aria-label=""$2"">")
             rgx = New Regex("<p>@@/aside@@(.*)</p>", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "</aside>")
+            fileText = rgx.Replace(fileText, "</aside>")
 
             ' add the MathML strings
             If mtMathConversions > 0 Then
-                If HeadingID.Contains(mtConvertedExpressionPlaceholder) Then
+                If fileText.Contains(mtConvertedExpressionPlaceholder) Then
                     ' Names are stored between pipes ("|a.xhtml|b.xhtml|") so the manifest
                     ' step can match whole names with "|name|".
                     Filelist = Filelist & XHTMLfile.Name & "|"
                     Logger.Debug("Adding MathML to " & XHTMLfile.Name)
-                    Dim hzmatch As Match = Regex.Match(HeadingID, "@@MathML@@(.*?)@@")
-                    While hzmatch.Success
+                    Dim placeholderMatch As Match = Regex.Match(fileText, mtConvertedExpressionPlaceholder & "(.*?)@@")
+                    While placeholderMatch.Success
 
-                        Dim mathnumber As String = hzmatch.Groups.Item(1).Value
+                        Dim mathnumber As String = placeholderMatch.Groups.Item(1).Value
                         ' The "rtf" and "error" placeholders carry no MathML and are dropped.
                         If mathnumber = "rtf" Then
-                            HeadingID = Replace(HeadingID, "@@MathML@@rtf@@", "", 1, 1)
+                            fileText = Replace(fileText, mtConvertedExpressionPlaceholder & "rtf@@", "", 1, 1)
                             Logger.Debug("MathML id " & mathnumber & " - RTF and no MathML string")
                         ElseIf mathnumber = "error" Then
-                            HeadingID = Replace(HeadingID, "@@MathML@@error@@", "", 1, 1)
+                            fileText = Replace(fileText, mtConvertedExpressionPlaceholder & "error@@", "", 1, 1)
                             Logger.Debug("MathML id " & mathnumber & " - error flagged in MathML string")
                         Else
                             ' grab the MathML from the conversion
@@ -822,11 +822,11 @@ Partial Public Class FrmWordToEPUB
                                 End If
                                 ' Replaces every copy of this id's placeholder, with an empty
                                 ' string when the MathML was empty.
-                                HeadingID = Replace(HeadingID, mtConvertedExpressionPlaceholder & mathnumber & "@@", matchText)
+                                fileText = Replace(fileText, mtConvertedExpressionPlaceholder & mathnumber & "@@", matchText)
                             End If
                         End If
                         ' Matches come from the text as it was before these replacements.
-                        hzmatch = hzmatch.NextMatch()
+                        placeholderMatch = placeholderMatch.NextMatch()
                     End While
                 End If
             Else
@@ -837,10 +837,10 @@ Partial Public Class FrmWordToEPUB
             rgx = New Regex("role=""doc-noteref""><sup>(.*?)</sup></a><sup>(.*?)</sup>", RegexOptions.IgnoreCase)
             ' Relies on the sup added for note references above. When a second sup follows the
             ' link, its text replaces the first one inside the link and the outer sup goes.
-            HeadingID = rgx.Replace(HeadingID, "role=""doc-noteref""><sup>$2</sup></a>")
+            fileText = rgx.Replace(fileText, "role=""doc-noteref""><sup>$2</sup></a>")
 
             ' if there is embedded media in the XHTML file then process these
-            Dim m1 As Match = Regex.Match(HeadingID, "@@@media@@@(.*?)@@@")
+            Dim m1 As Match = Regex.Match(fileText, "@@@media@@@(.*?)@@@")
             While m1.Success
                 ' pandoc escapes the marker's text: the file is read under its plain name.
                 EmbeddedMediaFileName = Net.WebUtility.HtmlDecode(m1.Groups(1).Value)
@@ -859,7 +859,7 @@ Partial Public Class FrmWordToEPUB
                         rgx = New Regex("@@@media@@@(.*?)@@@", RegexOptions.IgnoreCase)
                         ' Count 1 removes the first remaining placeholder. That is the one
                         ' this match came from, because earlier ones are already gone.
-                        HeadingID = rgx.Replace(HeadingID, "", 1)
+                        fileText = rgx.Replace(fileText, "", 1)
                     Else
                         ' make sure the media directory exists in the expanded EPUB directory
                         MediaDestinationPath = ""
@@ -887,11 +887,11 @@ Partial Public Class FrmWordToEPUB
                                 If (reader.TagExists) Then
 
                                     If reader(MP3ID3.FrameTypes.Comment) <> "" Then
-                                        EmbeddedMediaTitle = CStr(reader(MP3ID3.FrameTypes.Comment))
+                                        EmbeddedMediaTitle = reader(MP3ID3.FrameTypes.Comment)
                                     ElseIf reader(MP3ID3.FrameTypes.Track) <> "" Then
-                                        EmbeddedMediaTitle = CStr(reader(MP3ID3.FrameTypes.Track))
+                                        EmbeddedMediaTitle = reader(MP3ID3.FrameTypes.Track)
                                     ElseIf reader(MP3ID3.FrameTypes.Title) <> "" Then
-                                        EmbeddedMediaTitle = CStr(reader(MP3ID3.FrameTypes.Title))
+                                        EmbeddedMediaTitle = reader(MP3ID3.FrameTypes.Title)
                                     End If
                                 End If
 
@@ -915,12 +915,12 @@ Partial Public Class FrmWordToEPUB
                             rgx = New Regex("@@@media@@@(.*?)@@@", RegexOptions.IgnoreCase)
 
                             If MediaExtension = ".mp4" Then
-                                HeadingID = rgx.Replace(HeadingID, "<video src=""../video/" & escapedName & """ controls=""controls"" aria-label=""" & EmbeddedMediaTitle & """/>", 1)
+                                fileText = rgx.Replace(fileText, "<video src=""../video/" & escapedName & """ controls=""controls"" aria-label=""" & EmbeddedMediaTitle & """/>", 1)
                                 ' The id uses the count before it is raised below, so the
                                 ' first item gets the starting count.
                                 manifestItem = "<item id =""video" & embeddedVideoCount & """ href=""video/" & escapedName & """ "
                             Else
-                                HeadingID = rgx.Replace(HeadingID, "<audio src=""../audio/" & escapedName & """ controls=""controls"" aria-label=""" & EmbeddedMediaTitle & """/>", 1)
+                                fileText = rgx.Replace(fileText, "<audio src=""../audio/" & escapedName & """ controls=""controls"" aria-label=""" & EmbeddedMediaTitle & """/>", 1)
                                 manifestItem = "<item id =""audio" & embeddedAudioCount & """ href=""audio/" & escapedName & """ "
                             End If
 
@@ -953,7 +953,7 @@ Partial Public Class FrmWordToEPUB
 
                             ' if the expected media file was not extracted from the Word DOCX then just get rid of the string for the media
                             rgx = New Regex("@@@media@@@(.*?)@@@", RegexOptions.IgnoreCase)
-                            HeadingID = rgx.Replace(HeadingID, "", 1)
+                            fileText = rgx.Replace(fileText, "", 1)
                         End If
 
                     End If
@@ -963,7 +963,7 @@ Partial Public Class FrmWordToEPUB
 
                     ' if the expected media file was not extracted from the Word DOCX then just get rid of the string for the media
                     rgx = New Regex("@@@media@@@(.*?)@@@", RegexOptions.IgnoreCase)
-                    HeadingID = rgx.Replace(HeadingID, "", 1)
+                    fileText = rgx.Replace(fileText, "", 1)
 
                 End If
                 m1 = m1.NextMatch()
@@ -972,7 +972,7 @@ Partial Public Class FrmWordToEPUB
 
             'add to title page
             If EPUBAddMetadataPage Then
-                HeadingID = HeadingID.Replace("<p>@@infoplaceholder@@</p>", MetadataPageXHTML)
+                fileText = fileText.Replace("<p>@@infoplaceholder@@</p>", MetadataPageXHTML)
             End If
 
 
@@ -992,14 +992,14 @@ Partial Public Class FrmWordToEPUB
             Try
                 Dim codeBuilder As New StringBuilder()
                 ' Parsing the whole file lets the edits below work on elements. Nothing is
-                ' written back to HeadingID until the end of this block, so any exception
+                ' written back to fileText until the end of this block, so any exception
                 ' leaves out all structured changes and keeps the string edits made so far.
-                Dim xcode As XElement = XElement.Parse(HeadingID, LoadOptions.PreserveWhitespace)
+                Dim xcode As XElement = XElement.Parse(fileText, LoadOptions.PreserveWhitespace)
                 ' New elements are created in the root's namespace so they serialize as XHTML
                 ' rather than with an empty namespace.
                 Dim ns As XNamespace = xcode.Name.NamespaceName
                 ' find the subtitles in the file
-                If HeadingID.Contains("class=""subtitle""") Then
+                If fileText.Contains("class=""subtitle""") Then
                     For Each FirstLev As XElement In xcode.Elements()  'html
                         If FirstLev.Name.LocalName = "body" Then
                             For Each SecondLev As XElement In FirstLev.Elements() ' sections
@@ -1041,7 +1041,7 @@ Partial Public Class FrmWordToEPUB
                 ' NB pandoc also turns a simple abbreviation and definition into a definition list.
                 ' relocate these definition elements into a dl list
                 ' it would be really nice if this could be done under instruction from the Pandoc filters 
-                If HeadingID.Contains("<dd>") Then
+                If fileText.Contains("<dd>") Then
                     For Each FirstLev As XElement In xcode.Elements()  'html
                         If FirstLev.Name.LocalName = "body" Then
                             For Each SecondLev As XElement In FirstLev.Elements() ' sections
@@ -1150,14 +1150,13 @@ Partial Public Class FrmWordToEPUB
                         Dim styletext As String
                         ' A "[{[...]}]" block in the alt text carries shape settings. It is
                         ' cut out of the alt text and read for rotation and flips.
-                        Dim A As Match = System.Text.RegularExpressions.Regex.Match(alttext, "(.*)\[{\[(.*)\]}\](.*)")
-                        If A.Success Then
-                            Dim rotate As String = ""
+                        Dim altMatch As Match = System.Text.RegularExpressions.Regex.Match(alttext, "(.*)\[{\[(.*)\]}\](.*)")
+                        If altMatch.Success Then
                             Dim rot As String = ""
                             Dim fliph As String = ""
-                            Dim Details As String = A.Groups(2).Value
+                            Dim Details As String = altMatch.Groups(2).Value
                             ' put the clean new alt text in
-                            alttext = A.Groups(1).Value & A.Groups(3).Value
+                            alttext = altMatch.Groups(1).Value & altMatch.Groups(3).Value
                             alttext = alttext.Replace("[{[", "")
                             alttext = alttext.Replace("]}]", "")
                             i.SetAttributeValue("alt", alttext)
@@ -1173,9 +1172,9 @@ Partial Public Class FrmWordToEPUB
                             Else
                                 transform = "transform:"
                             End If
-                            A = System.Text.RegularExpressions.Regex.Match(Details, "rot=""(.*?)""") ' parse the rot= value out of the alt text
-                            If A.Success Then ' there is an rot=" attribute that <may> need stichin
-                                rot = A.Groups(1).Value
+                            altMatch = System.Text.RegularExpressions.Regex.Match(Details, "rot=""(.*?)""") ' parse the rot= value out of the alt text
+                            If altMatch.Success Then ' there is an rot=" attribute that <may> need stichin
+                                rot = altMatch.Groups(1).Value
                                 Try
                                     ' rot is in 60,000ths of a degree, so rot="5400000" alone
                                     ' gives 90 and "rotate(90deg) ". A value CInt cannot read
@@ -1188,12 +1187,12 @@ Partial Public Class FrmWordToEPUB
                             End If
                             If rot <> "" Then rot = "rotate(" & rot & "deg) "
 
-                            A = System.Text.RegularExpressions.Regex.Match(Details, "flipH=""1""") ' parse the horizontal flip out of the alt text
-                            If A.Success Then
+                            altMatch = System.Text.RegularExpressions.Regex.Match(Details, "flipH=""1""") ' parse the horizontal flip out of the alt text
+                            If altMatch.Success Then
                                 fliph = "scaleX(-1);"
                             End If
-                            A = System.Text.RegularExpressions.Regex.Match(Details, "flipV=""1""") ' parse the vertical flip out of the alt text
-                            If A.Success Then
+                            altMatch = System.Text.RegularExpressions.Regex.Match(Details, "flipV=""1""") ' parse the vertical flip out of the alt text
+                            If altMatch.Success Then
                                 If fliph = "" Then
                                     fliph = "scaleY(-1);"
                                 Else
@@ -1230,15 +1229,15 @@ Partial Public Class FrmWordToEPUB
                 Using xwriter As XmlWriter = XmlWriter.Create(codeBuilder, xws)
                     xcode.Save(xwriter)
                 End Using
-                HeadingID = "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbLf & "<!DOCTYPE html>" & vbLf & codeBuilder.ToString
+                fileText = "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbLf & "<!DOCTYPE html>" & vbLf & codeBuilder.ToString
             Catch ex As Exception
                 Logger.Debug("Exception when formatting XML: " & ex.Message)
             End Try
 
             ' Runs whether or not the XML step succeeded.
-            HeadingID = FormatXML(HeadingID, My.Settings.FormatXHTML, True)
+            fileText = FormatXML(fileText, My.Settings.FormatXHTML, True)
             ' clean up
-            File.WriteAllText(XHTMLfile.FullName, HeadingID)
+            File.WriteAllText(XHTMLfile.FullName, fileText)
 
         Next
 
@@ -1250,7 +1249,7 @@ Partial Public Class FrmWordToEPUB
         Dim EPUBcontent As String = ExpandedPath & "\EPUB\content.opf"
         If File.Exists(EPUBcontent) Then
             objReader = New StreamReader(EPUBcontent)
-            MetadataItem = objReader.ReadToEnd()
+            originalOpfText = objReader.ReadToEnd()
             objReader.Close()
             Try
                 ' The file is deleted before being rewritten. If it is still there afterwards,
@@ -1265,46 +1264,46 @@ Partial Public Class FrmWordToEPUB
                 VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_ConvertWordToEPUB_Generating_metadata_for_the_EPUB)
 
                 'generate the metadata 
-                SubTitleItem = MakePublicationMetadata()
+                publicationMetadata = MakePublicationMetadata()
                 'add the metadata to the package
-                TitleStringforMetadata = Replace(MetadataItem, "</metadata>", SubTitleItem, , , CompareMethod.Binary)
+                opfText = Replace(originalOpfText, "</metadata>", publicationMetadata, , , CompareMethod.Binary)
 
                 ' replace the language code place holder with the correct valye
                 rgx = New Regex("<package (.*)>", RegexOptions.IgnoreCase)
                 ' The package start tag must sit on one line, because the greedy match takes
                 ' everything up to its last ">".
-                TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "<package $1 xml:lang=""" & EPUBmetadataLanguageCode & """ >")
+                opfText = rgx.Replace(opfText, "<package $1 xml:lang=""" & EPUBmetadataLanguageCode & """ >")
 
                 'remove  any rubbish= 
                 rgx = New Regex("{!{.*?}!}", RegexOptions.IgnoreCase)
-                TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "")
+                opfText = rgx.Replace(opfText, "")
 
                 'remove page maker
                 If GeneratePageNumbersFrom <> "NoPageNumbers" Then
                     rgx = New Regex("{{{{(.*?)}}}}", RegexOptions.IgnoreCase)
-                    TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "")
+                    opfText = rgx.Replace(opfText, "")
                 End If
 
                 'remove ruby annotations
                 rgx = New Regex("@@rubycontent@@(.*?)@@rubybase@@(.*?)@@", RegexOptions.IgnoreCase)
-                TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "$2")
+                opfText = rgx.Replace(opfText, "$2")
 
                 'remove alignment markers
                 rgx = New Regex("@@@center@@@", RegexOptions.IgnoreCase)
-                TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "")
+                opfText = rgx.Replace(opfText, "")
                 rgx = New Regex("@@@left@@@", RegexOptions.IgnoreCase)
-                TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "")
+                opfText = rgx.Replace(opfText, "")
                 rgx = New Regex("@@@right@@@", RegexOptions.IgnoreCase)
-                TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "")
+                opfText = rgx.Replace(opfText, "")
 
-                If TitleStringforMetadata.Contains("epub-title-1") Then
+                If opfText.Contains("epub-title-1") Then
                     rgx = New Regex("<dc:title id=""epub-title-1"">(.*)</dc:title>", RegexOptions.IgnoreCase)
-                    Dim titlematch As Match = rgx.Match(TitleStringforMetadata)
+                    Dim titlematch As Match = rgx.Match(opfText)
                     If titlematch.Success Then
                         titleitem = titlematch.Groups.Item(1).Value
                     End If
                     rgx = New Regex("<dc:title id=""epub-title-2"">(.*)</dc:title>", RegexOptions.IgnoreCase)
-                    titlematch = rgx.Match(TitleStringforMetadata)
+                    titlematch = rgx.Match(opfText)
                     If titlematch.Success Then
                         HTMLtitle = titlematch.Groups.Item(1).Value
                     End If
@@ -1313,34 +1312,34 @@ Partial Public Class FrmWordToEPUB
                     If titleitem = HTMLtitle Then ' the pandoc metadata title has been obtained from the XHTML title element
                         ' If they are the same remove the second one
                         rgx = New Regex("<dc:title id=""epub-title-2"">(.*)</dc:title>", RegexOptions.IgnoreCase)
-                        TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "")
+                        opfText = rgx.Replace(opfText, "")
                     Else
                         ' if they are different then mark the first title as the main title
                         rgx = New Regex("<dc:title id=""epub-title-1"">(.*)</dc:title>", RegexOptions.IgnoreCase)
-                        TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "<dc:title id=""epub-title-1"">$1</dc:title><meta property=""title-type"" refines=""#epub-title-1"">main</meta>")
+                        opfText = rgx.Replace(opfText, "<dc:title id=""epub-title-1"">$1</dc:title><meta property=""title-type"" refines=""#epub-title-1"">main</meta>")
                     End If
                 End If
 
                 If CoverImageInline = False Then
                     Logger.Debug("attempting to remove references to cover document")
                     ' note that this also simplifies the EPUB again when there is no cover document required.
-                    TitleStringforMetadata = Replace(TitleStringforMetadata, "<item id=""cover_xhtml"" href=""text/cover.xhtml"" media-type=""application/xhtml+xml"" />", " ", , , CompareMethod.Binary)
-                    TitleStringforMetadata = Replace(TitleStringforMetadata, "<item id=""cover_xhtml"" href=""text/cover.xhtml"" media-type=""application/xhtml+xml"" properties=""svg"" />", " ", , , CompareMethod.Binary)
+                    opfText = Replace(opfText, "<item id=""cover_xhtml"" href=""text/cover.xhtml"" media-type=""application/xhtml+xml"" />", " ", , , CompareMethod.Binary)
+                    opfText = Replace(opfText, "<item id=""cover_xhtml"" href=""text/cover.xhtml"" media-type=""application/xhtml+xml"" properties=""svg"" />", " ", , , CompareMethod.Binary)
 
-                    TitleStringforMetadata = Replace(TitleStringforMetadata, "<itemref idref=""cover_xhtml"" />", " ", , , CompareMethod.Binary)
-                    TitleStringforMetadata = Replace(TitleStringforMetadata, "<reference type=""cover"" title=""Cover"" href=""text/cover.xhtml"" />", " ", , , CompareMethod.Binary)
+                    opfText = Replace(opfText, "<itemref idref=""cover_xhtml"" />", " ", , , CompareMethod.Binary)
+                    opfText = Replace(opfText, "<reference type=""cover"" title=""Cover"" href=""text/cover.xhtml"" />", " ", , , CompareMethod.Binary)
                 End If
 
                 If TitlePageInline = False Then
                     ' The title page stays in the spine, but linear="no" takes it out of the
                     ' reading order.
-                    TitleStringforMetadata = Replace(TitleStringforMetadata, "<itemref idref=""title_page_xhtml"" linear=""yes"" />", "<itemref idref=""title_page_xhtml"" linear=""no"" />", , , CompareMethod.Binary)
+                    opfText = Replace(opfText, "<itemref idref=""title_page_xhtml"" linear=""yes"" />", "<itemref idref=""title_page_xhtml"" linear=""no"" />", , , CompareMethod.Binary)
                 End If
 
                 ' add to the spine in content.opf the page scrolling direction for RTL documents
-                If EPUBPageDirection = "rtl" Then TitleStringforMetadata = Replace(TitleStringforMetadata, "<spine toc=""ncx"">", "<spine toc=""ncx"" page-progression-direction=""rtl"">", , , CompareMethod.Binary)
+                If EPUBPageDirection = "rtl" Then opfText = Replace(opfText, "<spine toc=""ncx"">", "<spine toc=""ncx"" page-progression-direction=""rtl"">", , , CompareMethod.Binary)
                 ' adjust CSS reference to refer to the correct CSS
-                TitleStringforMetadata = Replace(TitleStringforMetadata, "href=""styles/stylesheet1.css""", String.Concat("href=""styles/", Path.GetFileName(EPUBCSS), """"), , , CompareMethod.Binary)
+                opfText = Replace(opfText, "href=""styles/stylesheet1.css""", String.Concat("href=""styles/", Path.GetFileName(EPUBCSS), """"), , , CompareMethod.Binary)
 
                 ' Filelist starts as "|", so more than 1 character means at least one file
                 ' received MathML.
@@ -1349,7 +1348,7 @@ Partial Public Class FrmWordToEPUB
                     Dim newcontent As String = ""
                     ' Lines are joined back without line feeds. The formatting pass before
                     ' content.opf is written at the end reflows the file.
-                    For Each line In Regex.Split(TitleStringforMetadata, vbLf)
+                    For Each line In Regex.Split(opfText, vbLf)
                         If line.Contains("<item id=""") And Not line.Contains("properties=""mathml""") Then 'found a reference in the manifest
                             ' The +6 skips 'href="' to the first character of the value, and
                             ' the next "/" skips the folder. For example,
@@ -1365,7 +1364,7 @@ Partial Public Class FrmWordToEPUB
                         End If
                         newcontent = newcontent & line
                     Next
-                    TitleStringforMetadata = newcontent
+                    opfText = newcontent
                 End If
 
 
@@ -1377,14 +1376,14 @@ Partial Public Class FrmWordToEPUB
                     ' converted file: webp in WebP mode, else jpg.
                     Dim convertedItem As String = If(EPUBDefaultImageConversionType = "WebP", "id=""file$1_webp"" href=""media/file$1.webp"" media-type=""image/webp"" />", "id=""file$1_jpg"" href=""media/file$1.jpg"" media-type=""image/jpeg"" />")
                     rgx = New Regex("id=""file([0-9]+)_wmf"" href=""media\/file([0-9]+).wmf"" media-type=""image\/x-wmf"" />", RegexOptions.IgnoreCase)
-                    TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, convertedItem)
+                    opfText = rgx.Replace(opfText, convertedItem)
                     rgx = New Regex("id=""file([0-9]+)_emf"" href=""media\/file([0-9]+).emf"" media-type=""image\/x-emf"" />", RegexOptions.IgnoreCase)
-                    TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, convertedItem)
+                    opfText = rgx.Replace(opfText, convertedItem)
                     rgx = New Regex("id=""file([0-9]+)_tif+"" href=""media\/file([0-9]+).tif+"" media-type=""image\/tif+"" />", RegexOptions.IgnoreCase)
-                    TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, convertedItem)
+                    opfText = rgx.Replace(opfText, convertedItem)
                     ' pandoc types a bmp image/bmp or image/x-ms-bmp.
                     rgx = New Regex("id=""file([0-9]+)_bmp"" href=""media\/file([0-9]+).bmp"" media-type=""image\/(x-ms-)?bmp"" />", RegexOptions.IgnoreCase)
-                    TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, convertedItem)
+                    opfText = rgx.Replace(opfText, convertedItem)
 
 
                     ' In WebP mode these rules run after the ones above.
@@ -1392,28 +1391,28 @@ Partial Public Class FrmWordToEPUB
                         If EPUBDefaultImageConversionType = "WebP" Then
                             ' change references at default conversion
                             rgx = New Regex("id=""file([0-9]+)_jpg"" href=""media\/file([0-9]+).jpg"" media-type=""image\/jpeg"" />", RegexOptions.IgnoreCase)
-                            TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "id=""file$1_webp"" href=""media/file$1.webp"" media-type=""image/webp"" />")
+                            opfText = rgx.Replace(opfText, "id=""file$1_webp"" href=""media/file$1.webp"" media-type=""image/webp"" />")
                             rgx = New Regex("id=""file([0-9]+)_png"" href=""media\/file[0-9]+\.png"" media-type=""image\/png"" \/>", RegexOptions.IgnoreCase)
-                            TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "id=""file$1_webp"" href=""media/file$1.webp"" media-type=""image/webp"" />")
+                            opfText = rgx.Replace(opfText, "id=""file$1_webp"" href=""media/file$1.webp"" media-type=""image/webp"" />")
                             rgx = New Regex("id=""file([0-9]+)_gif"" href=""media\/file[0-9]+\.gif"" media-type=""image\/gif"" \/>", RegexOptions.IgnoreCase)
-                            TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "id=""file$1_webp"" href=""media/file$1.webp"" media-type=""image/webp"" />")
+                            opfText = rgx.Replace(opfText, "id=""file$1_webp"" href=""media/file$1.webp"" media-type=""image/webp"" />")
                             rgx = New Regex("id=""file([0-9]+)_jpg"" href=""media\/file[0-9]+\.jpg"" media-type=""image\/jpeg"" \/>", RegexOptions.IgnoreCase)
-                            TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "id=""file$1_webp"" href=""media/file$1.webp"" media-type=""image/webp"" />")
+                            opfText = rgx.Replace(opfText, "id=""file$1_webp"" href=""media/file$1.webp"" media-type=""image/webp"" />")
                             rgx = New Regex("<meta name=""cover"" content=""cover_(png|jpg)"" \/>", RegexOptions.IgnoreCase)
-                            TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "<meta content=""cover_webp"" name=""cover"" />")
+                            opfText = rgx.Replace(opfText, "<meta content=""cover_webp"" name=""cover"" />")
                             rgx = New Regex("<item properties=""cover-image"" id=""cover_png"" href=""media\/cover.png"" media-type=""image\/png"" \/>", RegexOptions.IgnoreCase)
-                            TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "<item properties=""cover-image"" id=""cover_webp"" href=""media/cover.webp"" media-type=""image/webp"" />")
+                            opfText = rgx.Replace(opfText, "<item properties=""cover-image"" id=""cover_webp"" href=""media/cover.webp"" media-type=""image/webp"" />")
                             rgx = New Regex("<item properties=""cover-image"" id=""cover_jpg"" href=""media\/cover.jpg"" media-type=""image\/jpeg"" \/>", RegexOptions.IgnoreCase)
-                            TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "<item properties=""cover-image"" id=""cover_webp"" href=""media/cover.webp"" media-type=""image/webp"" />")
+                            opfText = rgx.Replace(opfText, "<item properties=""cover-image"" id=""cover_webp"" href=""media/cover.webp"" media-type=""image/webp"" />")
                         Else
                             rgx = New Regex("id=""file([0-9]+)_png"" href=""media\/file[0-9]+\.png"" media-type=""image\/png"" \/>", RegexOptions.IgnoreCase)
-                            TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "id=""file$1_jpg"" href=""media/file$1.jpg"" media-type=""image/jpeg"" />")
+                            opfText = rgx.Replace(opfText, "id=""file$1_jpg"" href=""media/file$1.jpg"" media-type=""image/jpeg"" />")
                             rgx = New Regex("id=""file([0-9]+)_gif"" href=""media\/file[0-9]+\.gif"" media-type=""image\/gif"" \/>", RegexOptions.IgnoreCase)
-                            TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "id=""file$1_jpg"" href=""media/file$1.jpg"" media-type=""image/jpeg"" />")
+                            opfText = rgx.Replace(opfText, "id=""file$1_jpg"" href=""media/file$1.jpg"" media-type=""image/jpeg"" />")
                             rgx = New Regex("<meta name=""cover"" content=""cover_png"" \/>", RegexOptions.IgnoreCase)
-                            TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "<meta content=""cover_jpg"" name=""cover"" />")
+                            opfText = rgx.Replace(opfText, "<meta content=""cover_jpg"" name=""cover"" />")
                             rgx = New Regex("<item properties=""cover-image"" id=""cover_png"" href=""media\/cover.png"" media-type=""image\/png"" \/>", RegexOptions.IgnoreCase)
-                            TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, "<item properties=""cover-image"" id=""cover_jpg"" href=""media/cover.jpg"" media-type=""image/jpeg"" />")
+                            opfText = rgx.Replace(opfText, "<item properties=""cover-image"" id=""cover_jpg"" href=""media/cover.jpg"" media-type=""image/jpeg"" />")
                         End If
                     End If
                 End If
@@ -1422,12 +1421,12 @@ Partial Public Class FrmWordToEPUB
                 If embeddedAudioCount + embeddedVideoCount > 0 Then
                     Logger.Debug("add any embedded media to the manifest")
                     rgx = New Regex("</manifest>", RegexOptions.IgnoreCase)
-                    TitleStringforMetadata = rgx.Replace(TitleStringforMetadata, EmbeddedMediaStringforManifest & "</manifest>")
+                    opfText = rgx.Replace(opfText, EmbeddedMediaStringforManifest & "</manifest>")
                 End If
 
-                Dim SW2 As New StreamWriter(EPUBcontent)
-                SW2.WriteLine(TitleStringforMetadata)
-                SW2.Close()
+                Dim opfWriter As New StreamWriter(EPUBcontent)
+                opfWriter.WriteLine(opfText)
+                opfWriter.Close()
                 Logger.Debug("new content.opf written")
             End If
         End If
@@ -1459,24 +1458,24 @@ Partial Public Class FrmWordToEPUB
                 epubworkingtext.Replace("</body>", nav & vbCrLf & "</body>")
             End If
 
-            HeadingID = epubworkingtext.ToString ' Now deal with the string version for the rest fo the size of this file
+            fileText = epubworkingtext.ToString ' Now deal with the string version for the rest fo the size of this file
 
             ' put the designated language in and reflew the line in the new head tag
-            Dim removeheader3 As New Regex("<html .*>")
-            HeadingID = removeheader3.Replace(HeadingID, "<html xmlns=""http://www.w3.org/1999/xhtml"" " _
+            Dim htmlTagRegex As New Regex("<html .*>")
+            fileText = htmlTagRegex.Replace(fileText, "<html xmlns=""http://www.w3.org/1999/xhtml"" " _
                                 & "xmlns:epub=""http://www.idpf.org/2007/ops"" xml:lang=""" _
                                 & EPUBmetadataLanguageCode & """ lang=""" _
                                 & EPUBmetadataLanguageCode & """  " & PageDirectionText & " >")
 
             ' remove the odd mathml in object tag which ought to be there as Office Math - just needs to be stirred.
-            Dim removeheader4 As New Regex("<math(.*?)</math>", RegexOptions.IgnoreCase)
+            Dim mathElementRegex As New Regex("<math(.*?)</math>", RegexOptions.IgnoreCase)
             ' Non-greedy and without Singleline, so each math element on one line becomes the
             ' word MathSymbol. TOC entries taken from headings then hold no MathML.
-            HeadingID = removeheader4.Replace(HeadingID, "MathSymbol")
+            fileText = mathElementRegex.Replace(fileText, "MathSymbol")
 
             ' fix any ruby remaining in the file
             rgx = New Regex("@@rubycontent@@(.*?)@@rubybase@@(.*?)@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "$2")
+            fileText = rgx.Replace(fileText, "$2")
 
             ' build nav from landmarks content found
             Dim landmarksstring As String = "<nav epub:type=""landmarks"" id=""landmarks"" aria-label=""" & LocalDocumentText(EPUBmetadataLanguageCode, "landmarks") & """ hidden=""hidden"">" & vbLf
@@ -1531,21 +1530,21 @@ Partial Public Class FrmWordToEPUB
                 ' Replaces the existing landmarks nav up to "</nav>" plus the one character
                 ' after it (6+1). With no landmarks nav the start is 0, InStr throws on a
                 ' start below 1, and the catch keeps the file as it was.
-                landmarknavStart = InStr(HeadingID, "<nav epub:type=""landmarks""", CompareMethod.Binary)
-                landmarksNavEnd = InStr(landmarknavStart, HeadingID, "</nav>", CompareMethod.Binary)
-                HeadingID = Microsoft.VisualBasic.Left(HeadingID, landmarknavStart - 1) & landmarksstring & Microsoft.VisualBasic.Mid(HeadingID, landmarksNavEnd + 7)
+                landmarknavStart = InStr(fileText, "<nav epub:type=""landmarks""", CompareMethod.Binary)
+                landmarksNavEnd = InStr(landmarknavStart, fileText, "</nav>", CompareMethod.Binary)
+                fileText = Microsoft.VisualBasic.Left(fileText, landmarknavStart - 1) & landmarksstring & Microsoft.VisualBasic.Mid(fileText, landmarksNavEnd + 7)
             Catch ex As Exception
                 Logger.Debug("Exception thrown when replacing landmark section in nav doc")
             End Try
 
             'remove any rubbish
             rgx = New Regex("{![{[](.*?)}!}", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "")
+            fileText = rgx.Replace(fileText, "")
 
             If GeneratePageNumbersFrom <> "NoPageNumbers" Then
                 'remove page tag numbers
                 rgx = New Regex("{{{{(.*?)}}}}", RegexOptions.IgnoreCase)
-                HeadingID = rgx.Replace(HeadingID, "")
+                fileText = rgx.Replace(fileText, "")
             End If
 
             ' remove custom landmark tags from nav
@@ -1553,51 +1552,51 @@ Partial Public Class FrmWordToEPUB
                 Dim tag As String = My.Settings.tagLandmarkMarker.Trim
                 Dim opendelimiter As String = Microsoft.VisualBasic.Left(tag, 1)
                 ' Landmark markers carried into TOC entries from headings are removed here.
-                rgx = New Regex("" & tag & ".*" & opendelimiter & ".*" & opendelimiter)
-                HeadingID = rgx.Replace(HeadingID, "")
+                rgx = New Regex(tag & ".*" & opendelimiter & ".*" & opendelimiter)
+                fileText = rgx.Replace(fileText, "")
             End If
 
             'remove alignment markers that do not get captured within styles for whatever reason.
             rgx = New Regex("@@@center@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "")
+            fileText = rgx.Replace(fileText, "")
             rgx = New Regex("@@@left@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "")
+            fileText = rgx.Replace(fileText, "")
             rgx = New Regex("@@@right@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "")
+            fileText = rgx.Replace(fileText, "")
 
             ' find and get rid of the image tags
             q = 0
             ' Strips every img tag from these files, from "<img src=" up to its first ">".
-            Do While q < HeadingID.Length
-                p = Microsoft.VisualBasic.InStr(HeadingID, "<img src=", CompareMethod.Binary)
+            Do While q < fileText.Length
+                p = Microsoft.VisualBasic.InStr(fileText, "<img src=", CompareMethod.Binary)
                 If p > 0 Then
-                    FirstString = Microsoft.VisualBasic.Mid(HeadingID, p, Microsoft.VisualBasic.InStr(Microsoft.VisualBasic.Mid(HeadingID, p), ">", CompareMethod.Binary))
-                    HeadingID = Microsoft.VisualBasic.Left(HeadingID, p - 1) & Microsoft.VisualBasic.Mid(HeadingID, p + Microsoft.VisualBasic.Len(FirstString))
+                    FirstString = Microsoft.VisualBasic.Mid(fileText, p, Microsoft.VisualBasic.InStr(Microsoft.VisualBasic.Mid(fileText, p), ">", CompareMethod.Binary))
+                    fileText = Microsoft.VisualBasic.Left(fileText, p - 1) & Microsoft.VisualBasic.Mid(fileText, p + Microsoft.VisualBasic.Len(FirstString))
                 Else
-                    q = HeadingID.Length
+                    q = fileText.Length
                 End If
             Loop
 
             rgx = New Regex("<strong>", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<b>")
+            fileText = rgx.Replace(fileText, "<b>")
             rgx = New Regex("</strong>", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "</b>")
+            fileText = rgx.Replace(fileText, "</b>")
             rgx = New Regex("<em>", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "<i>")
+            fileText = rgx.Replace(fileText, "<i>")
             rgx = New Regex("</em>", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "</i>")
+            fileText = rgx.Replace(fileText, "</i>")
 
             ' add new lines up to li levels in the TOC for previewing purposes
             rgx = New Regex("<li", RegexOptions.IgnoreCase)
             ' Puts each list item on its own line.
-            HeadingID = rgx.Replace(HeadingID, vbLf & "<li")
+            fileText = rgx.Replace(fileText, vbLf & "<li")
 
             ' use the preferred stylesheet
-            HeadingID = Replace(HeadingID, "<link rel=""stylesheet"" type=""text/css"" href=""styles/stylesheet1.css"" />", String.Concat("<link rel=""stylesheet"" type=""text/css"" href=""styles/", Path.GetFileName(EPUBCSS), """ />"))
-            HeadingID = FormatXML(HeadingID, My.Settings.FormatXHTML, True)
+            fileText = Replace(fileText, "<link rel=""stylesheet"" type=""text/css"" href=""styles/stylesheet1.css"" />", String.Concat("<link rel=""stylesheet"" type=""text/css"" href=""styles/", Path.GetFileName(EPUBCSS), """ />"))
+            fileText = FormatXML(fileText, My.Settings.FormatXHTML, True)
 
 
-            File.WriteAllText(XHTMLfile.FullName, HeadingID)
+            File.WriteAllText(XHTMLfile.FullName, fileText)
             Logger.Debug("Just wrote " & XHTMLfile.Name)
 
         Next
@@ -1608,21 +1607,21 @@ Partial Public Class FrmWordToEPUB
             Logger.Debug("Cleaning toc.ncx")
             epubworkingtext.Clear()
             epubworkingtext.Append(File.ReadAllText(ExpandedPath & "\EPUB\toc.ncx"))
-            HeadingID = epubworkingtext.ToString
+            fileText = epubworkingtext.ToString
             rgx = New Regex("{{{{(.*?)}}}}", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "")
+            fileText = rgx.Replace(fileText, "")
             rgx = New Regex("@@rubycontent@@(.*?)@@rubybase@@(.*?)@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "$2")
+            fileText = rgx.Replace(fileText, "$2")
             rgx = New Regex("@@@center@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "")
+            fileText = rgx.Replace(fileText, "")
             rgx = New Regex("@@@left@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "")
+            fileText = rgx.Replace(fileText, "")
             rgx = New Regex("@@@right@@@", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "")
+            fileText = rgx.Replace(fileText, "")
             ' cleaning
             rgx = New Regex("{![{[](.*?)}!}", RegexOptions.IgnoreCase)
-            HeadingID = rgx.Replace(HeadingID, "")
-            File.WriteAllText(ExpandedPath & "\EPUB\toc.ncx", HeadingID)
+            fileText = rgx.Replace(fileText, "")
+            File.WriteAllText(ExpandedPath & "\EPUB\toc.ncx", fileText)
             Logger.Debug("Just wrote a cleaned TOC.ncx")
         End If
 
@@ -1630,12 +1629,12 @@ Partial Public Class FrmWordToEPUB
         Logger.Debug("Cleaning content.opf")
         epubworkingtext.Clear()
         epubworkingtext.Append(File.ReadAllText(ExpandedPath & "\EPUB\content.opf"))
-        HeadingID = epubworkingtext.ToString
+        fileText = epubworkingtext.ToString
         ' if this is a landscape cover then put the properties="svg" in instead of within the id
         rgx = New Regex("id=\x22cover_xhtml\x22(.*)properties=\x22svg\x22 />", RegexOptions.Singleline)
-        HeadingID = rgx.Replace(HeadingID, "id=""cover_xhtml"" $1 />")
-        HeadingID = FormatXML(HeadingID, My.Settings.FormatXHTML, True)
-        File.WriteAllText(ExpandedPath & "\EPUB\content.opf", HeadingID)
+        fileText = rgx.Replace(fileText, "id=""cover_xhtml"" $1 />")
+        fileText = FormatXML(fileText, My.Settings.FormatXHTML, True)
+        File.WriteAllText(ExpandedPath & "\EPUB\content.opf", fileText)
         Logger.Debug("Just wrote a cleaned content.opf")
 
         ' replace writing direction
