@@ -448,9 +448,9 @@ Partial Public Class FrmWordToEPUB
         ' Headings are tried by level, h1 first. The title therefore comes from the first closing
         ' tag of the highest level present, not from the first heading in the file.
         Do While st = "" And hn <= 9
-            Dim x As Integer = whtml.IndexOf("</h" & hn.ToString & ">")
-            If x > 0 Then
-                st = Trim(Strings.Left(whtml, x))
+            Dim headingEndPos As Integer = whtml.IndexOf("</h" & hn.ToString & ">")
+            If headingEndPos > 0 Then
+                st = Trim(Strings.Left(whtml, headingEndPos))
                 Dim objReplace As Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex("<br />", RegexOptions.IgnoreCase)
                 st = objReplace.Replace(st, " ")
                 ' Peels off trailing closing tags such as "</a>" so the last text run of the
@@ -564,36 +564,36 @@ Partial Public Class FrmWordToEPUB
         'Add in any MathML reserved in temp space if using MathML option
         If mtMathConversions > 0 Then
             If whtml.Contains(mtConvertedExpressionPlaceholder) Then
-                Dim m As Match = Regex.Match(whtml, "@@MathML@@(.*?)@@")
+                Dim m As Match = Regex.Match(whtml, mtConvertedExpressionPlaceholder & "(.*?)@@")
                 ' The match walks the string as it was before these replacements. Only the ids are
                 ' read from it, so edits to whtml do not disturb the walk.
                 While m.Success
-                    Dim ctr As String = m.Groups(1).Value
-                    If ctr = "rtf" Then
+                    Dim mathId As String = m.Groups(1).Value
+                    If mathId = "rtf" Then
                         'This equation has no MathML but needs RTF image
-                        whtml = Replace(whtml, "@@MathML@@rtf@@", "", 1, 1, CompareMethod.Binary)
-                        logger.Debug("MathML id " & ctr & " - RTF and no MathML string")
-                    ElseIf ctr = "error" Then
+                        whtml = Replace(whtml, mtConvertedExpressionPlaceholder & "rtf@@", "", 1, 1, CompareMethod.Binary)
+                        logger.Debug("MathML id " & mathId & " - RTF and no MathML string")
+                    ElseIf mathId = "error" Then
                         'MathType reported an error coverting this equation - no MathML so RTF image was used
-                        whtml = Replace(whtml, "@@MathML@@error@@", "", 1, 1, CompareMethod.Binary)
-                        logger.Debug("MathML id " & ctr & " - error flagged in MathML string")
+                        whtml = Replace(whtml, mtConvertedExpressionPlaceholder & "error@@", "", 1, 1, CompareMethod.Binary)
+                        logger.Debug("MathML id " & mathId & " - error flagged in MathML string")
                     Else
                         ' Each entry in mtConvertedToMathML is the placeholder, the id, "@@", then
                         ' the MathML up to a NUL character. Singleline lets the MathML span lines.
-                        Dim MathConversionMatch As Match = Regex.Match(mtConvertedToMathML, mtConvertedExpressionPlaceholder & ctr & "@@" & "(.*?)" & vbNullChar, RegexOptions.Singleline)
+                        Dim MathConversionMatch As Match = Regex.Match(mtConvertedToMathML, mtConvertedExpressionPlaceholder & mathId & "@@" & "(.*?)" & vbNullChar, RegexOptions.Singleline)
                         If MathConversionMatch.Success Then
                             Dim mt As String = MathConversionMatch.Groups(1).Value
                             If mt <> "" Then
                                 Dim objRegEx As New Regex("<annotation(.*)</annotation>", RegexOptions.Singleline)
                                 mt = objRegEx.Replace(mt, "")
                                 mt = FormatXML(mt, False, False)
-                                logger.Debug("MathML id " & ctr & " - inserted MathML string")
+                                logger.Debug("MathML id " & mathId & " - inserted MathML string")
                             Else
-                                logger.Debug("MathML id " & ctr & " - empty MathML string")
+                                logger.Debug("MathML id " & mathId & " - empty MathML string")
                             End If
                             ' The trailing "@@" keeps id 1 from matching inside 10 or 11. Count -1
                             ' replaces every use of this id.
-                            whtml = Replace(whtml, mtConvertedExpressionPlaceholder & ctr & "@@", mt, 1, -1, CompareMethod.Binary)
+                            whtml = Replace(whtml, mtConvertedExpressionPlaceholder & mathId & "@@", mt, 1, -1, CompareMethod.Binary)
                         End If
                     End If
                     m = m.NextMatch()
@@ -617,11 +617,11 @@ Partial Public Class FrmWordToEPUB
         ' rewritten.
         While m2.Success
             ' pandoc escapes the marker's text: the file is read under its plain name.
-            Dim ctr As String = Net.WebUtility.HtmlDecode(m2.Groups(1).Value)
+            Dim mediaFileName As String = Net.WebUtility.HtmlDecode(m2.Groups(1).Value)
             ' need to replace any spaces with _
-            Dim dataFile As String = Replace(ctr, " ", "_")
+            Dim dataFile As String = Replace(mediaFileName, " ", "_")
             Dim dataExt As String = Path.GetExtension(dataFile).ToLower
-            If File.Exists(TempSpace & "\" & ctr) Then
+            If File.Exists(TempSpace & "\" & mediaFileName) Then
                 If ".mp3.m4a.mp4".Contains(dataExt) Then
                     Dim mediaFolder As String = ""
                     If dataExt = ".mp4" Then
@@ -635,13 +635,13 @@ Partial Public Class FrmWordToEPUB
                             Directory.CreateDirectory(mediaFolder)
                         End If
                     End If
-                    If File.Exists(TempSpace & "\" & ctr) Then
+                    If File.Exists(TempSpace & "\" & mediaFileName) Then
                         Dim id3tag As String = ""
                         If dataExt = ".mp3" Then
                             ' The label comes from the ID3 comment, else the track, else the
                             ' title. If none of these is set, the file name without extension is
                             ' used.
-                            Dim mp3info As MP3ID3 = New MP3ID3(TempSpace & "\" & ctr)
+                            Dim mp3info As MP3ID3 = New MP3ID3(TempSpace & "\" & mediaFileName)
                             If mp3info.TagExists Then
                                 If mp3info(MP3ID3.FrameTypes.Comment) <> "" Then
                                     id3tag = mp3info(MP3ID3.FrameTypes.Comment)
@@ -652,13 +652,13 @@ Partial Public Class FrmWordToEPUB
                                 End If
                             End If
                         End If
-                        If id3tag = "" Then id3tag = Path.GetFileNameWithoutExtension(ctr)
+                        If id3tag = "" Then id3tag = Path.GetFileNameWithoutExtension(mediaFileName)
                         ' NUL characters cannot appear in XML, and the string is parsed as XML
                         ' further down.
                         id3tag = Security.SecurityElement.Escape(Replace(id3tag, vbNullChar, ""))
                         'write parsed media files to media sub directory - unprocessed in the temp directory
-                        File.Copy(TempSpace & "\" & ctr, mediaFolder & dataFile, True)
-                        logger.Debug("File " & ctr & " copied as " & dataFile & " successful? " & File.Exists(mediaFolder & dataFile))
+                        File.Copy(TempSpace & "\" & mediaFileName, mediaFolder & dataFile, True)
+                        logger.Debug("File " & mediaFileName & " copied as " & dataFile & " successful? " & File.Exists(mediaFolder & dataFile))
 
                         'Add the HTML into the string to replace @@@MEDIA@@@media
                         Dim objDtaExp As System.Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex("@@@media@@@(.*?)@@@", RegexOptions.IgnoreCase)
@@ -716,7 +716,7 @@ Partial Public Class FrmWordToEPUB
             Dim hdoc As XElement = XElement.Parse(whtml, LoadOptions.PreserveWhitespace)
             ' New elements are created in the root's namespace so they serialise without an empty
             ' xmlns attribute.
-            Dim xns2 As XNamespace = hdoc.Name.NamespaceName
+            Dim ns As XNamespace = hdoc.Name.NamespaceName
             If whtml.Contains("class=" & Chr(34) & "subtitle" & Chr(34)) Then
                 'Handle the situation of heading followed by a subtitle to be converted to <header><title/><subtitle/></header> for accessibility
                 For Each rdrow As XElement In hdoc.Elements()
@@ -735,7 +735,7 @@ Partial Public Class FrmWordToEPUB
                                             Else
                                                 'subtitle but we found the element preceding it was a heading needs wrapping in header
                                                 logger.Debug("Found subtitle following a heading")
-                                                Dim newHearder As XElement = New XElement(xns2 + "header")
+                                                Dim newHeader As XElement = New XElement(ns + "header")
                                                 Dim newSubtitle As XElement = sectdiv
                                                 Dim newTitleAttribute As XAttribute = New XAttribute("role", "doc-subtitle")
                                                 ' Add copies an element that already has a parent,
@@ -744,10 +744,10 @@ Partial Public Class FrmWordToEPUB
                                                 ' heading is removed and the original subtitle is
                                                 ' replaced by the header.
                                                 newSubtitle.Add(newTitleAttribute)
-                                                newHearder.Add(formerXElt)
-                                                newHearder.Add(newSubtitle)
+                                                newHeader.Add(formerXElt)
+                                                newHeader.Add(newSubtitle)
                                                 formerXElt.Remove()
-                                                sectdiv.ReplaceWith(newHearder)
+                                                sectdiv.ReplaceWith(newHeader)
                                             End If
                                         End If
                                         ' Any element that is not a heading clears the reference,
@@ -776,7 +776,7 @@ Partial Public Class FrmWordToEPUB
                                         'We are working backwards from the end so jhust added the item and create a new dl element
                                         If Not inddList Then
                                             inddList = True
-                                            xElt = New XElement(xns2 + "dl")
+                                            xElt = New XElement(ns + "dl")
                                         End If
                                         xElt.AddFirst(sectdiv) 'Copy element
                                         sectdiv.Remove() 'Delete original item
@@ -802,7 +802,7 @@ Partial Public Class FrmWordToEPUB
             End If
 
             'Now update the img tags: source paths, sizes, rotation and flip formatting, decorative images
-            For Each imgElement As XElement In hdoc.Descendants(xns2 + "img")
+            For Each imgElement As XElement In hdoc.Descendants(ns + "img")
                 logger.Debug("Found img: " & imgElement.ToString)
 
                 If Not imgElement.Attribute("src") Is Nothing Then
@@ -983,22 +983,22 @@ Partial Public Class FrmWordToEPUB
                     Dim fStr As String = My.Computer.FileSystem.ReadAllText(HTMLfolder & "\CSS\" & Path.GetFileName(EPUBCSS))
                     ' A stylesheet that already sets a writing mode is left alone.
                     If Not fStr.Contains("writing-mode") Then
-                        Dim j As String = "html {"
+                        Dim htmlRule As String = "html {"
                         ' The first spelling found is the one replaced. If the stylesheet has no
                         ' html rule in any of these forms, Replace changes nothing and no writing
                         ' mode is added.
                         If fStr.Contains("html{") Then
-                            j = "html{"
+                            htmlRule = "html{"
                         ElseIf fStr.Contains("HTML {") Then
-                            j = "HTML {"
+                            htmlRule = "HTML {"
                         ElseIf fStr.Contains("HTML{") Then
-                            j = "HTML{"
+                            htmlRule = "HTML{"
                         End If
                         Select Case writingDirection
                             Case "tbRl"
-                                fStr = fStr.Replace(j, "html { writing-mode: vertical-rl;")
+                                fStr = fStr.Replace(htmlRule, "html { writing-mode: vertical-rl;")
                             Case "tbLr"
-                                fStr = fStr.Replace(j, "html { writing-mode: vertical-lr;")
+                                fStr = fStr.Replace(htmlRule, "html { writing-mode: vertical-lr;")
                         End Select
                         My.Computer.FileSystem.WriteAllText(HTMLfolder & "\CSS\" & Path.GetFileName(EPUBCSS), fStr, False)
                     End If
@@ -1012,7 +1012,6 @@ Partial Public Class FrmWordToEPUB
         If styleMode = StyleModeEnum.FromOptions Then
             If Not (EPUBFont = Nothing Or EPUBFont = "None") Then
                 Try
-                    Dim fontPath As String
                     Directory.CreateDirectory(HTMLfolder & "\Fonts")
                     Dim globPattern As Object
                     'fonts referred to in CSS file include *
@@ -1031,9 +1030,8 @@ Partial Public Class FrmWordToEPUB
                     Dim ff() As String = Directory.GetFiles(Application.StartupPath & "\Fonts", globPattern, SearchOption.AllDirectories)
                     For Each fname In ff
                         If File.Exists(fname) Then
-                            fontPath = fname
                             ' Overwrite is on, so fonts left from an earlier run are replaced.
-                            File.Copy(fontPath, HTMLfolder & "\Fonts\" & Path.GetFileName(fontPath), True)
+                            File.Copy(fname, HTMLfolder & "\Fonts\" & Path.GetFileName(fname), True)
                         End If
                     Next
                 Catch ex As Exception

@@ -112,10 +112,10 @@ Partial Public Class FrmWordToEPUB
 
             ' The bytes are read into memory first, so the picture box does not hold the cover
             ' file open.
-            Dim datebytes = File.ReadAllBytes(filename)
+            Dim imageBytes = File.ReadAllBytes(filename)
 
-            Dim stream1 = New MemoryStream(datebytes)
-            Dim bm = CType(Bitmap.FromStream(stream1), Bitmap)
+            Dim imageStream = New MemoryStream(imageBytes)
+            Dim bm = CType(Bitmap.FromStream(imageStream), Bitmap)
 
             Dim origH = bm.Height
             Dim origW = bm.Width
@@ -132,9 +132,9 @@ Partial Public Class FrmWordToEPUB
             End If
 
             If picCoverImage.Image IsNot Nothing Then picCoverImage.Image.Dispose()
-            picCoverImage.Image = CType(bm, System.Drawing.Image)
+            picCoverImage.Image = bm
 
-            stream1.Close()
+            imageStream.Close()
         End If
     End Sub
 
