@@ -6,28 +6,28 @@ Imports DocumentFormat.OpenXml.VariantTypes
 
 Partial Module SharedCode
 
-#Region "AppVersion"
+#Region "Custom property name matches"
 
-    Partial Friend NotInheritable Class v
-        Public cv As String
+    Partial Friend NotInheritable Class CustomPropertyNameMatch
+        Public PropertyName As String
 
         ''' <summary>
-        ''' Name match for custom document properties: true when the name equals cv. The cast throws
+        ''' Name match for custom document properties: true when the name equals PropertyName. The cast throws
         ''' for any element that is not a CustomDocumentProperty.
         ''' </summary>
-        Friend Function cw(p As OpenXmlElement) As Boolean
-            Return CType(p, CustomDocumentProperty).Name.Value = cv
+        Friend Function IsMatch(p As OpenXmlElement) As Boolean
+            Return CType(p, CustomDocumentProperty).Name.Value = PropertyName
         End Function
     End Class
 
-    Friend NotInheritable Class x
-        Public cx As String
+    Friend NotInheritable Class SecondCustomPropertyNameMatch
+        Public PropertyName As String
 
         ''' <summary>
-        ''' Same name match as cw, but against cx.
+        ''' Same name match as CustomPropertyNameMatch.IsMatch.
         ''' </summary>
-        Friend Function cy(p As OpenXmlElement) As Boolean
-            Return CType(p, CustomDocumentProperty).Name.Value = cx
+        Friend Function IsMatch(p As OpenXmlElement) As Boolean
+            Return CType(p, CustomDocumentProperty).Name.Value = PropertyName
         End Function
     End Class
 #End Region

@@ -16,8 +16,8 @@ Partial Module SharedCode
     ''' otherwise result is left unset.
     ''' </summary>
     Public Function LangByRun(thisMainDocumentPart As MainDocumentPart, thisStylePart As StyleDefinitionsPart, subMode As String)
-        Dim prevDefaultLanguage As String
-        Dim prevStyleID As String
+        Dim normalStyleLang As String
+        Dim thisParaStyleID As String
         Dim styleLangTag As String
         Dim runStyleID As String
         Dim runLangTag As String
@@ -86,16 +86,16 @@ Partial Module SharedCode
         Try
             ' paraStyleLang values carry a five-character script prefix ("lati_", "bidi_" or
             ' "east_") before the tag. The Normal style's entry replaces the styles.xml default
-            ' for that one script only. A missing key leaves prevDefaultLanguage as Nothing, and
+            ' for that one script only. A missing key leaves normalStyleLang as Nothing, and
             ' no branch matches.
-            paraStyleLang.TryGetValue("Normal", prevDefaultLanguage)
-            FrmWordToEPUB.logger.Debug(prevDefaultLanguage)
-            If Left(prevDefaultLanguage, 5) = "lati_" Then
-                docDefaultLang = prevDefaultLanguage.Substring(5)
-            ElseIf Left(prevDefaultLanguage, 5) = "bidi_" Then
-                docDefaultLangBidi = prevDefaultLanguage.Substring(5)
-            ElseIf Left(prevDefaultLanguage, 5) = "east_" Then
-                docDefaultLangEastAsia = prevDefaultLanguage.Substring(5)
+            paraStyleLang.TryGetValue("Normal", normalStyleLang)
+            FrmWordToEPUB.logger.Debug(normalStyleLang)
+            If Left(normalStyleLang, 5) = "lati_" Then
+                docDefaultLang = normalStyleLang.Substring(5)
+            ElseIf Left(normalStyleLang, 5) = "bidi_" Then
+                docDefaultLangBidi = normalStyleLang.Substring(5)
+            ElseIf Left(normalStyleLang, 5) = "east_" Then
+                docDefaultLangEastAsia = normalStyleLang.Substring(5)
             End If
         Catch ex As Exception
 
@@ -110,19 +110,19 @@ Partial Module SharedCode
                 AddToMessage(".")
             End If
             ' These are reset per paragraph so an unstyled paragraph does not inherit the previous
-            ' paragraph's style or language. An empty prevStyleID later allows the app-wide
+            ' paragraph's style or language. An empty thisParaStyleID later allows the app-wide
             ' default paragraph language.
-            prevStyleID = ""
+            thisParaStyleID = ""
             styleLangTag = ""
-            'Save previous style ID
+            'Save the paragraph's style ID
             If Not para.ParagraphProperties Is Nothing Then
                 If Not para.ParagraphProperties.ParagraphStyleId Is Nothing Then
-                    prevStyleID = para.ParagraphProperties.ParagraphStyleId.Val.ToString
+                    thisParaStyleID = para.ParagraphProperties.ParagraphStyleId.Val.ToString
                 End If
             End If
             ' On a miss TryGetValue sets styleLangTag to Nothing, hence the Nothing test before
             ' the paragraph-style step.
-            paraStyleLang.TryGetValue(prevStyleID, styleLangTag)
+            paraStyleLang.TryGetValue(thisParaStyleID, styleLangTag)
             For Each run In para.Descendants(Of Wordprocessing.Run)
                 runLangTag = ""
                 If Trim(run.InnerText) <> "" Then
@@ -271,7 +271,7 @@ Partial Module SharedCode
                         If unicodePlane = "EastAsia" Then
                             If langCodeEastAsia <> "" Then
                                 runLangTag = langCodeEastAsia
-                            ElseIf prevStyleID = "" And defaultParaLang <> "" AndAlso Left(defaultParaLang, 5) = "east_" Then
+                            ElseIf thisParaStyleID = "" And defaultParaLang <> "" AndAlso Left(defaultParaLang, 5) = "east_" Then
                                 runLangTag = defaultParaLang.Substring(5)
                             Else
                                 runLangTag = docDefaultLangEastAsia
@@ -279,7 +279,7 @@ Partial Module SharedCode
                         ElseIf unicodePlane = "BiDi" Then
                             If langCodeBidi <> "" Then
                                 runLangTag = langCodeBidi
-                            ElseIf prevStyleID = "" And defaultParaLang <> "" AndAlso Left(defaultParaLang, 5) = "bidi_" Then
+                            ElseIf thisParaStyleID = "" And defaultParaLang <> "" AndAlso Left(defaultParaLang, 5) = "bidi_" Then
                                 runLangTag = defaultParaLang.Substring(5)
                             Else
                                 runLangTag = docDefaultLangBidi
@@ -287,7 +287,7 @@ Partial Module SharedCode
                         Else
                             If langCode <> "" Then
                                 runLangTag = langCode
-                            ElseIf prevStyleID = "" And defaultParaLang <> "" AndAlso Left(defaultParaLang, 5) = "lati_" Then
+                            ElseIf thisParaStyleID = "" And defaultParaLang <> "" AndAlso Left(defaultParaLang, 5) = "lati_" Then
                                 runLangTag = defaultParaLang.Substring(5)
                             Else
                                 runLangTag = docDefaultLang
@@ -383,8 +383,7 @@ Partial Module SharedCode
     ''' </summary>
     Public Function CleanText(thisText As String) As String
         Dim bookmarkPattern As New Regex("{!{(.*?)}!}", RegexOptions.IgnoreCase)
-        thisText = Trim(bookmarkPattern.Replace(thisText, ""))
-        Return thisText
+        Return Trim(bookmarkPattern.Replace(thisText, ""))
     End Function
 
     ''' <summary>
@@ -401,7 +400,7 @@ Partial Module SharedCode
         Const wNamespace As String = "http://schemas.openxmlformats.org/wordprocessingml/2006/main"
         Dim nsManager As New XmlNamespaceManager(doc.NameTable)
         nsManager.AddNamespace("w", wNamespace)
-        Dim child As XmlNodeList = paragraph.SelectNodes("child::*", nsManager)
+        Dim children As XmlNodeList = paragraph.SelectNodes("child::*", nsManager)
         Dim textOnly = Function(run As XmlNode) run.Name = "w:r" AndAlso run.SelectNodes("*[not(self::w:rPr)]", nsManager).Count = 1 AndAlso run.SelectSingleNode("w:t", nsManager) IsNot Nothing
         Dim coalesceGroup As New List(Of Integer)
         ' Group numbers only grow and each group is a contiguous stretch, so IndexOf and
@@ -410,16 +409,16 @@ Partial Module SharedCode
         ' Any exception stops merging for the rest of the paragraph and is only logged. Groups
         ' already merged stay merged.
         Try
-            For z = 0 To child.Count - 1
+            For z = 0 To children.Count - 1
                 If z = 0 Then
                     'First run so add to first group
                     coalesceGroup.Add(groupNumber)
                 Else
                     'Not first run so check if text and whether formatting different from previous run 
-                    If textOnly(child(z)) AndAlso textOnly(child(z - 1)) Then
+                    If textOnly(children(z)) AndAlso textOnly(children(z - 1)) Then
                         'Text in both this and previous run
-                        Dim thisFormat As XmlElement = child(z).SelectSingleNode("w:rPr", nsManager)
-                        Dim prevFormat As XmlElement = child(z - 1).SelectSingleNode("w:rPr", nsManager)
+                        Dim thisFormat As XmlElement = children(z).SelectSingleNode("w:rPr", nsManager)
+                        Dim prevFormat As XmlElement = children(z - 1).SelectSingleNode("w:rPr", nsManager)
                         ' Formats are compared as InnerXml text, so the same properties written in
                         ' another order count as different and the runs stay apart.
                         If thisFormat Is Nothing AndAlso prevFormat IsNot Nothing OrElse thisFormat IsNot Nothing AndAlso prevFormat Is Nothing Then
@@ -448,13 +447,13 @@ Partial Module SharedCode
                     Dim combinedText As New StringBuilder
                     'Add the element(s) that need to be structurally coalesced
                     For y = groupStartIndex To groupEndIndex
-                        combinedText.Append(CType(child(y).SelectSingleNode("w:t", nsManager), XmlElement).InnerText)
+                        combinedText.Append(children(y).SelectSingleNode("w:t", nsManager).InnerText)
                     Next
 
                     'Construct the replacement run for the first of the group
                     Dim newRun As XmlElement = doc.CreateElement("w:r", wNamespace)
                     ' The merged run keeps the first run's w:rPr and the joined text: the runs hold nothing else.
-                    Dim oldFmt As XmlElement = child(groupStartIndex).SelectSingleNode("child::w:rPr", nsManager)
+                    Dim oldFmt As XmlElement = children(groupStartIndex).SelectSingleNode("child::w:rPr", nsManager)
                     If Not oldFmt Is Nothing Then
                         Dim fmt As XmlElement = oldFmt.CloneNode(True)
                         newRun.AppendChild(fmt)
@@ -473,12 +472,12 @@ Partial Module SharedCode
                     End If
                     newRun.AppendChild(wt)
                     'Insert newRun after final run in group
-                    paragraph.InsertAfter(newRun, child(groupEndIndex))
+                    paragraph.InsertAfter(newRun, children(groupEndIndex))
                     'Remove other runs in group
                     For y = groupStartIndex To groupEndIndex
                         ' The new run was inserted after the last member first, so it takes the
                         ' group's place once the originals are removed.
-                        paragraph.RemoveChild(child(y))
+                        paragraph.RemoveChild(children(y))
                     Next
                 End If
             Next

@@ -23,34 +23,33 @@ Partial Module SharedCode
             Dim pStyleID As String       'Paragraph styleID
             Dim strStyleName As String 'Paragraph style name
             Dim rStyleID As String 'Run styleID
-            Dim blnFound As Boolean = False  'Match flag
             Dim bolDefault As Boolean 'Flag to note default style
 
             defaultParaLang = ""
 
             Using wDoc As Package = Package.Open(filename, FileMode.Open, FileAccess.Read, FileShare.Read)
-                Dim docPart As PackageRelationship =
+                Dim docRel As PackageRelationship =
             wDoc.GetRelationshipsByType(
                 "http://schemas.openxmlformats.org/officeDocument/2006/relationships/" &
                 "officeDocument").FirstOrDefault()
-                If docPart IsNot Nothing Then
+                If docRel IsNot Nothing Then
                     ' Package-level relationships are relative to the package root, so the target
                     ' is resolved against "/".
                     Dim partUri As Uri = PackUriHelper _
-                        .ResolvePartUri(New Uri("/", UriKind.Relative), docPart.TargetUri)
+                        .ResolvePartUri(New Uri("/", UriKind.Relative), docRel.TargetUri)
                     Dim mainPart As PackagePart = wDoc.GetPart(partUri)
 
                     ' Load main document part
                     Dim mainDoc As XDocument = XDocument.Load(XmlReader.Create(mainPart.GetStream()))
 
                     ' The relationship type to fetch...
-                    Dim wordRelType As String =
+                    Dim stylesRelType As String =
                         "http://schemas.openxmlformats.org/officeDocument/2006/relationships/styles"
 
                     ' Get the first relationship with that type (there *should* only be ONE)
                     ' ... from ANY not external source.
                     Dim stylesRel As PackageRelationship =
-                        mainPart.GetRelationshipsByType(wordRelType).FirstOrDefault()
+                        mainPart.GetRelationshipsByType(stylesRelType).FirstOrDefault()
                     ' The styles part is found through the main document part's relationships and
                     ' resolved against that part's URI. If either part is missing, XDocStyles
                     ' stays Nothing.
@@ -72,23 +71,23 @@ Partial Module SharedCode
             FrmWordToEPUB.paragraphStyles.Clear()
             FrmWordToEPUB.characterStyles.Clear()
 
-            Dim sXmlNew As IEnumerable(Of XElement) = XDocStyles.Root.Elements(XName.Get("style", wNS)) _
+            Dim paraStyleElements As IEnumerable(Of XElement) = XDocStyles.Root.Elements(XName.Get("style", wNS)) _
                .Where(Function(style)
                           Return CStr(style.Attribute(XName.Get("type", wNS))) = "paragraph"
                       End Function) _
                .Select(Function(style) style)
 
-            Dim sXml As IEnumerable(Of XElement) = XDocStyles.Root.Elements(XName.Get("style", wNS)) _
+            Dim charStyleElements As IEnumerable(Of XElement) = XDocStyles.Root.Elements(XName.Get("style", wNS)) _
                .Where(Function(style)
                           Return CStr(style.Attribute(XName.Get("type", wNS))) = "character"
                       End Function) _
                .Select(Function(style) style)
 
             Dim sParas As String
-            For Each Nxt In sXmlNew
+            For Each paraStyle In paraStyleElements
                 ' The regexes below match the serialized text, so they depend on the "w:" prefix
                 ' and on the order in which attributes are written.
-                sParas = Nxt.ToString
+                sParas = paraStyle.ToString
                 Dim nameRegex As Regex = New Regex("<w:name w:val=""([^""]*)""")
                 Dim nameMatch As Match = nameRegex.Match(sParas)
                 If nameMatch.Success Then
@@ -176,9 +175,9 @@ Partial Module SharedCode
 
             Dim sRuns As String
 
-            For Each Nxt1 In sXml
+            For Each charStyle In charStyleElements
 
-                sRuns = Nxt1.ToString
+                sRuns = charStyle.ToString
 
                 Dim nameRegex As Regex = New Regex("<w:name w:val=""([^""]*)""")
                 Dim nameMatch As Match = nameRegex.Match(sRuns)
@@ -251,8 +250,7 @@ Partial Module SharedCode
 
             Next
 
-            blnFound = True
-            Return blnFound
+            Return True
 
         Catch ex As Exception
             FrmWordToEPUB.logger.Debug("Exception thrown when reading the styles: " & ex.Message)
@@ -324,7 +322,7 @@ Partial Module SharedCode
     ''' </summary>
     Function FindApp(ByVal fileToFind As String) As String
         Dim strFolders As String()
-        Dim stredWordLoc As String
+        Dim strAppLoc As String
 
         ' Look first for 64 bit version
         If Directory.Exists(My.Computer.FileSystem.SpecialDirectories.ProgramFiles) Then
@@ -333,13 +331,13 @@ Partial Module SharedCode
                 FrmWordToEPUB.logger.Debug("Looking for " & fileToFind & " in folders under " & My.Computer.FileSystem.SpecialDirectories.ProgramFiles)
                 Try
 
-                    stredWordLoc = strFolder & "\" & fileToFind
+                    strAppLoc = strFolder & "\" & fileToFind
                     ' Check to see if the file exists
-                    If Not File.Exists(stredWordLoc) Then
+                    If Not File.Exists(strAppLoc) Then
                         ' Not found
                     Else
                         ' Found the file. Note location and quit
-                        FindApp = stredWordLoc
+                        FindApp = strAppLoc
                         Exit Function
 
                     End If
@@ -355,11 +353,11 @@ Partial Module SharedCode
                 FrmWordToEPUB.logger.Debug("Looking for " & fileToFind & " in folders under " & Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86))
                 Try
 
-                    stredWordLoc = strFolder & "\" & fileToFind
+                    strAppLoc = strFolder & "\" & fileToFind
                     ' Check to see if the file exists
-                    If File.Exists(stredWordLoc) Then
+                    If File.Exists(strAppLoc) Then
                         ' Found the file. Note location and quit
-                        FindApp = stredWordLoc
+                        FindApp = strAppLoc
                         Exit Function
 
                     End If
@@ -371,12 +369,12 @@ Partial Module SharedCode
         ' Still not found, try Desktop folder
         FrmWordToEPUB.logger.Debug("Looking for " & fileToFind & " in folders under " & My.Computer.FileSystem.SpecialDirectories.Desktop)
         ' Check files directly in Desktop folder
-        stredWordLoc = My.Computer.FileSystem.SpecialDirectories.Desktop & "\" & fileToFind
-        If Not File.Exists(stredWordLoc) Then
+        strAppLoc = My.Computer.FileSystem.SpecialDirectories.Desktop & "\" & fileToFind
+        If Not File.Exists(strAppLoc) Then
             ' Not found
         Else
             ' Found the file. Note location
-            FindApp = stredWordLoc
+            FindApp = strAppLoc
             Exit Function
 
         End If
@@ -386,13 +384,13 @@ Partial Module SharedCode
         For Each strFolder As String In strFolders
             Try
 
-                stredWordLoc = strFolder & "\" & fileToFind
+                strAppLoc = strFolder & "\" & fileToFind
                 ' Check to see if the file is present
-                If Not File.Exists(stredWordLoc) Then
+                If Not File.Exists(strAppLoc) Then
                     ' Not found
                 Else
                     ' Found the file.
-                    FindApp = stredWordLoc
+                    FindApp = strAppLoc
                     Exit Function
 
                 End If

@@ -252,7 +252,7 @@ Partial Module SharedCode
         End If
 
         '--- Delete working file if it exists
-        Dim tempFHandle As String = tempFolder & "\WordToEPUB.w2e"
+        Dim tempFHandle As String = tempFolder & "\" & FrmWordToEPUB.TempWordFile
         If File.Exists(tempFHandle) Then
             Try
                 VerboseMessage(My.Resources.Resource.FrmSaveAsEPUB_CopyWordDocumentToTemp_Deleting_a_previous_instance_of_the_temporary_file)
@@ -306,7 +306,7 @@ Partial Module SharedCode
         End If
 
         '--- Delete working file if it exists
-        Dim tempFHandle As String = tempFolder & "\WordToEPUB.w2e"
+        Dim tempFHandle As String = tempFolder & "\" & FrmWordToEPUB.TempWordFile
         ' File.Copy without overwrite throws if the destination exists, so any earlier working
         ' copy must be deleted first.
         If File.Exists(tempFHandle) Then

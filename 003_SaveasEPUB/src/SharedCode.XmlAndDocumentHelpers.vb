@@ -39,13 +39,9 @@ Partial Module SharedCode
     ''' <param name="wordDoc">Open WordprocessingDocument</param>
     Public Sub CoalesceText(ByRef wordDoc As WordprocessingDocument)
         Try
-            Dim xmlDoc As XmlDocument = New XmlDocument()
-            Dim nsMgr As XmlNamespaceManager = New XmlNamespaceManager(xmlDoc.NameTable)
-            nsMgr.AddNamespace("w", "http://schemas.openxmlformats.org/wordprocessingml/2006/main")
-
             ' Only the main part is rewritten, and the changes reach the package only through
             ' PutXmlDocument.
-            xmlDoc = GetXmlDocument(wordDoc.MainDocumentPart)
+            Dim xmlDoc As XmlDocument = GetXmlDocument(wordDoc.MainDocumentPart)
 
             CoalesceTextInXmlDocument(xmlDoc)
 
@@ -186,13 +182,13 @@ Partial Module SharedCode
                                 entryXDoc.Root.Name.Namespace = relsNamespace) Then
                                 ' Only external targets are tested, because internal targets are
                                 ' relative part paths that would also fail absolute Uri parsing.
-                                Dim urisWithMalformedTargets =
+                                Dim externalRels =
                                     entryXDoc.Descendants(relsNamespace + "Relationship").
                                         Where(Function(r) _
                                               (r.Attribute("TargetMode") _
                                                IsNot Nothing) _
                                                AndAlso (r.Attribute("TargetMode") = "External"))
-                                For Each rel In urisWithMalformedTargets
+                                For Each rel In externalRels
                                     Dim target As String =
                                         CStr(rel.Attribute("Target"))
                                     If (target IsNot Nothing) Then
