@@ -9,5 +9,4 @@ Partial Public Class FrmSettings
     Private Sub FrmSettings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         LoadInitialSettings(False)
     End Sub
-    '   /!\ This .vb class is split into multiple parts /!\
 End Class

@@ -225,15 +225,15 @@ Partial Public Class FrmSettings
     ''' opens FrmUpdateNow.
     ''' </summary>
     Private Sub BtnCheckUpdatesNow_Click(sender As Object, e As EventArgs) Handles btnCheckUpdatesNow.Click
-        Dim strMsg As String = My.Resources.Resource.frmSettings_BtnCheckUpdatesNow_Click_You_are_currently_using_version_ & "1.0.11+2307310" & vbCr & vbCr
+        Dim strMsg As String = My.Resources.Resource.frmSettings_BtnCheckUpdatesNow_Click_You_are_currently_using_version_ & FrmWordToEPUB.AppVersion & vbCr & vbCr
         Dim LatestVersion As String = Updater.LatestVersion()
         Select Case LatestVersion
             Case ""
                 strMsg += My.Resources.Resource.frmSettings_BtnCheckUpdatesNow_Click_Unable_to_check_for_latest_version__please_try_later
                 MsgBox(strMsg)
-            Case "1.0.11+2307310"
+            Case FrmWordToEPUB.AppVersion
                 strMsg += My.Resources.Resource.frmSettings_BtnCheckUpdatesNow_Click_You_are_up_to_date_
-                FrmWordToEPUB.logger.Debug("Current : 1.0.11+2307310" & vbCrLf &
+                FrmWordToEPUB.logger.Debug("Current : " & FrmWordToEPUB.AppVersion & vbCrLf &
                             "Latest : " & LatestVersion & vbCrLf &
                             "Check later : " & My.Settings.CheckNewVersionLaterThan)
 

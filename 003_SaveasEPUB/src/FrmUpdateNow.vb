@@ -5,7 +5,7 @@ Public Class FrmUpdateNow
 
         ' The current version, two line breaks and the blurb are all passed as argument {1}, so
         ' the blurb follows the version line.
-        sMessage = String.Format("Version {0} is now available. You are currently using version {1}", Updater.LatestVersion, "1.0.11+2307310" & vbCrLf & vbCrLf & Updater.LatestVersionBlurb())
+        sMessage = String.Format("Version {0} is now available. You are currently using version {1}", Updater.LatestVersion, FrmWordToEPUB.AppVersion & vbCrLf & vbCrLf & Updater.LatestVersionBlurb())
         txtUpdateMessage.Text = sMessage
         txtUpdateMessage.SelectionStart = 0 'Select the beginning of the text box (do not select all the text in it)
         txtUpdateMessage.SelectionLength = 0
@@ -36,7 +36,7 @@ Public Class FrmUpdateNow
     End Sub
 
     Private Sub BtnUpdateNow_Click(sender As Object, e As EventArgs) Handles btnUpdateNow.Click
-        Updater.UpdateSoftware("1.0.11+2307310", Updater.LatestVersion)
+        Updater.UpdateSoftware(FrmWordToEPUB.AppVersion, Updater.LatestVersion)
     End Sub
 
     Private Sub BtnPreviewReleaseNotes_Click(sender As Object, e As EventArgs) Handles btnPreviewReleaseNotes.Click

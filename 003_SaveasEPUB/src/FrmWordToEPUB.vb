@@ -280,9 +280,9 @@ Partial Public Class FrmWordToEPUB
     ' Working path to files exploded from the target EPUB file
     Public TempSpace As String
     Public TargetFilename As String      ' Filename of the target EPUB file
-    Public TargetFolder As String       ' Path to the original file
-    Public Input As String              ' Text asked from the user.
-    Public Output As String             ' Result given to the user.
+    Public TargetFolder As String       ' Folder the EPUB is written to
+    Public Input As String              ' Path of the working copy of the Word file
+    Public Output As String             ' Path of the EPUB, HTML or zip file made
     Public ImageFromDOCX As String      ' Name of an image extracted from the Word file
     Public UIcode As String             ' UI CultureInfo of the user-entered text and/or target Word file (whichever the routine uses)
     Public ThisVersion As String        ' EPUB process's verion constant in NUMBER.NUMBER.NUMBER+BUILD format

@@ -3,7 +3,7 @@ Imports System.IO
 Public Class Help
     Private Sub BoxAbout_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         'Initialise
-        Text = My.Resources.Resource.BoxAbout_BoxAbout_Load_About_WordToEPUB_version_ & "1.0.11+2307310"
+        Text = My.Resources.Resource.BoxAbout_BoxAbout_Load_About_WordToEPUB_version_ & FrmWordToEPUB.AppVersion
 
         'Open a .txt stream reader for the About file, depending on the language. If not found, enter a message.
         Dim txtAboutFilename = Application.StartupPath & "\About-" & FrmWordToEPUB.UIcode & ".txt"
@@ -85,7 +85,7 @@ Public Class Help
             ' With shell execute, the mailto link opens the default mail client with the subject
             ' filled in.
             .StartInfo.FileName = "mailto:feedback@support.example" _
-                & "?subject=WordToEPUB feedback for version " & "1.0.11+2307310"
+                & "?subject=WordToEPUB feedback for version " & FrmWordToEPUB.AppVersion
             .StartInfo.UseShellExecute = True
             .StartInfo.RedirectStandardOutput = False
             .StartInfo.WindowStyle = ProcessWindowStyle.Maximized

@@ -32,7 +32,6 @@ Namespace My
                 ' file fails here with ConfigurationErrorsException before My.Settings is first
                 ' read below.
                 Dim config = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.PerUserRoamingAndLocal)
-                Dim path As String = config.FilePath
                 FrmWordToEPUB.logger.Debug("Settings file is at: " & config.FilePath)
             Catch excp As ConfigurationErrorsException
                 FrmWordToEPUB.logger.Debug("Exception thrown when reading path to settings file: " & excp.Message)
